@@ -623,6 +623,7 @@ msgerr: Return ""
     End Function
 #End Region
 #Region "SplitForHash"
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SplitForHash(sData As String) As String()
         Dim firstIndex As Long
         Dim ua As Long
@@ -653,6 +654,7 @@ msgerr: Return ""
     End Function
 #End Region
 #Region "Split"
+    <System.Runtime.CompilerServices.Extension()>
     Public Function Split_Fn(ByVal sData As String, ByRef sKey As String) As String()
         Dim firstIndex As Integer
         Dim ua As Integer

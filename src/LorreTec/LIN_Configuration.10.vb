@@ -71,7 +71,7 @@ Partial Public Class LIN_Configuration
             Frame_Index = lstFrmList.SelectedIndex + 1
             Select Case Controlname
                 Case "lstFrmList"
-                    Vars("LIST_Frame_INDEX") = lstFrmList.SelectedIndex
+                    v("LIST_Frame_INDEX") = lstFrmList.SelectedIndex
                 Case "txtFrameName"
                     vin = Microsoft.VisualBasic.Trim(vin)
                     If Trim(vin) <> "" Then
@@ -80,12 +80,12 @@ Partial Public Class LIN_Configuration
                         ElseIf Not CheckListNames(lstFrmList, vin) Then
                             ' Keep the old name so UpdateChangedFrmName can rename references to
                             ' it. An unchanged name skips that update.
-                            Temp_ClsnRslvr_Name = Vars(frmLIN_Config & Frame_Index & "_Name")
-                            Vars(frmLIN_Config & Frame_Index & "_Name") = Microsoft.VisualBasic.Trim(vin)
+                            Temp_ClsnRslvr_Name = v(frmLIN_Config & Frame_Index & "_Name")
+                            v(frmLIN_Config & Frame_Index & "_Name") = Microsoft.VisualBasic.Trim(vin)
                             'Code added for bug fix CR#3136-17-08-05
-                            If Temp_ClsnRslvr_Name <> Vars(frmLIN_Config & Frame_Index & "_Name") Then
+                            If Temp_ClsnRslvr_Name <> v(frmLIN_Config & Frame_Index & "_Name") Then
                                 'End of code addition.17-08-05
-                                UpdateChangedFrmName(Temp_ClsnRslvr_Name, Vars(frmLIN_Config & Frame_Index & "_Name"))
+                                UpdateChangedFrmName(Temp_ClsnRslvr_Name, v(frmLIN_Config & Frame_Index & "_Name"))
                             End If
                         Else
                             USERMESSAGE(Message_Same_list_Name)
@@ -98,7 +98,7 @@ Partial Public Class LIN_Configuration
                     ' rejected and nothing is stored.
                     If Extension.IsInputFormatOK(Trim(vin), "D", "Frame ID", 0, 59) Then
                         If ChkIfFIDExist(CInt(Trim(vin))) = False Then
-                            Vars(frmLIN_Config & Frame_Index & "_FID") = Microsoft.VisualBasic.Trim(vin)
+                            v(frmLIN_Config & Frame_Index & "_FID") = Microsoft.VisualBasic.Trim(vin)
 
                             ' The stored size is the byte count minus 1, which is also the
                             ' cbo_size index. The ID range sets the default: 0-31 gives 1 (2
@@ -106,11 +106,11 @@ Partial Public Class LIN_Configuration
                             ' example, ID 40 stores 3 and shows "4".
                             Select Case Microsoft.VisualBasic.Trim(vin)
                                 Case Is < 32
-                                    Vars(frmLIN_Config & Frame_Index & "_Size") = 1
+                                    v(frmLIN_Config & Frame_Index & "_Size") = 1
                                 Case Is < 48
-                                    Vars(frmLIN_Config & Frame_Index & "_Size") = 3
+                                    v(frmLIN_Config & Frame_Index & "_Size") = 3
                                 Case Else
-                                    Vars(frmLIN_Config & Frame_Index & "_Size") = 7
+                                    v(frmLIN_Config & Frame_Index & "_Size") = 7
                             End Select
                         Else
                             USERMESSAGE(Message_Same_FID)
@@ -125,11 +125,11 @@ Partial Public Class LIN_Configuration
                         SetRespErrFrmAndBitLoc(ClsnRslvr_Name)
                     End If
 
-                    If Not Vars("RespErrInfo") Then
-                        Vars("LIN_LIf0REF") = 0
+                    If Not v("RespErrInfo") Then
+                        v("LIN_LIf0REF") = 0
                     End If
-                    If Not Vars("RespErrBitLocIsSet") Then
-                        Vars("LIN_LIf0REFbl") = 0
+                    If Not v("RespErrBitLocIsSet") Then
+                        v("LIN_LIf0REFbl") = 0
                     End If
 
                 Case "txt_msgid"
@@ -137,7 +137,7 @@ Partial Public Class LIN_Configuration
                     ' Message IDs are four-digit hex, 0..65534, and must be unique across frames.
                     If Extension.IsInputFormatOK(vin, "H4", "Message ID", 0, 65534) Then
                         If ChkIfMIDExist(CLng(Microsoft.VisualBasic.Trim(vin))) = False Then
-                            Vars(frmLIN_Config & Frame_Index & "_MID") = Microsoft.VisualBasic.Trim(vin)
+                            v(frmLIN_Config & Frame_Index & "_MID") = Microsoft.VisualBasic.Trim(vin)
                         Else
                             USERMESSAGE(Message_Same_MID)
                         End If
@@ -145,24 +145,24 @@ Partial Public Class LIN_Configuration
                 Case "cbo_size"
                     ' vin is the byte count shown (1..8), while _Size holds that count minus 1.
                     ' Nothing happens if the size is unchanged.
-                    If CInt(vin) - 1 <> Vars(frmLIN_Config & Frame_Index & "_Size") Then
+                    If CInt(vin) - 1 <> v(frmLIN_Config & Frame_Index & "_Size") Then
                         'A code for reducing a frame size.
-                        If CInt(vin - 1) <= Vars(frmLIN_Config & Frame_Index & "_Size") Then
-                            ChkFrmSigforChangeinFrmSize(Vars("List_Frame_Index") + 1, vin)
+                        If CInt(vin - 1) <= v(frmLIN_Config & Frame_Index & "_Size") Then
+                            ChkFrmSigforChangeinFrmSize(v("List_Frame_Index") + 1, vin)
                         End If
-                        Vars(frmLIN_Config & Frame_Index & "_Size") = vin - 1
+                        v(frmLIN_Config & Frame_Index & "_Size") = vin - 1
                         'End section if you comment this then it will not reduce the size of frame according to the No of signals.
                     End If
                 Case "cboFrmType"
-                    If vin <> Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString Then
-                        Frm_Type_Conflict = Vars(frmLIN_Config & Frame_Index & "_FTyp" = "Unconditional" And (vin = "Event_Triggered" Or vin = "Sporadic"))
-                        Frm_Type_Conflict = Frm_Type_Conflict And (ChkEvntfrm(Vars(frmLIN_Config & Frame_Index & "_Name")) = True)
+                    If vin <> v(frmLIN_Config & Frame_Index & "_FTyp").ToString Then
+                        Frm_Type_Conflict = v(frmLIN_Config & Frame_Index & "_FTyp" = "Unconditional" And (vin = "Event_Triggered" Or vin = "Sporadic"))
+                        Frm_Type_Conflict = Frm_Type_Conflict And (ChkEvntfrm(v(frmLIN_Config & Frame_Index & "_Name")) = True)
 
-                        Conflict_Frm_Type = vin = "Event_Triggered" And Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered"
-                        evnt_Res = vin <> "Event_Triggered" And Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered"
+                        Conflict_Frm_Type = vin = "Event_Triggered" And v(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered"
+                        evnt_Res = vin <> "Event_Triggered" And v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered"
                         ' With only one frame there is no unconditional frame left to link, so a
                         ' non-unconditional type is refused and the type stays as it was.
-                        If Vars("Frame_Cnt") = 1 Then
+                        If v("Frame_Cnt") = 1 Then
                             If vin <> "Unconditional" Then
                                 USERMESSAGE("To have a Event Triggered or Sporadic frame, atleast" & vbCrLf & "one Unconditional frame should be present.")
                             End If
@@ -172,9 +172,9 @@ Partial Public Class LIN_Configuration
                                 Unctype_Cnt = False
                                 ' Looks for the first other unconditional frame. After Exit For, m
                                 ' still holds its index, which the next lines rely on.
-                                For m = 1 To Vars("Frame_Cnt")
+                                For m = 1 To v("Frame_Cnt")
                                     If m <> Frame_Index Then
-                                        If Vars(frmLIN_Config & m & "_FTyp") = "Unconditional" Then
+                                        If v(frmLIN_Config & m & "_FTyp") = "Unconditional" Then
                                             Unctype_Cnt = True
                                             Exit For
                                         End If
@@ -186,7 +186,7 @@ Partial Public Class LIN_Configuration
                                     ' controls.
                                     If Frm_Type_Conflict Then
                                         If Extension.Ask(Message_Different_FID) Then
-                                            Vars(frmLIN_Config & Frame_Index & "_FTyp") = vin
+                                            v(frmLIN_Config & Frame_Index & "_FTyp") = vin
                                         Else
                                             Exit Function
                                         End If
@@ -195,15 +195,15 @@ Partial Public Class LIN_Configuration
                                     ' that one unconditional frame. Its own signals and the 16
                                     ' _Sub slots are cleared, because only the linked frames carry
                                     ' data.
-                                    Vars(frmLIN_Config & Frame_Index & "_FIDs") = Vars(frmLIN_Config & m & "_FID")
-                                    Vars(frmLIN_Config & Frame_Index & "_FIDCnt") = 1
-                                    Vars(frmLIN_Config & Frame_Index & "_FTyp") = vin
+                                    v(frmLIN_Config & Frame_Index & "_FIDs") = v(frmLIN_Config & m & "_FID")
+                                    v(frmLIN_Config & Frame_Index & "_FIDCnt") = 1
+                                    v(frmLIN_Config & Frame_Index & "_FTyp") = vin
                                     lstData.Items.Clear()
-                                    Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Signal") = ""
-                                    Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_SigOff") = ""
-                                    Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_SigCnt") = 0
+                                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Signal") = ""
+                                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigOff") = ""
+                                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigCnt") = 0
                                     For i = 0 To 15
-                                        Vars(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
+                                        v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
                                     Next
                                 Else
                                     ' Reached when no other unconditional frame exists to link to.
@@ -216,11 +216,11 @@ Partial Public Class LIN_Configuration
                             ' Switching back to unconditional drops all linked frame IDs and
                             ' clears the _Sub slots.
                             If vin = "Unconditional" Then
-                                Vars(frmLIN_Config & Frame_Index & "_FIDs") = ""
-                                Vars(frmLIN_Config & Frame_Index & "_FIDCnt") = 0
-                                Vars(frmLIN_Config & Frame_Index & "_FTyp") = vin
+                                v(frmLIN_Config & Frame_Index & "_FIDs") = ""
+                                v(frmLIN_Config & Frame_Index & "_FIDCnt") = 0
+                                v(frmLIN_Config & Frame_Index & "_FTyp") = vin
                                 For i = 0 To 15
-                                    Vars(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
+                                    v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
                                 Next
                             End If
                         End If
@@ -228,11 +228,11 @@ Partial Public Class LIN_Configuration
                         ' Collision resolvers exist only for protocol 2.1. Conflict_Frm_Type and
                         ' evnt_Res were taken from the type before it was stored, so a resolver is
                         ' added only on entering Event_Triggered and deleted only on leaving it.
-                        If Vars("LIN_Protocol_Version") = "2.1" Then
-                            If Conflict_Frm_Type And Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
+                        If v("LIN_Protocol_Version") = "2.1" Then
+                            If Conflict_Frm_Type And v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
                                 AddScheduleCollisionResolver(Frame_Index)
                             End If
-                            If evnt_Res And Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered" Then
+                            If evnt_Res And v(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered" Then
                                 DelScheduleCollisionResolver(Frame_Index)
                             End If
                         End If
@@ -243,11 +243,11 @@ Partial Public Class LIN_Configuration
                         SetRespErrFrmAndBitLoc(ClsnRslvr_Name)
                     End If
 
-                    If Not Vars("RespErrInfo") Then
-                        Vars("LIN_LIf0REF") = 0
+                    If Not v("RespErrInfo") Then
+                        v("LIN_LIf0REF") = 0
                     End If
-                    If Not Vars("RespErrBitLocIsSet") Then
-                        Vars("LIN_LIf0REFbl") = 0
+                    If Not v("RespErrBitLocIsSet") Then
+                        v("LIN_LIf0REFbl") = 0
                     End If
 
                 Case "txtEvtSPRDid"
@@ -259,41 +259,41 @@ Partial Public Class LIN_Configuration
                     ' accepted ID decrements it, and the list is stored only when it reaches 0.
                     Create_List_Index = (End_Cnt) + 1
                     temp_end = End_Cnt + 1
-                    For m = 1 To Vars("Frame_Cnt")
+                    For m = 1 To v("Frame_Cnt")
                         For m1 = 0 To End_Cnt
                             If IsNumeric(array_action(m1) = Microsoft.VisualBasic.Trim(array_action(m1))) Then
-                                If Vars(frmLIN_Config & m & "_FID") = array_action(m1) Then
-                                    If Vars(frmLIN_Config & m & "_FTyp").ToString = "Unconditional" Then
-                                        If Vars(frmLIN_Config & Frame_Index & "_FTyp") = "Event_Triggered" Then
+                                If v(frmLIN_Config & m & "_FID") = array_action(m1) Then
+                                    If v(frmLIN_Config & m & "_FTyp").ToString = "Unconditional" Then
+                                        If v(frmLIN_Config & Frame_Index & "_FTyp") = "Event_Triggered" Then
                                             ' For an event-triggered frame, the first linked frame
                                             ' sets the required size. Later frames must match that
                                             ' size and come from a publisher not seen before.
                                             If Evnt_Cnt = 0 And Conflict_Msgsig = "" Then
                                                 'This code does the validation to check whether a frame and succeeding
                                                 'frame are unique or not.
-                                                Evnt_Cnt = Vars(frmLIN_Config & m & "_Size")
+                                                Evnt_Cnt = v(frmLIN_Config & m & "_Size")
                                                 ' Publishers are stored as "#name#" tokens, so InStr
                                                 ' matches whole names only. For example, "#N1#" is
                                                 ' not found inside "#N10#".
-                                                Conflict_Msgsig = "#" & Vars(frmLIN_Config & m & "_Pub") & "#"
+                                                Conflict_Msgsig = "#" & v(frmLIN_Config & m & "_Pub") & "#"
                                                 temp_end = temp_end - 1
-                                            ElseIf Evnt_Cnt = Vars(frmLIN_Config & m & "_Size") Then
-                                                Temp_inc = InStr(Conflict_Msgsig, "#" & Vars(frmLIN_Config & m & "_Pub") & "#")
+                                            ElseIf Evnt_Cnt = v(frmLIN_Config & m & "_Size") Then
+                                                Temp_inc = InStr(Conflict_Msgsig, "#" & v(frmLIN_Config & m & "_Pub") & "#")
                                                 If Temp_inc = 0 Then
-                                                    Conflict_Msgsig = Conflict_Msgsig & "#" & Vars(frmLIN_Config & m & "_Pub") & "#"
+                                                    Conflict_Msgsig = Conflict_Msgsig & "#" & v(frmLIN_Config & m & "_Pub") & "#"
                                                     temp_end = temp_end - 1
                                                 End If
                                             End If
-                                            If Vars(frmLIN_Config & m & "_SigCnt") Then
-                                                Array_Result = Extension.SplitForHash(Vars(frmLIN_Config & m & "_Signal"))
-                                                For i = 0 To Vars(frmLIN_Config & m & "_SigCnt") - 1
-                                                    For j = 1 To Vars("LIN_SigCnt")
-                                                        If Vars("LIN_Sig" & j & "_Name") = Array_Result(i) Then
+                                            If v(frmLIN_Config & m & "_SigCnt") Then
+                                                Array_Result = Extension.SplitForHash(v(frmLIN_Config & m & "_Signal"))
+                                                For i = 0 To v(frmLIN_Config & m & "_SigCnt") - 1
+                                                    For j = 1 To v("LIN_SigCnt")
+                                                        If v("LIN_Sig" & j & "_Name") = Array_Result(i) Then
                                                             ' Signals at offsets 0..7 lie in the first byte.
                                                             ' That byte must hold the protected identifier of a
                                                             ' frame linked to an event-triggered frame, so these
                                                             ' signals are collected for removal.
-                                                            If Vars("LIN_Sig" & j & "_Offset") < 8 Then
+                                                            If v("LIN_Sig" & j & "_Offset") < 8 Then
                                                                 sSigname(Frmlisterr) = Array_Result(i)
                                                                 PIF_Bitlo(Frmlisterr) = m
                                                                 Frmlisterr = Frmlisterr + 1
@@ -303,10 +303,10 @@ Partial Public Class LIN_Configuration
                                                 Next
                                             End If
                                         Else
-                                            If Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Sporadic" Then
+                                            If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Sporadic" Then
                                                 ' A sporadic frame accepts only unconditional frames
                                                 ' published by LIN_Slave0_Name.
-                                                If Vars(frmLIN_Config & m & "_Pub") = Vars("LIN_Slave0_Name") Then
+                                                If v(frmLIN_Config & m & "_Pub") = v("LIN_Slave0_Name") Then
                                                     temp_end = temp_end - 1
                                                 End If
                                             End If
@@ -355,10 +355,10 @@ Partial Public Class LIN_Configuration
                                     End If
                                 End If
                                 If Discont_Failed Then
-                                    Vars(frmLIN_Config & Frame_Index & "_FIDs") = FIDs_Array
-                                    Vars(frmLIN_Config & Frame_Index & "_FIDCnt") = Create_List_Index
-                                    If Vars("LIN_Protocol_Version") = "2.1" Then
-                                        If Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
+                                    v(frmLIN_Config & Frame_Index & "_FIDs") = FIDs_Array
+                                    v(frmLIN_Config & Frame_Index & "_FIDCnt") = Create_List_Index
+                                    If v("LIN_Protocol_Version") = "2.1" Then
+                                        If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
                                             UpdateScheduleCollisionResolver(Frame_Index)
                                         End If
                                     End If
@@ -371,10 +371,10 @@ Partial Public Class LIN_Configuration
                             End If
                         End If
                     Else
-                        If Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
+                        If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
                             USERMESSAGE(Message_Not_Valid_FID)
                         End If
-                        If Vars(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Sporadic" Then
+                        If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Sporadic" Then
                             USERMESSAGE(Message_Different_Size)
                         End If
                     End If
@@ -390,8 +390,8 @@ Partial Public Class LIN_Configuration
                         ElseIf Not ChkIfCRNameExists(vin) Then
                             Dim Sch_Temp_ClsnRslvr_Name As String
 
-                            Sch_Temp_ClsnRslvr_Name = Vars(frmLIN_Config & Frame_Index & "_ClsnRslvr")
-                            Vars(frmLIN_Config & Frame_Index & "_ClsnRslvr") = Microsoft.VisualBasic.Trim(vin)
+                            Sch_Temp_ClsnRslvr_Name = v(frmLIN_Config & Frame_Index & "_ClsnRslvr")
+                            v(frmLIN_Config & Frame_Index & "_ClsnRslvr") = Microsoft.VisualBasic.Trim(vin)
                             UpdateScheduleCollisionResolverName(Frame_Index, Sch_Temp_ClsnRslvr_Name)
                         Else
                             USERMESSAGE("The name already exists for other Collision resolver. Enter a different name.")
@@ -406,12 +406,12 @@ Partial Public Class LIN_Configuration
                     ' rejected.
                     If IsNumeric(Microsoft.VisualBasic.Trim(vin)) Then
                         Temp_MinT = CInt(Microsoft.VisualBasic.Trim(vin))
-                        Temp_Reminder = Temp_MinT Mod Vars("LIN_M_TBase")
+                        Temp_Reminder = Temp_MinT Mod v("LIN_M_TBase")
                         If Temp_Reminder = 0 Then
                             'comparison of the Max period with Min period
-                            If CInt(Microsoft.VisualBasic.Trim(vin)) <= Vars(frmLIN_Config & Frame_Index & "_MaxT") Then
+                            If CInt(Microsoft.VisualBasic.Trim(vin)) <= v(frmLIN_Config & Frame_Index & "_MaxT") Then
 
-                                Vars(frmLIN_Config & Frame_Index & "_MinT") = Microsoft.VisualBasic.Trim(vin)
+                                v(frmLIN_Config & Frame_Index & "_MinT") = Microsoft.VisualBasic.Trim(vin)
 
                             Else
                                 USERMESSAGE("MinPeriod should always be less than or equal to MaxPeriod")
@@ -423,12 +423,12 @@ Partial Public Class LIN_Configuration
                 Case "txtMaxft"
                     If IsNumeric(Microsoft.VisualBasic.Trim(vin)) Then
                         Temp_MinT = CInt(Microsoft.VisualBasic.Trim(vin))
-                        Temp_Reminder = Temp_MinT Mod Vars("LIN_M_TBase")
+                        Temp_Reminder = Temp_MinT Mod v("LIN_M_TBase")
                         If Temp_Reminder = 0 Then
                             'comparison of the Max period with minimum period
-                            If CInt(Microsoft.VisualBasic.Trim(vin)) >= Vars(frmLIN_Config & Frame_Index & "_MinT") Then
+                            If CInt(Microsoft.VisualBasic.Trim(vin)) >= v(frmLIN_Config & Frame_Index & "_MinT") Then
 
-                                Vars(frmLIN_Config & Frame_Index & "_MaxT") = Microsoft.VisualBasic.Trim(vin)
+                                v(frmLIN_Config & Frame_Index & "_MaxT") = Microsoft.VisualBasic.Trim(vin)
 
                             Else
                                 USERMESSAGE("MaxPeriod should always be greater than or equal to MinPeriod")
@@ -440,14 +440,14 @@ Partial Public Class LIN_Configuration
                 Case "cbo_publish"
                     ' A new publisher invalidates the frame's signal layout, so its signals,
                     ' offsets and _Sub slots are cleared.
-                    If vin <> Vars(frmLIN_Config & Frame_Index & "_Pub") Then
-                        Vars(frmLIN_Config & Frame_Index & "_Pub") = vin
+                    If vin <> v(frmLIN_Config & Frame_Index & "_Pub") Then
+                        v(frmLIN_Config & Frame_Index & "_Pub") = vin
                         lstData.Items.Clear()
-                        Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Signal") = ""
-                        Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_SigOff") = ""
-                        Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_SigCnt") = 0
+                        v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Signal") = ""
+                        v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigOff") = ""
+                        v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigCnt") = 0
                         For i = 0 To 15
-                            Vars(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
+                            v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
                         Next
                     End If
                     ClsnRslvr_Name = GetRespErrSigNameAndSetBitLocVar()
@@ -455,53 +455,53 @@ Partial Public Class LIN_Configuration
                         SetRespErrFrmAndBitLoc(ClsnRslvr_Name)
                     End If
 
-                    If Not Vars("RespErrInfo") Then
-                        Vars("LIN_LIf0REF") = 0
+                    If Not v("RespErrInfo") Then
+                        v("LIN_LIf0REF") = 0
                     End If
-                    If Not Vars("RespErrBitLocIsSet") Then
-                        Vars("LIN_LIf0REFbl") = 0
+                    If Not v("RespErrBitLocIsSet") Then
+                        v("LIN_LIf0REFbl") = 0
                     End If
                 Case "lstSignal"
-                    Vars("List_FrameSignal_Index") = lstSignal.SelectedIndex
+                    v("List_FrameSignal_Index") = lstSignal.SelectedIndex
                 Case "lstData"
-                    Vars("lstData_INDEX") = lstData.SelectedIndex
+                    v("lstData_INDEX") = lstData.SelectedIndex
             End Select
             ' Rebuilds the frame list from Vars. Frames with an empty name are skipped.
             lstFrmList.Items.Clear()
-            If Vars("LIN_SignalList_EXIST") Then
-                If Vars("LIN_FrameList_EXIST") Then
-                    For i = 1 To Vars("Frame_Cnt")
-                        If Vars(frmLIN_Config & i & "_Name") <> "" Then
-                            lstFrmList.Items.Add(Vars(frmLIN_Config & i & "_Name"))
+            If v("LIN_SignalList_EXIST") Then
+                If v("LIN_FrameList_EXIST") Then
+                    For i = 1 To v("Frame_Cnt")
+                        If v(frmLIN_Config & i & "_Name") <> "" Then
+                            lstFrmList.Items.Add(v(frmLIN_Config & i & "_Name"))
                         End If
                     Next
                     ' Restores the selection. The event this raises is absorbed by the guard flag.
-                    lstFrmList.SelectedIndex = Vars("LIST_FRAME_INDEX")
+                    lstFrmList.SelectedIndex = v("LIST_FRAME_INDEX")
                 End If
             Else
                 ' Without a signal list, the frame list is marked absent as well.
-                Vars("LIN_FrameList_EXIST") = 0
+                v("LIN_FrameList_EXIST") = 0
             End If
-            btnFrmAdd.Enabled = Vars("LIN_SignalList_EXIST") And Vars("ECU_USE_Init") And Vars("LIN_GEN_LDF") = 1
+            btnFrmAdd.Enabled = v("LIN_SignalList_EXIST") And v("ECU_USE_Init") And v("LIN_GEN_LDF") = 1
 
-            If Vars("LIN_FrameList_EXIST") Then
-                txtFrameName.Text = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Name")
+            If v("LIN_FrameList_EXIST") Then
+                txtFrameName.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Name")
             Else
                 txtFrameName.Text = ""
             End If
-            If Vars("LIN_FrameList_EXIST") Then
+            If v("LIN_FrameList_EXIST") Then
                 ' Sporadic frames have no frame ID or message ID of their own, so both fields are
                 ' blanked and disabled.
-                If Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
-                    txtID.Text = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FID")
+                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
+                    txtID.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FID")
                 Else
                     txtID.Text = ""
                     txtID.Enabled = False
                 End If
             End If
-            If Vars("LIN_FrameList_EXIST") Then
-                If Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
-                    txt_msgid.Text = Extension.FormatTextOutput(Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_MID"), "H4")
+            If v("LIN_FrameList_EXIST") Then
+                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
+                    txt_msgid.Text = Extension.FormatTextOutput(v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MID"), "H4")
                 Else
                     txt_msgid.Text = ""
                     txt_msgid.Enabled = False
@@ -511,10 +511,10 @@ Partial Public Class LIN_Configuration
             For i = 1 To 8
                 cbo_size.Items.Add(i)
             Next
-            If Vars("LIN_FrameList_EXIST") Then
+            If v("LIN_FrameList_EXIST") Then
                 ' The combo holds 1..8, so the stored size (bytes minus 1) is used directly as the
                 ' index.
-                cbo_size.SelectedIndex = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Size")
+                cbo_size.SelectedIndex = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Size")
             End If
             cboFrmType.Items.Clear()
             cboFrmType.Items.Add("Unconditional")
@@ -522,36 +522,36 @@ Partial Public Class LIN_Configuration
             cboFrmType.Items.Add("Sporadic")
             ' Defaults to Unconditional when the stored type matches none of the three entries.
             cboFrmType.SelectedIndex = 0
-            If Vars("LIN_FrameList_EXIST") Then
+            If v("LIN_FrameList_EXIST") Then
                 For i = 0 To 2
-                    If Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Ftyp") = cboFrmType.Items(i) Then
+                    If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Ftyp") = cboFrmType.Items(i) Then
                         cboFrmType.SelectedIndex = i
                     End If
                 Next
             End If
-            If Vars("LIN_FrameList_EXIST") Then
+            If v("LIN_FrameList_EXIST") Then
                 ' Every refresh clears _FIDs for unconditional frames and _Signal for the other
                 ' types. This keeps links only on event-triggered and sporadic frames, and signals
                 ' only on unconditional ones.
-                If Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp").ToString = "Unconditional" Then
+                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString = "Unconditional" Then
                     txtEvtSPRDid.Enabled = False
                     txtEvtSPRDid.Text = ""
-                    Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FIDs") = ""
+                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FIDs") = ""
                 Else
                     txtEvtSPRDid.Enabled = True
-                    txtEvtSPRDid.Text = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FIDs")
-                    Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Signal") = ""
+                    txtEvtSPRDid.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FIDs")
+                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Signal") = ""
                     lstData.Items.Clear()
                 End If
             Else
                 txtEvtSPRDid.Enabled = False
             End If
-            If Vars("LIN_FrameList_EXIST") Then
+            If v("LIN_FrameList_EXIST") Then
                 ' The resolver field is editable only for an event-triggered frame under protocol
                 ' 2.1.
-                If Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp").ToString = "Event_Triggered" And Vars("LIN_Protocol_Version") = "2.1" Then
+                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
                     txtClsnRslvr.Enabled = True
-                    txtClsnRslvr.Text = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_ClsnRslvr")
+                    txtClsnRslvr.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_ClsnRslvr")
                 Else
                     txtClsnRslvr.Enabled = False
                     txtClsnRslvr.Text = ""
@@ -559,49 +559,49 @@ Partial Public Class LIN_Configuration
             Else
                 txtClsnRslvr.Enabled = False
             End If
-            If Vars("LIN_FrameList_EXIST") Then
-                txtMinft.Text = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_MinT")
+            If v("LIN_FrameList_EXIST") Then
+                txtMinft.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MinT")
             Else
                 txtMinft.Text = ""
             End If
-            If Vars("LIN_FrameList_EXIST") Then
-                txtMaxft.Text = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_MaxT")
+            If v("LIN_FrameList_EXIST") Then
+                txtMaxft.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MaxT")
             Else
                 txtMaxft.Text = ""
             End If
-            cbo_publish.Enabled = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp") <> "Sporadic"
+            cbo_publish.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") <> "Sporadic"
 
             cbo_publish.Items.Clear()
-            If Vars("LIN_NodeList_EXIST") Then
-                For i = 0 To Vars("Node_Cnt") - 1
-                    cbo_publish.Items.Add(Vars("LIN_Slave" & i & "_Name"))
+            If v("LIN_NodeList_EXIST") Then
+                For i = 0 To v("Node_Cnt") - 1
+                    cbo_publish.Items.Add(v("LIN_Slave" & i & "_Name"))
                 Next
                 ' Defaults to the first node when the stored publisher is not in the node list.
                 cbo_publish.SelectedIndex = 0
-                If Vars("LIN_FrameList_EXIST") Then
-                    For i = 0 To Vars("Node_Cnt") - 1
-                        If Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_Pub") = cbo_publish.Items(i) Then
+                If v("LIN_FrameList_EXIST") Then
+                    For i = 0 To v("Node_Cnt") - 1
+                        If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Pub") = cbo_publish.Items(i) Then
                             cbo_publish.SelectedIndex = i
                         End If
                     Next
                 End If
             End If
-            lstSignal.Enabled = Vars("LIN_FrameList_EXIST")
-            UpdateLstSignal(Vars("List_Frame_Index") + 1)
-            lstData.Enabled = Vars("LIN_FrameList_EXIST")
-            UpdateLstData(Vars("List_Frame_Index") + 1)
+            lstSignal.Enabled = v("LIN_FrameList_EXIST")
+            UpdateLstSignal(v("List_Frame_Index") + 1)
+            lstData.Enabled = v("LIN_FrameList_EXIST")
+            UpdateLstData(v("List_Frame_Index") + 1)
             If lstData.Items.Count Then
                 ' With no remembered row (-1), the last data row is selected.
-                If Vars("lstData_INDEX") = -1 Then
-                    Vars("lstData_INDEX") = lstData.Items.Count - 1
+                If v("lstData_INDEX") = -1 Then
+                    v("lstData_INDEX") = lstData.Items.Count - 1
                 End If
 
-                lstData.SelectedIndex = Vars("lstData_INDEX")
+                lstData.SelectedIndex = v("lstData_INDEX")
             End If
             ' Signals can be added or deleted only on unconditional frames, and only when
             ' LIN_GEN_LDF is 1.
-            btnSignalAdd.Enabled = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstSignal.Items.Count And Vars("Frame_Cnt") > 0 And Vars("LIN_GEN_LDF") = 1
-            btnSignalDel.Enabled = Vars(frmLIN_Config & Vars("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstData.Items.Count And Vars("LIN_GEN_LDF") = 1
+            btnSignalAdd.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstSignal.Items.Count And v("Frame_Cnt") > 0 And v("LIN_GEN_LDF") = 1
+            btnSignalDel.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstData.Items.Count And v("LIN_GEN_LDF") = 1
         End If
         ' Normal completion is the only path that clears the guard flag.
         OnShowPageFrame = True

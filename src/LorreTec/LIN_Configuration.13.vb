@@ -31,16 +31,16 @@ Partial Public Class LIN_Configuration
                 ' slots, with eight MasterReq and eight SlaveResp signals each.
                 If lstFrmList.Items.Count = 0 Then
                     OnShowPageFrame("", "Frame", PageObj)
-                    FramesModified(NewFrameName & "61_Signal") = "MasterReq0#MasterReq1#MasterReq2#MasterReq3#MasterReq4#MasterReq5#MasterReq6#MasterReq7#"
-                    FramesModified(NewFrameName & "62_Signal") = "SlaveResp8#SlaveResp9#SlaveResp10#SlaveResp11#SlaveResp12#SlaveResp13#SlaveResp14#SlaveResp15#"
-                    FramesModified(NewFrameName & "61_SigCnt") = 8
-                    FramesModified(NewFrameName & "62_SigCnt") = 8
+                    v(NewFrameName & "61_Signal") = "MasterReq0#MasterReq1#MasterReq2#MasterReq3#MasterReq4#MasterReq5#MasterReq6#MasterReq7#"
+                    v(NewFrameName & "62_Signal") = "SlaveResp8#SlaveResp9#SlaveResp10#SlaveResp11#SlaveResp12#SlaveResp13#SlaveResp14#SlaveResp15#"
+                    v(NewFrameName & "61_SigCnt") = 8
+                    v(NewFrameName & "62_SigCnt") = 8
                 End If
 
                 ' Only 60 signal-carrying frames are allowed. Adding past that disables the add
                 ' button instead of adding.
                 If lstFrmList.Items.Count < 60 Then
-                    FramesModified("LIN_FrameList_EXIST") = True
+                    v("LIN_FrameList_EXIST") = True
                     FrameKey = GetIndex(lstFrmList) + 1
                     With lstFrmList
                         .Items.Add("Frame" & FrameKey)
@@ -48,53 +48,53 @@ Partial Public Class LIN_Configuration
                     End With
 
                     FrameIndex = lstFrmList.Items.Count
-                    FramesModified(NewFrameName & FrameIndex & "_Name") = "Frame" & FrameKey
+                    v(NewFrameName & FrameIndex & "_Name") = "Frame" & FrameKey
 
                     ' The first frame ID from 0 to 59 not in use by another frame is chosen. If
                     ' all are taken, the _FID entry is left unchanged.
                     For j = 0 To 59
                         If Not ChkIfFIDExist(j) Then
-                            FramesModified(NewFrameName & FrameIndex & "_FID") = j
+                            v(NewFrameName & FrameIndex & "_FID") = j
                             Exit For
                         End If
                     Next
                     ' Size is stored as the size-combo index, and the frame holds Size + 1 bytes.
                     ' IDs 0 to 31 get 2 bytes, 32 to 47 get 4 bytes, and 48 and above get 8 bytes,
                     ' matching the LIN ID-to-length ranges.
-                    If FramesModified(NewFrameName & FrameIndex & "_FID") < 32 Then
-                        FramesModified(NewFrameName & FrameIndex & "_Size") = 1
-                    ElseIf FramesModified(NewFrameName & FrameIndex & "_FID") < 48 Then
-                        FramesModified(NewFrameName & FrameIndex & "_Size") = 3
+                    If v(NewFrameName & FrameIndex & "_FID") < 32 Then
+                        v(NewFrameName & FrameIndex & "_Size") = 1
+                    ElseIf v(NewFrameName & FrameIndex & "_FID") < 48 Then
+                        v(NewFrameName & FrameIndex & "_Size") = 3
                     Else
-                        FramesModified(NewFrameName & FrameIndex & "_Size") = 7
+                        v(NewFrameName & FrameIndex & "_Size") = 7
                     End If
                     ' This picks the lowest message ID from 0 to 65534 that is not in use, shown
                     ' as four hex digits.
                     For indx = 0 To 65534
                         If Not ChkIfMIDExist(indx) Then
-                            FramesModified(NewFrameName & FrameIndex & "_MID") = indx
+                            v(NewFrameName & FrameIndex & "_MID") = indx
                             Exit For
                         End If
                     Next
                     ' Default timings are 2 and 20 times the time base. For example, a base of 5
                     ' gives 10 and 100.
-                    FramesModified(NewFrameName & FrameIndex & "_MinT") = FramesModified("LIN_M_TBase") * 2
-                    FramesModified(NewFrameName & FrameIndex & "_MaxT") = FramesModified("LIN_M_TBase") * 20
+                    v(NewFrameName & FrameIndex & "_MinT") = v("LIN_M_TBase") * 2
+                    v(NewFrameName & FrameIndex & "_MaxT") = v("LIN_M_TBase") * 20
                     ' This you need to set default variable values
-                    FramesModified(NewFrameName & FrameIndex & "_FTyp") = "Unconditional"
+                    v(NewFrameName & FrameIndex & "_FTyp") = "Unconditional"
                     ' The name is built from FrameKey, so FrameKey 3 gives "Collision_resolve3r".
-                    FramesModified(NewFrameName & FrameIndex & "_ClsnRslvr") = "Collision_resolve" & FrameKey & "r"
-                    FramesModified(NewFrameName & FrameIndex & "_Pub") = FramesModified("LIN_Slave0_Name")
+                    v(NewFrameName & FrameIndex & "_ClsnRslvr") = "Collision_resolve" & FrameKey & "r"
+                    v(NewFrameName & FrameIndex & "_Pub") = v("LIN_Slave0_Name")
 
-                    txtFrameName.Text = FramesModified(NewFrameName & FrameIndex & "_Name")
-                    txtID.Text = FramesModified(NewFrameName & FrameIndex & "_FID")
-                    txt_msgid.Text = FormatTextOutput(FramesModified(NewFrameName & FrameIndex & "_MID"), "H4")
-                    cbo_size.SelectedIndex = FramesModified(NewFrameName & FrameIndex & "_Size")
+                    txtFrameName.Text = v(NewFrameName & FrameIndex & "_Name")
+                    txtID.Text = v(NewFrameName & FrameIndex & "_FID")
+                    txt_msgid.Text = FormatTextOutput(v(NewFrameName & FrameIndex & "_MID"), "H4")
+                    cbo_size.SelectedIndex = v(NewFrameName & FrameIndex & "_Size")
                     cboFrmType.SelectedIndex = 0
                     txtEvtSPRDid.Text = ""
                     txtClsnRslvr.Text = ""
-                    txtMinft.Text = FramesModified(NewFrameName & FrameIndex & "_MinT")
-                    txtMaxft.Text = FramesModified(NewFrameName & FrameIndex & "_MaxT")
+                    txtMinft.Text = v(NewFrameName & FrameIndex & "_MinT")
+                    txtMaxft.Text = v(NewFrameName & FrameIndex & "_MaxT")
                     cbo_publish.SelectedIndex = 0
                     btnFrmDel.Enabled = True
                 Else
@@ -104,16 +104,16 @@ Partial Public Class LIN_Configuration
 
                 ' Frame_Cnt mirrors the list count. List_Frame_Index is 0-based while the slot
                 ' keys are 1-based, hence the + 1.
-                FramesModified("Frame_Cnt") = lstFrmList.Items.Count
-                FramesModified("List_Frame_Index") = lstFrmList.SelectedIndex
-                UpdateLstSignal(FramesModified("List_Frame_Index") + 1)
-                UpdateLstData(FramesModified("List_Frame_Index") + 1)
+                v("Frame_Cnt") = lstFrmList.Items.Count
+                v("List_Frame_Index") = lstFrmList.SelectedIndex
+                UpdateLstSignal(v("List_Frame_Index") + 1)
+                UpdateLstData(v("List_Frame_Index") + 1)
 
                 txtEvtSPRDid.Enabled = False
                 txtClsnRslvr.Enabled = False
                 If lstData.Items.Count <> 0 Then
                     lstData.SelectedIndex = lstData.Items.Count - 1
-                    FramesModified("lstData_INDEX") = lstData.SelectedIndex
+                    v("lstData_INDEX") = lstData.SelectedIndex
                 End If
 
             Case "btnFrmDel"
@@ -121,17 +121,17 @@ Partial Public Class LIN_Configuration
                 ' TmpSigStart holds its 1-based slot number in the LIN_Frame keys.
                 TmpFrmSigStart = lstFrmList.SelectedIndex
                 TmpSigStart = lstFrmList.SelectedIndex + 1
-                If FramesModified("LIN_Frame" & TmpSigStart & "_FTyp").ToString = "Unconditional" Then
-                    For i = 1 To FramesModified("Frame_Cnt")
+                If v("LIN_Frame" & TmpSigStart & "_FTyp").ToString = "Unconditional" Then
+                    For i = 1 To v("Frame_Cnt")
                         ' Both the FID list and the ID are wrapped in commas, so only a whole
                         ' entry matches. ",12,3," contains ",3," but does not match ID 1. A match
                         ' leaves through Exit Function, so nothing is deleted and the result is
                         ' False.
-                        If FramesModified("LIN_Frame" & i & "_FTyp").ToString = "Event_Triggered" And InStr("," & FramesModified("LIN_Frame" & i & "_FIDs") & ",", "," & FramesModified("LIN_Frame" & TmpSigStart & "_FID") & ",") Then
+                        If v("LIN_Frame" & i & "_FTyp").ToString = "Event_Triggered" And InStr("," & v("LIN_Frame" & i & "_FIDs") & ",", "," & v("LIN_Frame" & TmpSigStart & "_FID") & ",") Then
                             USERMESSAGE("This Unconditional Frame is associated with Event Triggered Frame/s," & vbCrLf & "please dissociate in the respective Event Triggered Frame/s, " & vbCrLf & "before deleting this Unconditional Frame.")
                             Exit Function
                         End If
-                        If FramesModified("LIN_Frame" & i & "_FTyp").ToString = "Sporadic" And InStr("," & FramesModified("LIN_Frame" & i & "_FIDs") & ",", "," & FramesModified("LIN_Frame" & TmpSigStart & "_FID") & ",") Then
+                        If v("LIN_Frame" & i & "_FTyp").ToString = "Sporadic" And InStr("," & v("LIN_Frame" & i & "_FIDs") & ",", "," & v("LIN_Frame" & TmpSigStart & "_FID") & ",") Then
                             USERMESSAGE("This Unconditional Frame is associated with Sporadic Frame/s," & vbCrLf & "please dissociate in the respective Sporadic Frame/s, " & vbCrLf & "before deleting this Unconditional Frame.")
                             Exit Function
                         End If
@@ -143,7 +143,7 @@ Partial Public Class LIN_Configuration
                 ' list and in its slot, before any renumbering.
                 DeleteSCHFrm(TmpFrmSigStart, "#")
                 TmpSigStart = lstFrmList.SelectedIndex + 1
-                If FramesModified(NewFrameName & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And FramesModified("LIN_Protocol_Version") = "2.1" Then
+                If v(NewFrameName & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
                     ' This runs before the slots are shifted, while slot TmpSigStart still
                     ' describes the frame being deleted.
                     DelScheduleCollisionResolver(TmpSigStart)
@@ -153,22 +153,22 @@ Partial Public Class LIN_Configuration
                 ' When the last frame is gone, slot 1 is reset to defaults and the frame and
                 ' signal buttons are disabled until a frame is added again.
                 If lstFrmList.Items.Count = 0 Then
-                    FramesModified(NewFrameName & 1 & "_Name") = ""
-                    FramesModified(NewFrameName & 1 & "_FID") = ""
-                    FramesModified(NewFrameName & 1 & "_MID") = ""
-                    FramesModified(NewFrameName & 1 & "_Size") = 1
-                    FramesModified(NewFrameName & 1 & "_FTyp") = "Unconditional"
-                    FramesModified(NewFrameName & 1 & "_FIDs") = ""
-                    FramesModified(NewFrameName & 1 & "_FIDCnt") = 0
-                    FramesModified(NewFrameName & 1 & "_ClsnRslvr") = ""
-                    FramesModified(NewFrameName & 1 & "_MinT") = 0
-                    FramesModified(NewFrameName & 1 & "_MaxT") = 0
-                    FramesModified(NewFrameName & 1 & "_Pub") = FramesModified("LIN_Slave0_Name")
-                    FramesModified(NewFrameName & 1 & "_Signal") = ""
-                    FramesModified(NewFrameName & 1 & "_SigOff") = ""
-                    FramesModified(NewFrameName & 1 & "_SigCnt") = 0
+                    v(NewFrameName & 1 & "_Name") = ""
+                    v(NewFrameName & 1 & "_FID") = ""
+                    v(NewFrameName & 1 & "_MID") = ""
+                    v(NewFrameName & 1 & "_Size") = 1
+                    v(NewFrameName & 1 & "_FTyp") = "Unconditional"
+                    v(NewFrameName & 1 & "_FIDs") = ""
+                    v(NewFrameName & 1 & "_FIDCnt") = 0
+                    v(NewFrameName & 1 & "_ClsnRslvr") = ""
+                    v(NewFrameName & 1 & "_MinT") = 0
+                    v(NewFrameName & 1 & "_MaxT") = 0
+                    v(NewFrameName & 1 & "_Pub") = v("LIN_Slave0_Name")
+                    v(NewFrameName & 1 & "_Signal") = ""
+                    v(NewFrameName & 1 & "_SigOff") = ""
+                    v(NewFrameName & 1 & "_SigCnt") = 0
                     For i = 0 To 15
-                        FramesModified(NewFrameName & "1_Sub" & i) = 0
+                        v(NewFrameName & "1_Sub" & i) = 0
                     Next
                     txtFrameName.Text = ""
                     txtID.Text = ""
@@ -179,7 +179,7 @@ Partial Public Class LIN_Configuration
                     txtClsnRslvr.Text = ""
                     txtMinft.Text = ""
                     txtMaxft.Text = ""
-                    FramesModified("LIN_FrameList_EXIST") = False
+                    v("LIN_FrameList_EXIST") = False
                     btnFrmDel.Enabled = False
                     btnSignalAdd.Enabled = False
                     btnSignalDel.Enabled = False
@@ -198,43 +198,43 @@ Partial Public Class LIN_Configuration
                         ' example, deleting slot 2 of 5 copies slots 3, 4 and 5 into slots 2, 3
                         ' and 4.
                         For i = TmpSigStart To lstFrmList.Items.Count
-                            FramesModified(NewFrameName & i & "_Name") = FramesModified(NewFrameName & (i + 1) & "_Name")
-                            FramesModified(NewFrameName & i & "_FID") = FramesModified(NewFrameName & (i + 1) & "_FID")
-                            FramesModified(NewFrameName & i & "_MID") = FramesModified(NewFrameName & (i + 1) & "_MID")
-                            FramesModified(NewFrameName & i & "_Size") = FramesModified(NewFrameName & (i + 1) & "_Size")
-                            FramesModified(NewFrameName & i & "_FTyp") = FramesModified(NewFrameName & (i + 1) & "_FTyp")
-                            FramesModified(NewFrameName & i & "_FIDs") = FramesModified(NewFrameName & (i + 1) & "_FIDs")
-                            FramesModified(NewFrameName & i & "_FIDCnt") = FramesModified(NewFrameName & (i + 1) & "_FIDCnt")
-                            FramesModified(NewFrameName & i & "_ClsnRslvr") = FramesModified(NewFrameName & (i + 1) & "_ClsnRslvr")
-                            FramesModified(NewFrameName & i & "_MinT") = FramesModified(NewFrameName & (i + 1) & "_MinT")
-                            FramesModified(NewFrameName & i & "_MaxT") = FramesModified(NewFrameName & (i + 1) & "_MaxT")
-                            FramesModified(NewFrameName & i & "_Pub") = FramesModified(NewFrameName & (i + 1) & "_Pub")
-                            FramesModified(NewFrameName & i & "_Signal") = FramesModified(NewFrameName & (i + 1) & "_Signal")
-                            FramesModified(NewFrameName & i & "_SigOff") = FramesModified(NewFrameName & (i + 1) & "_SigOff")
-                            FramesModified(NewFrameName & i & "_SigCnt") = FramesModified(NewFrameName & (i + 1) & "_SigCnt")
+                            v(NewFrameName & i & "_Name") = v(NewFrameName & (i + 1) & "_Name")
+                            v(NewFrameName & i & "_FID") = v(NewFrameName & (i + 1) & "_FID")
+                            v(NewFrameName & i & "_MID") = v(NewFrameName & (i + 1) & "_MID")
+                            v(NewFrameName & i & "_Size") = v(NewFrameName & (i + 1) & "_Size")
+                            v(NewFrameName & i & "_FTyp") = v(NewFrameName & (i + 1) & "_FTyp")
+                            v(NewFrameName & i & "_FIDs") = v(NewFrameName & (i + 1) & "_FIDs")
+                            v(NewFrameName & i & "_FIDCnt") = v(NewFrameName & (i + 1) & "_FIDCnt")
+                            v(NewFrameName & i & "_ClsnRslvr") = v(NewFrameName & (i + 1) & "_ClsnRslvr")
+                            v(NewFrameName & i & "_MinT") = v(NewFrameName & (i + 1) & "_MinT")
+                            v(NewFrameName & i & "_MaxT") = v(NewFrameName & (i + 1) & "_MaxT")
+                            v(NewFrameName & i & "_Pub") = v(NewFrameName & (i + 1) & "_Pub")
+                            v(NewFrameName & i & "_Signal") = v(NewFrameName & (i + 1) & "_Signal")
+                            v(NewFrameName & i & "_SigOff") = v(NewFrameName & (i + 1) & "_SigOff")
+                            v(NewFrameName & i & "_SigCnt") = v(NewFrameName & (i + 1) & "_SigCnt")
                             For j = 0 To 15
-                                FramesModified(NewFrameName & i & "_Sub" & j) = FramesModified(NewFrameName & (i + 1) & "_Sub" & j)
+                                v(NewFrameName & i & "_Sub" & j) = v(NewFrameName & (i + 1) & "_Sub" & j)
                             Next
                         Next
                         ' The slot just past the new count still holds the last frame's data after
                         ' the shift. It is reset so that a later add starts from defaults rather
                         ' than stale values.
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_Name") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_FID") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_MID") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_Size") = 1
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_FTyp") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_FIDs") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_FIDCnt") = 0
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_ClsnRslvr") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_MinT") = 10
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_MaxT") = 100
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_Pub") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_Signal") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_SigOff") = ""
-                        FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_SigCnt") = 0
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Name") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FID") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_MID") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Size") = 1
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FTyp") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FIDs") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FIDCnt") = 0
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_ClsnRslvr") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_MinT") = 10
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_MaxT") = 100
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Pub") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Signal") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_SigOff") = ""
+                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_SigCnt") = 0
                         For j = 0 To 15
-                            FramesModified(NewFrameName & (lstFrmList.Items.Count + 1) & "_Sub" & j) = 0
+                            v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Sub" & j) = 0
                         Next
                         ' When the deleted frame was the last one, the 0-based index it had equals
                         ' the 1-based slot of the new last frame. For example, deleting frame 4 of
@@ -242,51 +242,51 @@ Partial Public Class LIN_Configuration
                         If lstFrmList.Items.Count = TmpFrmSigStart Then
                             TmpSigStart = TmpFrmSigStart
                         End If
-                        txtFrameName.Text = FramesModified(NewFrameName & TmpSigStart & "_Name")
-                        txtID.Text = FramesModified(NewFrameName & TmpSigStart & "_FID")
-                        txt_msgid.Text = FormatTextOutput(FramesModified(NewFrameName & TmpSigStart & "_MID"), "H4")
-                        cbo_size.SelectedIndex = FramesModified(NewFrameName & TmpSigStart & "_Size")
+                        txtFrameName.Text = v(NewFrameName & TmpSigStart & "_Name")
+                        txtID.Text = v(NewFrameName & TmpSigStart & "_FID")
+                        txt_msgid.Text = FormatTextOutput(v(NewFrameName & TmpSigStart & "_MID"), "H4")
+                        cbo_size.SelectedIndex = v(NewFrameName & TmpSigStart & "_Size")
                         For indx = 0 To 2
-                            If (FramesModified(NewFrameName & TmpSigStart & "_Ftyp") = cboFrmType.Items(indx)) Then cboFrmType.SelectedIndex = indx
+                            If (v(NewFrameName & TmpSigStart & "_Ftyp") = cboFrmType.Items(indx)) Then cboFrmType.SelectedIndex = indx
                         Next
-                        txtEvtSPRDid.Text = FramesModified(NewFrameName & TmpSigStart & "_FIDs")
-                        txtMinft.Text = FramesModified(NewFrameName & TmpSigStart & "_MinT")
-                        txtMaxft.Text = FramesModified(NewFrameName & TmpSigStart & "_MaxT")
-                        If FramesModified(NewFrameName & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And FramesModified("LIN_Protocol_Version") = "2.1" Then
-                            txtClsnRslvr.Text = FramesModified(NewFrameName & TmpSigStart & "_ClsnRslvr")
+                        txtEvtSPRDid.Text = v(NewFrameName & TmpSigStart & "_FIDs")
+                        txtMinft.Text = v(NewFrameName & TmpSigStart & "_MinT")
+                        txtMaxft.Text = v(NewFrameName & TmpSigStart & "_MaxT")
+                        If v(NewFrameName & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
+                            txtClsnRslvr.Text = v(NewFrameName & TmpSigStart & "_ClsnRslvr")
                         Else
                             txtClsnRslvr.Text = ""
                         End If
-                        For indx = 0 To FramesModified("Node_Cnt") - 1
-                            If (FramesModified(NewFrameName & TmpSigStart & "_Pub") = cbo_publish.Items(indx)) Then cbo_publish.SelectedIndex = indx
+                        For indx = 0 To v("Node_Cnt") - 1
+                            If (v(NewFrameName & TmpSigStart & "_Pub") = cbo_publish.Items(indx)) Then cbo_publish.SelectedIndex = indx
                         Next
                     End If
 
                 End If
-                FramesModified("Frame_Cnt") = FramesModified("Frame_Cnt") - 1
+                v("Frame_Cnt") = v("Frame_Cnt") - 1
 
-                If lstFrmList.SelectedIndex >= 0 Then FramesModified("List_Frame_Index") = lstFrmList.SelectedIndex
-                If FramesModified("Frame_Cnt") < 61 Then
+                If lstFrmList.SelectedIndex >= 0 Then v("List_Frame_Index") = lstFrmList.SelectedIndex
+                If v("Frame_Cnt") < 61 Then
                     btnFrmAdd.Enabled = True
                 End If
-                UpdateLstSignal(FramesModified("List_Frame_Index") + 1)
-                UpdateLstData(FramesModified("List_Frame_Index") + 1)
+                UpdateLstSignal(v("List_Frame_Index") + 1)
+                UpdateLstData(v("List_Frame_Index") + 1)
 
                 ' The FID list applies only to non-Unconditional frames, and the collision
                 ' resolver only to Event_Triggered frames under protocol 2.1.
-                If FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_FTyp").ToString = "Unconditional" Then
+                If v(NewFrameName & (v("List_Frame_Index") + 1) & "_FTyp").ToString = "Unconditional" Then
                     txtEvtSPRDid.Enabled = False
                 Else
                     txtEvtSPRDid.Enabled = True
                 End If
-                If FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_FTyp").ToString = "Event_Triggered" And FramesModified("LIN_Protocol_Version") = "2.1" Then
+                If v(NewFrameName & (v("List_Frame_Index") + 1) & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
                     txtClsnRslvr.Enabled = True
                 Else
                     txtClsnRslvr.Enabled = False
                 End If
                 If lstData.Items.Count <> 0 Then
                     lstData.SelectedIndex = lstData.Items.Count - 1
-                    FramesModified("lstData_INDEX") = lstData.SelectedIndex
+                    v("lstData_INDEX") = lstData.SelectedIndex
                 End If
 
                 ' deleting Frame ...so we need to fetch the latest resp err sig info.
@@ -299,25 +299,25 @@ Partial Public Class LIN_Configuration
 
                 ' When no response-error information is set, both stored references are cleared to
                 ' 0.
-                If (Not FramesModified("RespErrInfo")) Then
-                    FramesModified("LIN_LIf0REF") = 0
+                If (Not v("RespErrInfo")) Then
+                    v("LIN_LIf0REF") = 0
                 End If
 
-                If (Not FramesModified("RespErrBitLocIsSet")) Then
-                    FramesModified("LIN_LIf0REFbl") = 0
+                If (Not v("RespErrBitLocIsSet")) Then
+                    v("LIN_LIf0REFbl") = 0
                 End If
 
 
             Case "btnSignalAdd"
 
-                FrameID = FramesModified("List_Frame_Index") + 1
+                FrameID = v("List_Frame_Index") + 1
                 TmpSignalName = lstSignal.Items(lstSignal.SelectedIndex)
                 ' The signal is looked up by name, and the last match wins. If no name matches,
                 ' offset, size and table index stay 0.
-                For i = 1 To FramesModified("LIN_SigCnt")
-                    If FramesModified("LIN_Sig" & i & "_Name") = TmpSignalName Then
-                        TmpSigStart = FramesModified("LIN_Sig" & i & "_Offset")
-                        TmpSigLen = FramesModified("LIN_Sig" & i & "_Size")
+                For i = 1 To v("LIN_SigCnt")
+                    If v("LIN_Sig" & i & "_Name") = TmpSignalName Then
+                        TmpSigStart = v("LIN_Sig" & i & "_Offset")
+                        TmpSigLen = v("LIN_Sig" & i & "_Size")
                         TmpFrmSigStart = CShort(i)
                     End If
                 Next
@@ -325,7 +325,7 @@ Partial Public Class LIN_Configuration
                 ' The frame length is (Size + 1) bytes, so the last usable bit is (Size + 1) * 8 -
                 ' 1. For example, Size 1 gives bits 0 to 15, and a signal at offset 10 with size 8
                 ' ends at bit 17 and is rejected.
-                If TmpSigStart + TmpSigLen - 1 <= (FramesModified(NewFrameName & FrameID & "_Size") + 1) * 8 - 1 Then
+                If TmpSigStart + TmpSigLen - 1 <= (v(NewFrameName & FrameID & "_Size") + 1) * 8 - 1 Then
 
                     If (lstData.Items.Count <> 0) Then
 
@@ -345,10 +345,10 @@ Partial Public Class LIN_Configuration
                         ' same offset.
                         For k2 = 0 To lstData.Items.Count - 1
                             signame = lstData.Items(k2)
-                            For j2 = 1 To FramesModified("LIN_SigCnt")
-                                If FramesModified("LIN_Sig" & j2 & "_Name") = signame Then
-                                    CurSigStart = FramesModified("LIN_Sig" & j2 & "_Offset")
-                                    CurSigLen = FramesModified("LIN_Sig" & j2 & "_Size")
+                            For j2 = 1 To v("LIN_SigCnt")
+                                If v("LIN_Sig" & j2 & "_Name") = signame Then
+                                    CurSigStart = v("LIN_Sig" & j2 & "_Offset")
+                                    CurSigLen = v("LIN_Sig" & j2 & "_Size")
 
 
                                     If CurSigStart = TmpSigStart Then sigfound = True
@@ -369,14 +369,14 @@ Partial Public Class LIN_Configuration
                             lstData.Items.Add(lstSignal.Items(lstSignal.SelectedIndex))
                             ' Names and offsets are appended as "#value#" tokens, so every entry
                             ' is delimited on both sides, for example "#A##B#".
-                            FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Signal") = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
-                            FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigOff") = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
-                            FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigCnt") = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigCnt") + 1
+                            v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
+                            v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
+                            v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") + 1
                             ' Each of the 16 _Sub counters on the frame counts how many of its
                             ' signals have that flag set in the signal table.
                             For i = 0 To 15
-                                If CBool(FramesModified("LIN_Sig" & CStr(TmpFrmSigStart) & "_Sub" & CStr(i))) Then
-                                    FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Sub" & i) = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Sub" & i) + 1
+                                If CBool(v("LIN_Sig" & CStr(TmpFrmSigStart) & "_Sub" & CStr(i))) Then
+                                    v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) + 1
                                 End If
                             Next
                         Else
@@ -388,12 +388,12 @@ Partial Public Class LIN_Configuration
                         ' A frame with no signals needs only the fit check above, with no overlap
                         ' check.
                         lstData.Items.Add(lstSignal.Items(lstSignal.SelectedIndex))
-                        FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Signal") = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
-                        FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigOff") = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
-                        FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigCnt") = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_SigCnt") + 1
+                        v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
+                        v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
+                        v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") + 1
                         For i = 0 To 15
-                            If CBool(FramesModified("LIN_Sig" & CStr(TmpFrmSigStart) & "_Sub" & CStr(i))) Then
-                                FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Sub" & i) = FramesModified(NewFrameName & (FramesModified("List_Frame_Index") + 1) & "_Sub" & i) + 1
+                            If CBool(v("LIN_Sig" & CStr(TmpFrmSigStart) & "_Sub" & CStr(i))) Then
+                                v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) + 1
                             End If
                         Next
                     End If
@@ -403,19 +403,19 @@ Partial Public Class LIN_Configuration
 
                 If lstData.Items.Count <> 0 Then
                     lstData.SelectedIndex = lstData.Items.Count - 1
-                    FramesModified("lstData_INDEX") = lstData.SelectedIndex
+                    v("lstData_INDEX") = lstData.SelectedIndex
                 End If
                 RespErrSigName = GetRespErrSigNameAndSetBitLocVar()
                 If RespErrSigName <> "" Then
                     SetRespErrFrmAndBitLoc(RespErrSigName)
                 End If
 
-                If (Not FramesModified("RespErrInfo")) Then
-                    FramesModified("LIN_LIf0REF") = 0
+                If (Not v("RespErrInfo")) Then
+                    v("LIN_LIf0REF") = 0
                 End If
 
-                If (Not FramesModified("RespErrBitLocIsSet")) Then
-                    FramesModified("LIN_LIf0REFbl") = 0
+                If (Not v("RespErrBitLocIsSet")) Then
+                    v("LIN_LIf0REFbl") = 0
                 End If
 
             Case "btnSignalDel"
@@ -428,16 +428,16 @@ Partial Public Class LIN_Configuration
 
                         ' The frame's signal variables are updated by name and 1-based slot before
                         ' the entry is removed from the list.
-                        UpdateFrmSigVars(TmpSignalName, FramesModified("List_Frame_Index") + 1, 100)
+                        UpdateFrmSigVars(TmpSignalName, v("List_Frame_Index") + 1, 100)
                         .Items.Remove(.Items(TmpFrmSigStart))
                         If .Items.Count <> 0 Then
                             If .Items.Count <= TmpFrmSigStart Then
 
                                 .SelectedIndex = .Items.Count - 1
                             Else
-                                .SelectedIndex = FramesModified("lstData_INDEX")
+                                .SelectedIndex = v("lstData_INDEX")
                             End If
-                            FramesModified("lstData_INDEX") = (.SelectedIndex)
+                            v("lstData_INDEX") = (.SelectedIndex)
                         Else
                             btnSignalDel.Enabled = False
                         End If
@@ -451,12 +451,12 @@ Partial Public Class LIN_Configuration
                     SetRespErrFrmAndBitLoc(RespErrSigName)
                 End If
 
-                If (Not FramesModified("RespErrInfo")) Then
-                    FramesModified("LIN_LIf0REF") = 0
+                If (Not v("RespErrInfo")) Then
+                    v("LIN_LIf0REF") = 0
                 End If
 
-                If (Not FramesModified("RespErrBitLocIsSet")) Then
-                    FramesModified("LIN_LIf0REFbl") = 0
+                If (Not v("RespErrBitLocIsSet")) Then
+                    v("LIN_LIf0REFbl") = 0
                 End If
 
 

@@ -6,8 +6,6 @@ Partial Public Class LIN_Configuration
     Inherits System.Windows.Forms.Form
 
 
-    Private Property Frame As TabPage
-
     'Declare number of frames in each of the list boxes
     'Flags to initialize and avoid all calls to the secondary 
     'page keys/text boxes.

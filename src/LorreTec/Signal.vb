@@ -81,4 +81,12 @@ Public Class Signal
     End Property
 End Class
 
+''' <summary>
+''' Signal.Type: a single value (Data) or a byte array (DataListed).
+''' </summary>
+Public Enum STC
+    Data = 0
+    DataListed = 1
+End Enum
+
 End Namespace

@@ -1,0 +1,15 @@
+Namespace LorreTec
+''' <summary>
+''' The settings of one project. ArrayA is the same store as v, indexed by setting name.
+''' </summary>
+Public Class ProjectData
+    Public v As New Vars
+
+    Public ReadOnly Property ArrayA() As Object
+        Get
+            Return v
+        End Get
+    End Property
+
+End Class
+End Namespace
