@@ -225,8 +225,22 @@ Partial Public Class frmLinAppTool
     End Sub
 
     Private Sub NewProjectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewProjectToolStripMenuItem.Click
-
-
+        ' A new project starts as the window does: no project file and no device chosen.
+        pControl = New ProjectController
+        currentFile = String.Empty
+        filename = String.Empty
+        prjLocation = String.Empty
+        Device = Nothing
+        fSave = True
+        fLoad = False
+        cgFlag = False
+        fselectCtrl = False
+        bdisableAllEvents = CStr(True)
+        cbo_device.SelectedIndex = -1
+        cbo_device.Text = String.Empty
+        bdisableAllEvents = CStr(False)
+        txt_sys_clk.Text = String.Empty
+        txt_sys_clk.Enabled = False
     End Sub
 
     Private Sub OpenProjectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenProjectToolStripMenuItem.Click
