@@ -227,6 +227,7 @@ Partial Public Class frmLinAppTool
     Private Sub NewProjectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewProjectToolStripMenuItem.Click
         ' A new project starts as the window does: no project file and no device chosen.
         pControl = New ProjectController
+        pControl.Ldf.r = pControl.r
         currentFile = String.Empty
         filename = String.Empty
         prjLocation = String.Empty
