@@ -276,7 +276,7 @@ Partial Public Class CodeGeneration
                                             If cLDF.Frames(i).EVNs(iEvtLpCnt) IsNot Nothing Then
                                                 For iEvtNlpCnt As Integer = 0 To (cLDF.iFRMcnt - 1)
                                                     If cLDF.Frames(i).EVNs(iEvtLpCnt).Equals(cLDF.Frames(iEvtNlpCnt).Name) Then
-                                                        sb_Local_var.Append(String.Format("{0,2:x}", cLDF.Frames(iEvtNlpCnt).FID) & ",")
+                                                        sb_Local_var.Append(String.Format("0x{0:X2}", cLDF.Frames(iEvtNlpCnt).FID) & ",")
                                                     End If
                                                 Next
                                             End If
@@ -486,7 +486,7 @@ Partial Public Class CodeGeneration
                             Lin_frminfo = Lin_frminfo + String.Format("0x{0,2:x}", ByteSigSet.ToString("X").PadLeft(2, "0") & ",")
                             bCollisionPtr = False
                         End If
-                        ' This ends the table only when there are no diagnostic frames. Otherwise
+                        ' This ends the entries when there are no diagnostic frames. Otherwise
                         ' their entries are added after the loop.
                         If FrmCount = iCountf Then
                             'remove the last comma
@@ -534,10 +534,10 @@ Partial Public Class CodeGeneration
                             Lin_frminfo = Lin_frminfo & "0xC7"
                             i5 = (i5 + 1)
                         End If
-                        If Lin_frminfo.Length > 0 Then sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
-                        sb_File.Append(Environment.NewLine)
-                        sb_File.Append(ControlChars.Tab & ControlChars.Tab & "} ;")
                     End If
+                    If Lin_frminfo.Length > 0 Then sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
+                    sb_File.Append(Environment.NewLine)
+                    sb_File.Append(ControlChars.Tab & ControlChars.Tab & "} ;")
                 End If
             ElseIf r.v("LIN_Protocol_Version").Equals("2.0") Then
                 sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "/*" & ControlChars.Tab & ControlChars.Tab & "The Lin_FrmInfo represents frame properties.*/"))

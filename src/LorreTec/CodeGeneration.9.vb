@@ -165,7 +165,7 @@ NxtSig:
                 '16.05.07 60/61 nicht speichern
                 If lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FTyp") = "Unconditional" And lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") <> &H3C And lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") <> &H3D Then
                     '25.11.2008 => "_FID" liegt bereits im UP-Format vor!!!!
-                    PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ":" & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") & "," & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Pub") & "," & (lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Size") + 1) & "{", 60))
+                    PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ":" & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") & "," & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Pub") & "," & (lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Size") + 1) & " {", 60))
 
                     FrameSig_Renamed = ""
                     If lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_SigCnt") Then
@@ -219,7 +219,7 @@ NxtSig:
                     Else
                         Sig_Renamed = "0"
                     End If
-                    PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ":" & Sig_Renamed & ";", 100))
+                    PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ": " & Sig_Renamed & ";", 100))
                 End If
             Next
             PrintLine(MyFN_Renamed, FormatText(0, "", "", "}", 20))
@@ -250,9 +250,9 @@ NxtSig:
                     End If
                     ' Only protocol 2.1 writes the collision resolver before the FID.
                     If (lArrayTemp("LIN_Protocol_Version") = "2.1") Then
-                        PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ":" & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_ClsnRslvr") & "," & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") & "," & Sig_Renamed & ";", 20))
+                        PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ": " & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_ClsnRslvr") & "," & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") & "," & Sig_Renamed & ";", 100))
                     Else
-                        PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ":" & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") & "," & Sig_Renamed & ";", 20))
+                        PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_Name") & ": " & lArrayTemp("LIN_Frame" & CStr(iF_Renamed) & "_FID") & "," & Sig_Renamed & ";", 100))
                     End If
                 End If
             Next
@@ -281,10 +281,10 @@ NxtSig:
                 PrintLine(MyFN_Renamed, FormatText(4, "", "", lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_Name") & " {", 25))
 
                 PrintLine(MyFN_Renamed, FormatText(8, "", "", "LIN_protocol = " & lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_Protocol_Version") & ";", 50))
-                PrintLine(MyFN_Renamed, FormatText(8, "", "", "configured_NAD = " & lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_NAD") & ";", 40))
+                PrintLine(MyFN_Renamed, FormatText(8, "", "", "configured_NAD = 0x" & Hex(lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_NAD")) & ";", 40))
                 If (lArrayTemp("LIN_Protocol_Version") = "2.1") Then
                     ' initial_NAD is written with the same value as configured_NAD.
-                    PrintLine(MyFN_Renamed, FormatText(8, "", "", "initial_NAD = " & lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_NAD") & ";", 40))
+                    PrintLine(MyFN_Renamed, FormatText(8, "", "", "initial_NAD = 0x" & Hex(lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_NAD")) & ";", 40))
                 End If
                 ' The order is SID, FID, VID.
                 PrintLine(MyFN_Renamed, FormatText(8, "", "", "product_id = " & lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_SID") & "," & lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_FID") & "," & lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_VID") & ";", 80))
