@@ -42,6 +42,8 @@ Public Class MainWindowTests
     Public Sub SaveThenOpenGivesBackDeviceAndSettings()
         Dim project = TempDir() & "p.IFX"
         Dim f = MainForm("XC874")
+        Dim ldf = Path.GetFullPath("Data/Master21.ldf")
+        Assert.True(f.pControl.LoadLDFFile(ldf))
         f.pControl.r.v("LIN_ChName") = "Saved"
         Dim menu = Ctl(Of ToolStripMenuItem)(f, "SaveProjectToolStripMenuItem")
         Assert.Empty(Run(Sub() menu.PerformClick(), project))
@@ -50,6 +52,9 @@ Public Class MainWindowTests
 
         Dim g = MainForm()
         Dim said = Run(Sub() Ctl(Of ToolStripMenuItem)(g, "OpenProjectToolStripMenuItem").PerformClick(), project)
+        Assert.Equal(New String() {"LDF Loaded Successfully !"}, said)
+        Assert.Equal(ldf, g.pControl.LDFFileName)
+        Assert.NotEmpty(g.pControl.Ldf.Frames)
         Assert.Equal("XC874", g.Device)
         Assert.Equal("XC874", Ctl(Of ComboBox)(g, "cbo_device").Text)
         Assert.Equal("Saved", g.pControl.r.v("LIN_ChName"))
