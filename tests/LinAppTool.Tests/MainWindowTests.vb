@@ -44,7 +44,7 @@ Public Class MainWindowTests
         Dim f = MainForm("XC874")
         Dim ldf = Path.GetFullPath("Data/Master21.ldf")
         Assert.True(f.pControl.LoadLDFFile(ldf))
-        f.pControl.r.v("LIN_ChName") = "Saved"
+        f.pControl.r.v("LIN_TPBuffsz") = "77"
         Dim menu = Ctl(Of ToolStripMenuItem)(f, "SaveProjectToolStripMenuItem")
         Assert.Empty(Run(Sub() menu.PerformClick(), project))
         Assert.True(File.Exists(project))
@@ -57,7 +57,7 @@ Public Class MainWindowTests
         Assert.NotEmpty(g.pControl.Ldf.Frames)
         Assert.Equal("XC874", g.Device)
         Assert.Equal("XC874", Ctl(Of ComboBox)(g, "cbo_device").Text)
-        Assert.Equal("Saved", g.pControl.r.v("LIN_ChName"))
+        Assert.Equal("77", g.pControl.r.v("LIN_TPBuffsz"))
         Assert.Same(g.pControl.r, g.pControl.Ldf.r)
         Assert.Equal("24.00", Ctl(Of TextBox)(g, "txt_sys_clk").Text)
         g.Close()
