@@ -386,9 +386,9 @@ Public Class ECU_Configuration
                             var("LIN_Dummy") = v(1)
                         End If
                     Case "optStatic"
-                        var("LIN_SigProto") = 0
+                        var("LIN_SigProto") = "0"
                     Case "optDynamic"
-                        var("LIN_SigProto") = 1
+                        var("LIN_SigProto") = "1"
                     Case "optApplication"
                         var("LIN_TPBuff") = 0
                     Case "optDriver"
@@ -567,7 +567,7 @@ Public Class ECU_Configuration
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
-                For i As Integer = 1 To ldf.iNAnodCnt - 1
+                For i As Integer = 0 To ldf.iNAnodCnt - 1
                     If LCase(ldf.Nodes(0).Name) = LCase(var("LIN_LIf0Nn")) Then
                         Me.txtLvid.Enabled = var("LIN_LIf0en")
                     ElseIf LCase(ldf.NodeAttributes(i).Name) = LCase(var("LIN_LIf0Nn")) Then
@@ -597,7 +597,7 @@ Public Class ECU_Configuration
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
-                For i As Integer = 1 To ldf.iNAnodCnt - 1
+                For i As Integer = 0 To ldf.iNAnodCnt - 1
                     If LCase(ldf.Nodes(0).Name) = LCase(var("LIN_LIf0Nn")) Then
                         Me.txtLfid.Enabled = var("LIN_LIf0en")
                     ElseIf LCase(ldf.NodeAttributes(i).Name) = LCase(var("LIN_LIf0Nn")) Then
@@ -627,7 +627,7 @@ Public Class ECU_Configuration
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
-                For i As Integer = 1 To ldf.iNAnodCnt - 1
+                For i As Integer = 0 To ldf.iNAnodCnt - 1
                     If LCase(ldf.Nodes(0).Name) = LCase(var("LIN_LIf0Nn")) Then
                         Me.txtLsid.Enabled = var("LIN_LIf0en")
                     ElseIf LCase(ldf.NodeAttributes(i).Name) = LCase(var("LIN_LIf0Nn")) Then
@@ -971,6 +971,7 @@ Public Class ECU_Configuration
         ' store and LDF data and creates neither.
         var = CType(Owner, frmLinAppTool).pControl.r.v
         ldf = CType(Owner, frmLinAppTool).pControl.Ldf
+        If var("ECU_USE_Init") <> 1 Then InitVarValues()
         bBlockEvents = True
         UpdateUI()
         bBlockEvents = False
