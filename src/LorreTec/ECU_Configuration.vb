@@ -122,11 +122,13 @@ Public Class ECU_Configuration
                             var("LIN_UARTen") = v(1)
                             var("LIN_LIf0en") = v(1)
                             var("LIN_UARTTx") = 0
+                            var("LIN_TX_Index") = 0
                             '#### uart JIRRA-99
                             If var("LIN_TxPin_P0.2_Used") = 1 Then
                                 var("LIN_TxPin_P0.2_Used") = 0
                             End If
                             var("LIN_UARTRx") = 0
+                            var("LIN_RX_Index") = 0
                             '#### uart
                             If var("LIN_RxPin_P0.1_Used") = 1 Then
                                 var("LIN_RxPin_P0.1_Used") = 0

@@ -92,6 +92,11 @@ Public Class EcuWindowTests
         Pick("cboUARTRx", rx)
         Assert.Equal(txNum, V("LIN_UARTTx"))
         Assert.Equal(rxNum, V("LIN_UARTRx"))
+        ' Switched off and on again: no pin is set, and none is shown.
+        Tick("chkUARTen", False)
+        Tick("chkUARTen")
+        Assert.Equal({0, 0}, {V("LIN_UARTTx"), V("LIN_UARTRx")})
+        Assert.Equal({"No pins", "No pins"}, {Ctl(Of ComboBox)(w, "cboUARTTx").SelectedItem, Ctl(Of ComboBox)(w, "cboUARTRx").SelectedItem})
     End Sub
 
     <Fact>
