@@ -141,6 +141,8 @@ Namespace LorreTec
                     tmp = New tmpSIG
                     bFrmGotSignal = False
                     FillLDFParametes(ldfArray)
+                Else
+                    Return False
                 End If
                 For index = 0 To ldfArray.Length - 1
                     ' read the line
@@ -375,19 +377,19 @@ Namespace LorreTec
                                 Case "channel_name"
                                     ReadChannelName(varContents)
                                     Exit Select
-                                Case "nodes", "nodes {"
+                                Case "nodes", "nodes{"
                                     ReadNodes(ldfArray, fileLine, index, varContents)
                                     Exit Select
-                                Case "signals", "signals {"
+                                Case "signals", "signals{"
                                     ReadSignals(ldfArray, fileLine, index, varContents)
                                     Exit Select
-                                Case "diagnostic_signals", "diagnostic_signals {"
+                                Case "diagnostic_signals", "diagnostic_signals{"
                                     ReadDiagnosticSignals(ldfArray, fileLine, index, varContents)
                                     Exit Select
-                                Case "dynamic_frames", "dynamic_frames {"
+                                Case "dynamic_frames", "dynamic_frames{"
                                     ReadDynamicFrames(ldfArray, fileLine, index, varContents)
                                     Exit Select
-                                Case "frames", "frames {"
+                                Case "frames", "frames{"
                                     ReadFrames(ldfArray, fileLine, index, varContents)
                                     Exit Select
                                 Case "sporadic_frames", "sporadic_frames{"
@@ -396,7 +398,7 @@ Namespace LorreTec
                                 Case "event_triggered_frames", "event_triggered_frames{"
                                     ReadEventFrames(ldfArray, fileLine, index, varContents)
                                     Exit Select
-                                Case "node_attributes", "Node_attributes{"
+                                Case "node_attributes", "node_attributes{"
                                     ReadNodeAttributes(ldfArray, fileLine, index, varContents)
                                     Exit Select
                                 Case "schedule_tables", "schedule_tables{"
@@ -967,7 +969,7 @@ Namespace LorreTec
                             separatorsCharArray(3) = ","c
                             varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
                             frm.Name = varContents(0)                           'the frame name
-                            frm.FID = Int32.Parse(CStr(Val(varContents(1))))    'assign the id to the array
+                            frm.FID = Int32.Parse(CStr(Val(varContents(1).Replace("0x", "&H"))))    'assign the id to the array
                             frm.Pub = varContents(2)                            'publisher 
                             ' Without an explicit size, as in `Frm1: 40, Master {`, the length
                             ' follows from the ID: 0-31 give 2, 32-47 give 4 and 48-63 give 8
@@ -1081,9 +1083,8 @@ Namespace LorreTec
                         If r.v("LIN_Protocol_Version").Equals("2.1") Then
                             frm.CRSLvr = varContents(1)
 
-                            ' The ID must be decimal; Int32.Parse throws on a "0x" prefix and the
-                            ' exception ends the whole load.
-                            frm.FID = Int32.Parse(varContents(2))
+                            ' "0x" becomes "&H" so Val reads a hexadecimal ID, as for product ids.
+                            frm.FID = Int32.Parse(CStr(Val(varContents(2).Replace("0x", "&H"))))
                             If frm.FID < 32 Then
                                 frm.Size = 2
                             ElseIf frm.FID < 48 Then
@@ -1099,7 +1100,7 @@ Namespace LorreTec
                                 frm.EVNcnt += 1
                             Next
                         ElseIf r.v("LIN_Protocol_Version").Equals("2.0") Then
-                            frm.FID = Int32.Parse(varContents(1))
+                            frm.FID = Int32.Parse(CStr(Val(varContents(1).Replace("0x", "&H"))))
                             If frm.FID < 32 Then
                                 frm.Size = 2
                             ElseIf frm.FID < 48 Then

@@ -155,7 +155,7 @@ Partial Public Class LIN_Configuration
                     End If
                 Case "cboFrmType"
                     If vin <> v(frmLIN_Config & Frame_Index & "_FTyp").ToString Then
-                        Frm_Type_Conflict = v(frmLIN_Config & Frame_Index & "_FTyp" = "Unconditional" And (vin = "Event_Triggered" Or vin = "Sporadic"))
+                        Frm_Type_Conflict = v(frmLIN_Config & Frame_Index & "_FTyp") = "Unconditional" And (vin = "Event_Triggered" Or vin = "Sporadic")
                         Frm_Type_Conflict = Frm_Type_Conflict And (ChkEvntfrm(v(frmLIN_Config & Frame_Index & "_Name")) = True)
 
                         Conflict_Frm_Type = vin = "Event_Triggered" And v(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered"
@@ -188,6 +188,7 @@ Partial Public Class LIN_Configuration
                                         If Extension.Ask(Message_Different_FID) Then
                                             v(frmLIN_Config & Frame_Index & "_FTyp") = vin
                                         Else
+                                            bBlockEvents = False
                                             Exit Function
                                         End If
                                     End If
@@ -255,6 +256,7 @@ Partial Public Class LIN_Configuration
                     ' before splitting.
                     FIDs_Array = Microsoft.VisualBasic.Trim(Replace(vin, " ", ""))
                     array_action = Extension.Split_Fn(FIDs_Array, ",")
+                    End_Cnt = UBound(array_action) - 1
                     ' temp_end counts the listed IDs that have not yet been accepted. Each
                     ' accepted ID decrements it, and the list is stored only when it reaches 0.
                     Create_List_Index = (End_Cnt) + 1
@@ -494,6 +496,7 @@ Partial Public Class LIN_Configuration
                 ' blanked and disabled.
                 If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
                     txtID.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FID")
+                    txtID.Enabled = True
                 Else
                     txtID.Text = ""
                     txtID.Enabled = False
@@ -502,6 +505,7 @@ Partial Public Class LIN_Configuration
             If v("LIN_FrameList_EXIST") Then
                 If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
                     txt_msgid.Text = Extension.FormatTextOutput(v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MID"), "H4")
+                    txt_msgid.Enabled = True
                 Else
                     txt_msgid.Text = ""
                     txt_msgid.Enabled = False
@@ -603,11 +607,11 @@ Partial Public Class LIN_Configuration
             btnSignalAdd.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstSignal.Items.Count And v("Frame_Cnt") > 0 And v("LIN_GEN_LDF") = 1
             btnSignalDel.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstData.Items.Count And v("LIN_GEN_LDF") = 1
         End If
-        ' Normal completion is the only path that clears the guard flag.
         OnShowPageFrame = True
         bBlockEvents = False
         Exit Function
 Err:
+        bBlockEvents = False
         MsgBox("Error - " & PageName, , Err.Description)
     End Function
 End Class

@@ -186,6 +186,7 @@ Partial Public Class LIN_Configuration
         Return True
 ' Reached only through On Error. The message is shown and False is returned.
 showPageErr:
+        bBlockEvents = False
         MsgBox("Error " & PageName, MsgBoxStyle.OkOnly, Err.Description)
         Return showPageReturnCode
     End Function

@@ -85,6 +85,7 @@ Partial Public Class LIN_Configuration
                     ' The name is built from FrameKey, so FrameKey 3 gives "Collision_resolve3r".
                     v(NewFrameName & FrameIndex & "_ClsnRslvr") = "Collision_resolve" & FrameKey & "r"
                     v(NewFrameName & FrameIndex & "_Pub") = v("LIN_Slave0_Name")
+                    v(NewFrameName & FrameIndex & "_Signal") = ""
 
                     txtFrameName.Text = v(NewFrameName & FrameIndex & "_Name")
                     txtID.Text = v(NewFrameName & FrameIndex & "_FID")

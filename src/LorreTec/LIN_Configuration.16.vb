@@ -147,9 +147,9 @@ Namespace LorreTec
                             If LCase(s.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                                 'Update the Attributes to vars 
                                 r.v("LIN_LIf0NAD") = s.NodeAttributes.Item(i).INad
-                                r.v("LIN_supplierID") = s.NodeAttributes.Item(i).PID(1)
-                                r.v("LIN_functionID") = s.NodeAttributes.Item(i).PID(2)
-                                r.v("LIN_variantID") = s.NodeAttributes.Item(i).PID(3)
+                                r.v("LIN_supplierID") = s.NodeAttributes.Item(i).PID(0)
+                                r.v("LIN_functionID") = s.NodeAttributes.Item(i).PID(1)
+                                r.v("LIN_variantID") = s.NodeAttributes.Item(i).PID(2)
                                 If s.NodeAttributes.Item(i).ResPerrSig <> "" Then
                                     SetRespErrFrmAndBitLoc(s.NodeAttributes.Item(i).ResPerrSig)
                                 End If
@@ -183,9 +183,9 @@ Namespace LorreTec
                         If LCase(s.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                             'Update the Attributes to vars 
                             r.v("LIN_LIf0NAD") = s.NodeAttributes.Item(i).INad
-                            r.v("LIN_supplierID") = s.NodeAttributes.Item(i).PID(1)
-                            r.v("LIN_functionID") = s.NodeAttributes.Item(i).PID(2)
-                            r.v("LIN_variantID") = s.NodeAttributes.Item(i).PID(3)
+                            r.v("LIN_supplierID") = s.NodeAttributes.Item(i).PID(0)
+                            r.v("LIN_functionID") = s.NodeAttributes.Item(i).PID(1)
+                            r.v("LIN_variantID") = s.NodeAttributes.Item(i).PID(2)
                             If s.NodeAttributes.Item(i).ResPerrSig <> "" Then
                                 SetRespErrFrmAndBitLoc(s.NodeAttributes.Item(i).ResPerrSig)
                             End If

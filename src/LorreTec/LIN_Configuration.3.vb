@@ -523,12 +523,12 @@ Partial Public Class LIN_Configuration
 
         'Reset flag for unblocking frequent events loops
         OnShowPageGeneral = True
-        ' Cleared only on the success path. After an error the flag is left as set at entry.
         bBlockEvents = False
 
         Exit Function
 
 error_handler:
+        bBlockEvents = False
 
         ' Shows the error and falls out with the False result set at entry.
         ErrorBox("Error - " & PageName, Err.Description, False)

@@ -1774,7 +1774,7 @@ Partial Public Class LIN_Configuration
         'opnFileDlg
         '
         Me.opnFileDlg.FileName = "Open LDF File"
-        Me.opnFileDlg.Filter = """LDF files (*.ldf)|*.LDF|All files (*.*)|*.*"""
+        Me.opnFileDlg.Filter = "LDF files (*.ldf)|*.LDF|All files (*.*)|*.*"
         '
         'LIN_Configuration
         '

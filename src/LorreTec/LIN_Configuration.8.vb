@@ -400,6 +400,7 @@ Partial Public Class LIN_Configuration
                                                 If rv1(index) > 255 Then
                                                     valErr = True
                                                     USERMESSAGE("Value should be less than 256")
+                                                    bBlockEvents = False
                                                     Exit Sub
                                                 End If
                                             Next
@@ -875,8 +876,8 @@ Partial Public Class LIN_Configuration
         End If
 
 
-        ' bBlockEvents is set before any control is changed and cleared only here, after the page
-        ' has been fully refilled.
+        ' bBlockEvents is set before any control is changed and cleared after the page has been
+        ' fully refilled.
         bBlockEvents = False
     End Sub
 End Class

@@ -203,7 +203,15 @@ OvrIsThisCurrRespErrSig:
 	End Function
 	
 	Public Sub DeleteNodeFltSt(ByVal Frm As Integer, ByVal key As String)
-		
+		Dim nd As Integer
+		' Frm is the zero-based signal list position; the signal's name must still be in v.
+		Dim sName As String = key & v("LIN_Sig" & (Frm + 1) & "_Name") & key
+		For nd = 1 To v("Node_Cnt") - 1
+			If InStr(v("LIN_Slave" & nd & "_FltSt"), sName) Then
+				v("LIN_Slave" & nd & "_FltSt") = Replace(v("LIN_Slave" & nd & "_FltSt"), sName, "")
+				v("LIN_Slave" & nd & "_FltStCnt") = v("LIN_Slave" & nd & "_FltStCnt") - 1
+			End If
+		Next
 	End Sub
 	
 	Public Sub RemoveSignal(ByVal iSig As Integer)
