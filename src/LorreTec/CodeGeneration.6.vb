@@ -777,8 +777,9 @@ Partial Public Class CodeGeneration
                 Lin_frminfo = ""
                 sb_File.Append(String.Format("{0,75}", ControlChars.Lf & ControlChars.Tab & "uint16 Lin_SignalMsgId[LIN_SYS_TOTAl_NUM_MSG_IDS]  = {"))
                 Dim bFrameFound As Boolean
-                ' 60 entries for IDs 0–59. Each holds the FMID of the first frame among the first
-                ' 60 records that has that ID and a non-empty FMID, or 0xFFFF when none does.
+                ' 60 entries for IDs 0–59. Each holds the message ID of the first frame among the
+                ' first 60 records that has that ID and a non-empty FMID, or 0xFFFF when none does.
+                ' The message ID is the one the node named by LIN_LIf0Nn lists, else the FMID.
                 For ii As Integer = 0 To 59
                     For jj As Integer = 0 To 59
                         bFrameFound = False
@@ -795,7 +796,12 @@ Partial Public Class CodeGeneration
                         End If
                     Next jj
                     If bFrameFound Then
-                        Lin_frminfo = Lin_frminfo & cLDF.Frames(Tmp_FrameIdx).FMID & ","
+                        Dim sMsgId As String = cLDF.Frames(Tmp_FrameIdx).FMID
+                        For Each ndatr As NodeAttribute In cLDF.NodeAttributes
+                            Dim iCfg As Integer = ndatr.CfgFrame.IndexOf(cLDF.Frames(Tmp_FrameIdx).Name)
+                            If LCase(ndatr.Name) = LCase(r.v("LIN_LIf0Nn")) And iCfg >= 0 And iCfg < ndatr.CfgFID.Count Then sMsgId = ndatr.CfgFID(iCfg)
+                        Next
+                        Lin_frminfo = Lin_frminfo & sMsgId & ","
                     Else
                         Lin_frminfo = Lin_frminfo & "0xFFFF,"
                     End If

@@ -174,7 +174,7 @@ Namespace LorreTec
                 ' Speeds from 4.8 to 20 are read as kbit/s and scaled. For example, "19.2" becomes
                 ' 19200.0.
                 If (Single.Parse(r.v("LIN_Speed").ToString) >= 4.8 And Single.Parse(r.v("LIN_Speed").ToString) <= 20) Then
-                    dLIN_Speed = Single.Parse(r.v("LIN_Speed").ToString)
+                    dLIN_Speed = Double.Parse(r.v("LIN_Speed").ToString)
                     dLIN_Speed = dLIN_Speed * 1000
                 Else
                     ' Other values are parsed after the decimal point is swapped for a comma.

@@ -485,6 +485,8 @@ Namespace LorreTec
                                             varContents(k) = varContents(k).Replace("0x", "&H")
                                             ndatr.PID.Add(Int32.Parse(CStr(Val(varContents(k)))))
                                         Next
+                                        ' The variant is optional in the file: without it, variant 0.
+                                        If ndatr.PID.Count = 2 Then ndatr.PID.Add(0)
 
                                     Case "response_error"
                                         ndatr.ResPerrSig = varContents(2)
@@ -542,6 +544,7 @@ Namespace LorreTec
                                                             If m_frames(index3).Name.Equals(varContents(0)) Then
                                                                 ndatr.CFRM.Add(varContents(0))
                                                                 ndatr.CfgFrame.Add(varContents(0))
+                                                                ndatr.CfgFID.Add(If(varContents.Length > 2, varContents(2), ""))
 
                                                                 If varContents.Length > 2 Then
                                                                     ' In the 2.0 form, `Frame1 = 0x1234;` gives Frame1,

@@ -104,7 +104,7 @@ Partial Public Class LIN_Configuration
                             ' cbo_size index. The ID range sets the default: 0-31 gives 1 (2
                             ' bytes), 32-47 gives 3 (4 bytes), 48-59 gives 7 (8 bytes). For
                             ' example, ID 40 stores 3 and shows "4".
-                            Select Case Microsoft.VisualBasic.Trim(vin)
+                            Select Case CInt(Microsoft.VisualBasic.Trim(vin))
                                 Case Is < 32
                                     v(frmLIN_Config & Frame_Index & "_Size") = 1
                                 Case Is < 48

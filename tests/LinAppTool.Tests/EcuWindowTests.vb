@@ -140,7 +140,7 @@ Public Class EcuWindowTests
         Assert.Equal(10, V("LIN_LIf0NAD"))
         Assert.Equal(33, V("LIN_LIf0REF"))
         Assert.Equal(12, V("LIN_LIf0REFbl"))
-        Assert.Equal({30, 2, 3}, {V("LIN_supplierID"), V("LIN_functionID"), V("LIN_variantID")})
+        Assert.Equal({30, 2, 0}, {V("LIN_supplierID"), V("LIN_functionID"), V("LIN_variantID")})
         For Each box In {"txtLif0REF", "txtLif0REFbl", "txtLsid", "txtLfid", "txtLvid"}
             Assert.False(Ctl(Of TextBox)(w, box).Enabled, box)
         Next

@@ -193,6 +193,11 @@ Public Class LdfWindowTests
         ShowTab("Frame")
         Click("btnFrmAdd")
         Enter("txtFrameName", "Status", "Frame_TextBox_keyPres")
+        ' The ID sets the default size: 5 gives 2 bytes (stored 1), 50 gives 8 (stored 7).
+        Enter("txtID", "5", "Frame_TextBox_keyPres")
+        Assert.Equal("1", V("LIN_Frame1_Size"))
+        Enter("txtID", "50", "Frame_TextBox_keyPres")
+        Assert.Equal("7", V("LIN_Frame1_Size"))
         Enter("txtID", "16", "Frame_TextBox_keyPres")
         Enter("txt_msgid", "0x0020", "Frame_TextBox_keyPres")
         Pick("cbo_size", CShort(4))
