@@ -37,6 +37,7 @@ Public Module Extension
             ' The switch and its opening quote are 10 characters, so the path starts at i1 + 10
             ' and runs up to the closing quote.
             GetDataPath = Mid(Command, i1 + 10, i2 - i1 - 10)
+            If Right(GetDataPath, 1) <> "\" Then GetDataPath &= "\"
         Else
             GetDataPath = GetAppPath() & "DATA\"
         End If
@@ -67,8 +68,7 @@ Public Module Extension
     End Function
     Public Sub UserMessage(ByRef InfoStr As String)
         On Error Resume Next
-        Dim f As Object
-        f.NormalCursor()
+        NormalCursor()
 
         MsgBox(InfoStr, vbInformation, My.Application.Info.Title)
 
@@ -148,8 +148,7 @@ Public Module Extension
     Public Sub ErrorBox(ByRef ErrorDesc As String, Optional ByRef VBErrorDesc As String = "", Optional ByRef bCritical As Boolean = False)
         On Error Resume Next
 
-        Dim f As Object
-        f.NormalCursor()
+        NormalCursor()
 
         ' Passing Nothing as VBErrorDesc shows ErrorDesc alone.
         If IsNothing(VBErrorDesc) = True Then

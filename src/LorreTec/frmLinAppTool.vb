@@ -208,7 +208,6 @@ Partial Public Class frmLinAppTool
                     Try
                         Me.Cursor = Cursors.WaitCursor
                         WriteFile()
-                        fSave = True
                         Me.Cursor = Cursors.Default
 
                     Catch ex As Exception
@@ -250,6 +249,7 @@ Partial Public Class frmLinAppTool
         Dim htmlReader As System.IO.Stream = Nothing
         Dim s() As String
         Dim i As Integer
+        Dim oldControl As ProjectController = pControl, oldDevice As Object = Device
         If fSave = True Then
             bdisableAllEvents = CStr(True)
 
@@ -260,6 +260,7 @@ Partial Public Class frmLinAppTool
             If openFromFile = Windows.Forms.DialogResult.Cancel Then
 
                 currentFile = String.Empty
+                bdisableAllEvents = CStr(False)
                 Exit Sub
 
             End If
@@ -276,7 +277,7 @@ Partial Public Class frmLinAppTool
 
                 htmlReader = System.IO.File.Open(filename, System.IO.FileMode.Open)
 
-                Dim formatter As New BinaryFormatter
+                Dim formatter As New BinaryFormatter With {.Binder = New ProjectFileBinder}
                 pControl = New ProjectController
                 Device = CStr(formatter.Deserialize(htmlReader))
                 pControl.LDFFileName = CStr(formatter.Deserialize(htmlReader))
@@ -300,6 +301,8 @@ Partial Public Class frmLinAppTool
                 bdisableAllEvents = CStr(False)
             Catch ex As Exception
                 MessageBox.Show("LIN Configuration File Open Error", "LIN GUI Configurator", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                pControl = oldControl
+                Device = oldDevice
                 If htmlReader IsNot Nothing Then
                     htmlReader.Close()
                 End If
@@ -357,6 +360,7 @@ Partial Public Class frmLinAppTool
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             MessageBox.Show("LIN Configuration File Save Error", "LIN GUI Configurator", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            currentFile = String.Empty
             If htmlWriter IsNot Nothing Then
                 htmlWriter.Close()
             End If
@@ -418,12 +422,29 @@ Partial Public Class frmLinAppTool
         If IsNumeric(e.KeyChar) Or e.KeyChar = Chr(8) Or e.KeyChar = Chr(13) Or e.KeyChar = "." Then
             If e.KeyChar = Chr(13) Then
                 Dim theTextBox As System.Windows.Forms.TextBox = DirectCast(sender, System.Windows.Forms.TextBox)
-                Double.TryParse(theTextBox.Text, pControl.Ldf.r.v("MAIN_FCLK"))
+                Dim clk As Double
+                If Double.TryParse(theTextBox.Text, clk) Then pControl.Ldf.r.v("MAIN_FCLK") = clk
                 txt_sys_clk.Text = String.Format("{0:0.00}", pControl.Ldf.r.v("MAIN_FCLK"))
             End If
         Else
             e.Handled = True
         End If
     End Sub
+End Class
+
+''' <summary>
+''' Lets a project file hold only what WriteFile stores: the device and LDF file names and the
+''' settings (Vars with its entries). Any other type named in the file is refused before an object
+''' of it is made.
+''' </summary>
+Public Class ProjectFileBinder
+    Inherits System.Runtime.Serialization.SerializationBinder
+
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        For Each t As Type In New Type() {GetType(Vars), GetType(mvarArrType), GetType(List(Of mvarArrType))}
+            If t.FullName = typeName Then Return t
+        Next
+        Throw New System.Runtime.Serialization.SerializationException(typeName)
+    End Function
 End Class
 End Namespace

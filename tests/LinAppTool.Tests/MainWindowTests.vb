@@ -64,6 +64,38 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub CancelledOpenLeavesDeviceChoiceWorking()
+        Dim f = MainForm()
+        Assert.Empty(Run(Sub() Ctl(Of ToolStripMenuItem)(f, "OpenProjectToolStripMenuItem").PerformClick(), New String() {Nothing}))
+        Ctl(Of ComboBox)(f, "cbo_device").SelectedItem = "XC878"
+        Assert.Equal("XC878", f.pControl.r.v("DeviceName"))
+        f.Close()
+    End Sub
+
+    ''' <summary>A serializable type that is no part of a project file; notes when one is made.</summary>
+    <Serializable>
+    Public Class Foreign
+        Public Shared Made As Boolean
+        <System.Runtime.Serialization.OnDeserializing>
+        Private Sub Making(ByVal context As System.Runtime.Serialization.StreamingContext)
+            Made = True
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub OpenMakesNoObjectOfAForeignType()
+        Dim project = TempDir() & "foreign.IFX"
+        Using s = File.Create(project)
+            Call New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(s, New Foreign)
+        End Using
+        Dim f = MainForm("XC836")
+        Dim said = Run(Sub() Ctl(Of ToolStripMenuItem)(f, "OpenProjectToolStripMenuItem").PerformClick(), project)
+        Assert.Equal(New String() {"LIN Configuration File Open Error"}, said)
+        Assert.False(Foreign.Made)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub NewProjectResets()
         Dim f = MainForm("XC836")
         Dim old = f.pControl

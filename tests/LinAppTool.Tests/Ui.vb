@@ -33,7 +33,8 @@ Public Module Ui
 
     ''' <summary>
     ''' Runs action. Every message box that opens meanwhile is answered with its first button (OK,
-    ''' Yes) and its text is returned; every file dialog is given the next of fileNames.
+    ''' Yes) and its text is returned; every file dialog is given the next of fileNames, or is
+    ''' cancelled where that is Nothing.
     ''' </summary>
     Public Function Run(ByVal action As Action, ParamArray fileNames() As String) As List(Of String)
         Dim said As New List(Of String)
@@ -49,8 +50,9 @@ Public Module Ui
                             CType(Member(f, "buttons"), Button())(0).PerformClick()
                         Case "DialogForm"
                             Dim d = Member(f, "owner")
-                            CType(Member(d, "fileNameComboBox"), ComboBox).Text = If(names.Count > 0, names.Dequeue(), "")
-                            CType(Member(d, "openSaveButton"), Button).PerformClick()
+                            Dim name = If(names.Count > 0, names.Dequeue(), "")
+                            CType(Member(d, "fileNameComboBox"), ComboBox).Text = name
+                            CType(Member(d, If(name Is Nothing, "cancelButton", "openSaveButton")), Button).PerformClick()
                     End Select
                 Next
             End Sub
