@@ -468,22 +468,21 @@ Namespace LorreTec
                                         Lin_Protocol = varContents(2).Replace("""", String.Empty)
                                         ndatr.LinProtocol = Lin_Protocol
                                     Case "configured_nad"
-                                        ' configured_NAD is read as hexadecimal with or without
-                                        ' the prefix: 0x0A gives "0A" and NAD 10.
-                                        varContents(2) = varContents(2).Replace("0x", String.Empty)
-                                        varContents(2) = varContents(2).Replace("0X", String.Empty)
+                                        ' configured_NAD is decimal, or hexadecimal with the
+                                        ' prefix: 10 and 0x0A both give NAD 10.
+                                        varContents(2) = varContents(2).Replace("0x", "&H")
+                                        varContents(2) = varContents(2).Replace("0X", "&H")
 
-                                        Dim NAD As Integer = Int32.Parse(varContents(2), System.Globalization.NumberStyles.AllowHexSpecifier)
+                                        Dim NAD As Integer = Int32.Parse(CStr(Val(varContents(2))))
                                         ndatr.INad = NAD
 
                                     Case "product_id"
                                         For k = 2 To varContents.Length - 1
-                                            ' "0x" becomes "&H" so Val reads it as hexadecimal.
-                                            ' Val returns a Double, which is turned back into an
-                                            ' Int32 through its text: 0x1E gives "&H1E", Val 30
-                                            ' and PID 30.
+                                            ' "0x" becomes "&H" so CInt reads it as hexadecimal:
+                                            ' 0x1E gives "&H1E" and PID 30. (Val would read four
+                                            ' hex digits from 0x8000 up as a negative number.)
                                             varContents(k) = varContents(k).Replace("0x", "&H")
-                                            ndatr.PID.Add(Int32.Parse(CStr(Val(varContents(k)))))
+                                            ndatr.PID.Add(CInt(varContents(k)))
                                         Next
                                         ' The variant is optional in the file: without it, variant 0.
                                         If ndatr.PID.Count = 2 Then ndatr.PID.Add(0)
@@ -607,7 +606,7 @@ Namespace LorreTec
                         separatorsCharArray(2) = ","c
                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
                         Dim node As New Schedule()
-                        node.Name = varContents(0)
+                        node.Name = varContents(0).Replace("{", String.Empty)
 
                         While Not fileLine.Equals("}")
                             index += 1
@@ -623,14 +622,14 @@ Namespace LorreTec
                                 varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
                                 If fileLine.Equals("}") Then Exit While
                                 ' Only plain entries are stored: `Frame1 delay 10 ms;` gives
-                                ' Frame1, delay, 10 and ms, so MaxT gets 10. Entries with more
-                                ' than four tokens, such as commands with brace arguments, are
-                                ' skipped.
+                                ' Frame1, delay, 10 and ms, so MaxT gets 10; a fractional delay
+                                ' is rounded to whole ms. Entries with more than four tokens,
+                                ' such as commands with brace arguments, are skipped.
                                 If varContents.Length > 4 Then
 
                                 Else
                                     node.Frames.Add(varContents(0))
-                                    node.MaxT.Add(Int32.Parse(CStr(Val(varContents(2)))))
+                                    node.MaxT.Add(CInt(Val(varContents(2))))
                                     node.SFcnt += 1
                                 End If
                             End If
@@ -794,6 +793,8 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(";", String.Empty)
                     fileLine = fileLine.Replace(":", String.Empty)
                     If fileLine.Equals("}") Then Exit While
+                    ' Hexadecimal values become decimal text, which the code generator reads.
+                    fileLine = Regex.Replace(fileLine, "\b0[xX][0-9A-Fa-f]+\b", Function(m) CStr(Convert.ToInt64(m.Value, 16)))
 
                     Dim lineContents As String = fileLine.ToString()
                     Dim separatorsCharArray As Char() = New Char(2) {}
@@ -814,7 +815,7 @@ Namespace LorreTec
                     'add the signal
 
                     'if we have the special cases e.g. { }
-                    If varContents.Length > 5 Then
+                    If varContents.Length > 4 Then
 
 
                         ' Array initial values: `Sig2: 16, {0, 0}, Master, S1;` gives the tokens
@@ -964,7 +965,8 @@ Namespace LorreTec
 #Region "Frame declare"
 
                             Dim frm As New Frame()
-                            Dim lineContents As String = fileLine.ToString()
+                            ' A "{" written against the last field is split off as its own token.
+                            Dim lineContents As String = fileLine.Replace("{", " {")
                             Dim separatorsCharArray As Char() = New Char(3) {}
                             separatorsCharArray(0) = ":"c
                             separatorsCharArray(1) = " "c

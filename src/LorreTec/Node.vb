@@ -13,12 +13,12 @@ Public Class Node
     End Property
 
     ''' <summary>
-    ''' Only a String argument is compared by its text. Any other object, including a Node, becomes
-    ''' Nothing, which String.Compare orders before every name.
+    ''' Nodes are ordered by name. Nothing, or an object that is not a Node, comes before every
+    ''' node.
     ''' </summary>
     Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
-        Dim OtherNode As String = TryCast(obj, String)
-        Return String.Compare(OtherNode, Me.m_name)
+        Dim OtherNode As Node = TryCast(obj, Node)
+        Return String.Compare(Me.m_name, If(OtherNode Is Nothing, Nothing, OtherNode.Name))
     End Function
 
 End Class
