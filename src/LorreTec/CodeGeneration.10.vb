@@ -265,12 +265,13 @@ Partial Public Class CodeGeneration
     Public Shared Function GetNodeProtcolVersion(ByVal r As ProjectData)
         Dim i As Integer = 1
 
-        ' The loop has no other exit, so a slave named as LIN_LIF0Nn must exist.
-        While (r.v("LIN_Slave" & i & "_Name") <> r.v("LIN_LIF0Nn"))
+        ' Slaves 1 to 15 are searched. A name that no slave has, such as the master's, keeps the
+        ' project's own version.
+        While (i <= 15 AndAlso r.v("LIN_Slave" & i & "_Name") <> r.v("LIN_LIF0Nn"))
             i = i + 1
         End While
 
-        GetNodeProtcolVersion = r.v("LIN_Slave" & i & "_Protocol_Version")
+        GetNodeProtcolVersion = If(i <= 15, r.v("LIN_Slave" & i & "_Protocol_Version"), r.v("LIN_Protocol_Version"))
 
     End Function
 

@@ -59,11 +59,13 @@ Partial Public Class CodeGeneration
             If (nDiv_Temp1 < 2048 Or nDiv_Temp2 < 2048) Then
                 diffTemp1 = Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * ((nDiv_Temp1) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
                 diffTemp2 = Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * ((nDiv_Temp2) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
-                ' This is the error of the current choice, taken once before both comparisons.
+                ' This is the error of the current choice. A candidate taken becomes the current
+                ' choice, so the second one must beat it.
                 diffSel = Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * ((nDivSel) + (nFDV / 32))) - sUART_Req_Baudrate_Reg)
                 If diffTemp1 < diffSel And nDiv_Temp1 < 2048 Then
                     nDivSel = nDiv_Temp1
                     nFDV = iCurFDV
+                    diffSel = diffTemp1
                 End If
                 If diffTemp2 < diffSel And nDiv_Temp2 < 2048 Then
                     nDivSel = nDiv_Temp2

@@ -80,23 +80,26 @@ Namespace LorreTec
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "#define l_u8_rd_" & sNAme & iOff & "() \"))
 
                             ' Each read takes the byte from the receive FIFO entry at the read
-                            ' index. It then advances the index and wraps it to 0 at
-                            ' _DGNSTC_RBUFF_SZ, so every call consumes one entry.
+                            ' index. Only the read of byte 7 then advances the index and wraps it
+                            ' to 0 at _DGNSTC_RBUFF_SZ, so the eight bytes of a frame come from one
+                            ' entry.
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "((Lin_DiagRxFifo[Lin_DiagRxFifoRdIdx][LIN_BYTE_OFFSET_" & sNAme & iOff & "] & \"))
                             ' With size 8 and bit offset 0 the mask is (1 << 8) - 1 = 0xFF, the
                             ' whole byte.
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "(((1U << LIN_SIGNAL_SIZE_" & sNAme & iOff & ")- 1) \"))
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "<< LIN_BIT_OFFSET_" & sNAme & iOff & ")) >> LIN_BIT_OFFSET_" & sNAme & iOff & "); \"))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "Lin_DiagRxFifoRdIdx ++ ;  \"))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "if ( Lin_DiagRxFifoRdIdx >= _DGNSTC_RBUFF_SZ ) \"))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "{ Lin_DiagRxFifoRdIdx = 0; }"))
+                            If iOff = 7 Then
+                                strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "Lin_DiagRxFifoRdIdx ++ ;  \"))
+                                strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "if ( Lin_DiagRxFifoRdIdx >= _DGNSTC_RBUFF_SZ ) \"))
+                                strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "{ Lin_DiagRxFifoRdIdx = 0; }"))
+                            End If
 
                             strLDFH.Append(System.Environment.NewLine)
 
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "#define l_u8_wr_" & sNAme & iOff & "(A) \"))
-                            ' Writes go to the transmit FIFO entry at the write index. The index
-                            ' then advances and wraps to 0 at _DGNSTC_TBUFF_SZ, so every call
-                            ' fills one entry.
+                            ' Writes go to the transmit FIFO entry at the write index. Only the
+                            ' write of byte 7 then advances the index and wraps it to 0 at
+                            ' _DGNSTC_TBUFF_SZ, so the eight bytes of a request fill one entry.
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "do {Lin_DiagTxFifo[Lin_DiagTxFifoWrIdx][LIN_BYTE_OFFSET_" & sNAme & iOff & "] = \"))
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "(Lin_DiagTxFifo[Lin_DiagTxFifoWrIdx][LIN_BYTE_OFFSET_" & sNAme & iOff & "] & \"))
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "((uint8) (~(((1U << LIN_SIGNAL_SIZE_" & sNAme & iOff & ") - 1) \"))
@@ -104,9 +107,11 @@ Namespace LorreTec
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "((((1U << LIN_SIGNAL_SIZE_" & sNAme & iOff & ") - 1) & (A)) \"))
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "<< LIN_BIT_OFFSET_" & sNAme & iOff & "); \"))
                             strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "} while(0);\"))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "Lin_DiagTxFifoWrIdx ++;\"))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "if ( Lin_DiagTxFifoWrIdx >= _DGNSTC_TBUFF_SZ ) \"))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "{ Lin_DiagTxFifoWrIdx =  0; }"))
+                            If iOff = 7 Then
+                                strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "Lin_DiagTxFifoWrIdx ++;\"))
+                                strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "if ( Lin_DiagTxFifoWrIdx >= _DGNSTC_TBUFF_SZ ) \"))
+                                strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "{ Lin_DiagTxFifoWrIdx =  0; }"))
+                            End If
                             strLDFH.Append(System.Environment.NewLine)
                             strLDFH.Append(System.Environment.NewLine)
 

@@ -83,7 +83,7 @@ Namespace LorreTec
 					strLDFH.Append(Environment.NewLine)
 					strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & "extern LIN_SYS_SIG_INFO Lin_SignalDefinition[LIN_SYS_CFG_NUM_OF_SIGS];"))
 				Else
-					strLDFH.Append(String.Format("{0,75}", vbLf & "/*" & vbTab & " extern LIN_SYS_SIG_INFO Lin_SignalDefinition[] not defined, Because */"))
+					strLDFH.Append(String.Format("{0,75}", vbLf & "/*" & vbTab & " extern LIN_SYS_SIG_INFO Lin_SignalDefinition[] not defined, Because"))
 					strLDFH.Append(String.Format("{0,75}", vbLf & "**" & vbTab & " In ECU page LIN LLD Support, Certificate driver support or */"))
 					strLDFH.Append(String.Format("{0,75}", vbLf & "/*" & vbTab & " Signal read/write functionality support not enabled.*/"))
 				End If

@@ -17,7 +17,7 @@ Partial Public Class CodeGeneration
         Dim FrmID As Integer = 0
         Dim FrmType As String = String.Empty
         Dim curr_frm_count As String = String.Empty
-        ' Keeps the project's protocol version so it can be restored once the file is written.
+        ' Keeps the project's protocol version so it can be restored at the end.
         Dim temp As Object = r.v("LIN_Protocol_Version")
         Dim sb_File As StringBuilder = New StringBuilder()
         Dim file2 As System.IO.StreamWriter = Nothing
@@ -43,6 +43,9 @@ Partial Public Class CodeGeneration
             sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "/*   This file contains the Modules for LIN cluster.It provides the details about"))
             sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "**   Schedules,Signals,Frames and its Types.*/"))
             sb_File.Append(Environment.NewLine)
+            ' The diagnostic flags start clear on every run, so those of an earlier run don't stay.
+            bF61M = False
+            bF62S = False
             If LIf0Nn_Type.Equals("Master") Then
                 sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "/*   This section defines the Schedules for LIN cluster.It provides the Schedule details"))
                 sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "**   Schedule count and Frames packed(Frame ID,Frame Type and Frame delay).*/"))
@@ -111,8 +114,7 @@ Partial Public Class CodeGeneration
                 sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "};"))
             Else
                 If cLDF.iSCHcnt > 0 Then
-                    ' The slave branch resets the diagnostic flags and then sets them only from
-                    ' the schedules. The master branch above never resets them.
+                    ' The slave branch sets the diagnostic flags only from the schedules.
                     bF61M = False
                     bF62S = False
                     For i As Integer = 0 To (cLDF.iSCHcnt - 1)
@@ -294,10 +296,11 @@ Partial Public Class CodeGeneration
                             End If
                             sb_Local_var = New StringBuilder("{" & sb_Local_var.ToString & "}")
 
-                            SRFcounter = SRFcounter \ 8
+                            SRFcounter = strIdx \ 8
 
-                            ' One zero flag for each ID in the emitted list.
-                            For iNloop_var As Integer = 0 To strIdx - 1
+                            ' One zero byte for every 8 IDs in the emitted list, started ones
+                            ' included, as the flag array is sized: 2 IDs give {0}, 8 give {0,0}.
+                            For iNloop_var As Integer = 0 To SRFcounter
                                 Lin_SltSprdcFlag = Lin_SltSprdcFlag + "0,"
                             Next
                             If Lin_SltSprdcFlag.Length > 0 Then
@@ -679,10 +682,12 @@ Partial Public Class CodeGeneration
                         End If
                     Next i
                     If ((FrmCount < iCountf) OrElse (bF61M = True) OrElse (bF62S = True)) Then
+                        ' Without regular frames the initial entry goes, and only the
+                        ' diagnostic offsets below remain: "0", or "0,8" for both.
                         If (iCountf = 1) AndAlso ((bF61M = True) OrElse (bF62S = True)) Then
-                            Lin_frminfo = "0"
+                            Lin_frminfo = String.Empty
                         ElseIf (iCountf = 2) AndAlso (bF61M = True) AndAlso (bF62S = True) Then
-                            Lin_frminfo = "0,8"
+                            Lin_frminfo = String.Empty
                         ElseIf i5 = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             strlin_frmOffset = strlin_frmOffset + Lin_frminfo
@@ -908,6 +913,8 @@ Partial Public Class CodeGeneration
                     Exit For
                 End If
             Next
+            ' No match takes the first node, as FindActiveNode does.
+            If iNode = cLDF.iNODcnt Then iNode = 0
             Dim sGlobalVar As String = String.Empty
             Dim sCurNode As String
             Dim sSig As String
@@ -1367,11 +1374,6 @@ Partial Public Class CodeGeneration
             Dim sFileResult As String = filePath & "LIN_LDF.c"
             file2 = New System.IO.StreamWriter(sFileResult)
             file2.Write(sb_File.ToString())
-            ' Puts back the saved version under the same condition as the swap at the top. The two
-            ' conditions must be kept identical.
-            If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then
-                r.v("LIN_Protocol_Version") = temp
-            End If
             Return True
         Catch err As Exception
             Throw New IOException("IO ERROR LIN_LDF.c", err)
@@ -1379,6 +1381,11 @@ Partial Public Class CodeGeneration
             ' Closing here flushes the text to disk and runs on failure too.
             If file2 IsNot Nothing Then
                 file2.Close()
+            End If
+            ' Puts back the saved version under the same condition as the swap at the top, on
+            ' failure too. The two conditions must be kept identical.
+            If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then
+                r.v("LIN_Protocol_Version") = temp
             End If
         End Try
     End Function

@@ -306,16 +306,16 @@ Partial Public Class CodeGeneration
         Print(c_s, NewLine & "")
 
         ' LIN_Speed is in kbit/s. Gamstl is the bit rate in bit/s for both baud-rate paths, e.g.
-        ' 19.2 gives 19200.
+        ' 19.2 gives 19200. Val reads the text after a comma is swapped for a dot, so "19.2" and
+        ' "19,2" give the same on any culture.
         Gamstl = 0
-        If (r.v("LIN_Speed") >= 4.8 And r.v("LIN_Speed") <= 20) Then
-            Gamstl = CInt(r.v("LIN_Speed") * 1000)
+        If (Val(Replace(r.v("LIN_Speed"), ",", ".")) >= 4.8 And Val(Replace(r.v("LIN_Speed"), ",", ".")) <= 20) Then
+            Gamstl = CInt(Val(Replace(r.v("LIN_Speed"), ",", ".")) * 1000)
         Else
-            ' Outside 4.8 to 20 the value goes through text. The dot becomes a comma and Val stops
-            ' at the comma, so only the whole part survives: 2.4 gives 2000. A speed of 0 leaves
-            ' Gamstl at 0, and the TLE9832 search divides by it.
+            ' Outside 4.8 to 20 the value goes through text as well: 2.4 gives 2400. A speed of 0
+            ' leaves Gamstl at 0, and the TLE9832 search divides by it.
             Errout = CStr(r.v("LIN_Speed"))
-            Errout = Replace(Errout, ".", ",")
+            Errout = Replace(Errout, ",", ".")
             Gamstl = CInt(Val(Errout) * 1000)
         End If
 

@@ -304,8 +304,11 @@ NxtSig:
                         For iF_Renamed = 0 To lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_FltStCnt") - 1
                             If FltListe(iF_Renamed) <> "" Then FaultSig_Renamed = FaultSig_Renamed & FltListe(iF_Renamed) & ","
                         Next
-                        FaultSig_Renamed = Left(Trim(FaultSig_Renamed), Len(Trim(FaultSig_Renamed)) - 1)
-                        PrintLine(MyFN_Renamed, FormatText(8, "", "", "fault_state_signals = " & FaultSig_Renamed & ";", 100))
+                        ' No line is written when no named signal is left.
+                        If Len(FaultSig_Renamed) Then
+                            FaultSig_Renamed = Left(Trim(FaultSig_Renamed), Len(Trim(FaultSig_Renamed)) - 1)
+                            PrintLine(MyFN_Renamed, FormatText(8, "", "", "fault_state_signals = " & FaultSig_Renamed & ";", 100))
+                        End If
                     Else
                         If lArrayTemp("LIN_Slave" & CStr(iC_Renamed) & "_FltSt") = "" Then
                             PrintLine(MyFN_Renamed, FormatText(8, "", "", "/*fault_state_signals: not configured in GUI*/", 100))

@@ -72,8 +72,8 @@ Namespace LorreTec
             ProtocolVersionOld = r.v("LIN_Protocol_Version")
             Try
                 ' When the selected node is not Slave0, its own protocol version temporarily
-                ' replaces LIN_Protocol_Version. The old value is put back only after the file is
-                ' written, so an exception before that leaves the node's version in r.
+                ' replaces LIN_Protocol_Version. The old value is put back in Finally, on failure
+                ' too.
                 If (r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name")) Then
                     ProtocolVersionOld = r.v("LIN_Protocol_Version")
                     r.v("LIN_Protocol_Version") = GetNodeProtcolVersion(r)
@@ -84,14 +84,15 @@ Namespace LorreTec
                 Dim iNodeCounter As Integer = 0
                 Dim bfound As Boolean = False
                 Dim bFrmGotSignal As Boolean
-                ' A matching node leaves iNodeCounter at its index. If no name matches, the
-                ' counter ends at iNODcnt.
+                ' A matching node leaves iNodeCounter at its index. If no name matches, the first
+                ' node is taken, as FindActiveNode does.
                 For iNodeCounter = 0 To cLDF.iNODcnt - 1
                     If (LCase(cLDF.Nodes(iNodeCounter).Name) = LCase(r.v("LIN_LIf0Nn"))) Then
                         bfound = True
                         Exit For
                     End If
                 Next
+                If Not bfound Then iNodeCounter = 0
                 Dim asignalcounter As Integer = 0
 
                 ' Counts the signals this node publishes or subscribes to through unconditional
@@ -172,15 +173,14 @@ Namespace LorreTec
                 str.Append(String.Format("{0,75}", vbLf & "/*" & Space(3) & "@def LIN_SYS_CFG_BAUD |"))
                 str.Append(String.Format("{0,75}", vbLf & "**" & Space(3) & "Baud rate defined by application in LDF file.*/"))
                 ' Speeds from 4.8 to 20 are read as kbit/s and scaled. For example, "19.2" becomes
-                ' 19200.0.
-                If (Single.Parse(r.v("LIN_Speed").ToString) >= 4.8 And Single.Parse(r.v("LIN_Speed").ToString) <= 20) Then
-                    dLIN_Speed = Double.Parse(r.v("LIN_Speed").ToString)
+                ' 19200.0. The text is read with the dot as decimal point on any culture.
+                If (Single.Parse(r.v("LIN_Speed").ToString, Globalization.CultureInfo.InvariantCulture) >= 4.8 And Single.Parse(r.v("LIN_Speed").ToString, Globalization.CultureInfo.InvariantCulture) <= 20) Then
+                    dLIN_Speed = Double.Parse(r.v("LIN_Speed").ToString, Globalization.CultureInfo.InvariantCulture)
                     dLIN_Speed = dLIN_Speed * 1000
                 Else
-                    ' Other values are parsed after the decimal point is swapped for a comma.
-                    ' Double.Parse reads this with the current culture, so the result depends on
-                    ' the machine's regional settings.
-                    dLIN_Speed = Double.Parse(r.v("LIN_Speed").ToString.Replace("."c, ","c))
+                    ' Other values, and a speed written with a decimal comma, are kbit/s as well.
+                    ' The comma is swapped for a dot first, so "2.4" and "2,4" both give 2400.0.
+                    dLIN_Speed = Double.Parse(r.v("LIN_Speed").ToString.Replace(","c, "."c), Globalization.CultureInfo.InvariantCulture) * 1000
                 End If
                 ' Truncated, not rounded. For example, 10.4166 kbit/s gives 10416.
                 str.Append(String.Format("{0,75}", vbLf & vbTab & "#define LIN_SYS_CFG_BAUD " & " " & CInt(Math.Truncate(dLIN_Speed))))
@@ -227,7 +227,7 @@ Namespace LorreTec
                                     bFrmGotSignal = True
                                 End If
                             Next
-                            If (cLDF.Frames(Cnt).Pub.Equals(cLDF.Nodes(iNode)) Or bFrmGotSignal) Then
+                            If (cLDF.Frames(Cnt).Pub.Equals(cLDF.Nodes(iNode).Name) Or bFrmGotSignal) Then
                                 iTotFrmLen = iTotFrmLen + cLDF.Frames(Cnt).Size
                             End If
                         End If
@@ -291,15 +291,15 @@ Namespace LorreTec
                 ' success and failure.
                 sw = New StreamWriter(ofilename)
                 sw.Write(str.ToString)
-                If (r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name")) Then
-                    r.v("LIN_Protocol_Version") = ProtocolVersionOld
-                End If
                 Return True
             Catch ex As Exception
                 Throw New IOException("IO ERROR LIN_LDF.h", ex)
             Finally
                 If (sw IsNot Nothing) Then
                     sw.Close()
+                End If
+                If (r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name")) Then
+                    r.v("LIN_Protocol_Version") = ProtocolVersionOld
                 End If
             End Try
         End Function
