@@ -94,9 +94,9 @@ Partial Public Class LIN_Configuration
                         USERMESSAGE(Message_Name_WhiteSpaces)
                     End If
                 Case "txtID"
-                    ' Accepts decimal IDs 0..59 only. An ID already used by another frame is
-                    ' rejected and nothing is stored.
-                    If Extension.IsInputFormatOK(Trim(vin), "D", "Frame ID", 0, 59) Then
+                    ' Accepts IDs 0..59, decimal or 0x hex; the check rewrites vin as decimal
+                    ' text. An ID already used by another frame is rejected and nothing is stored.
+                    If Extension.IsInputFormatOK(vin, "D", "Frame ID", 0, 59) Then
                         If ChkIfFIDExist(CInt(Trim(vin))) = False Then
                             v(frmLIN_Config & Frame_Index & "_FID") = Microsoft.VisualBasic.Trim(vin)
 

@@ -81,7 +81,7 @@ Partial Public Class LIN_Configuration
                     SchCnt = CInt(v("LIST_SCH3_INDEX") + 1)
                     With lstSchd
                         lstSchdIndex = .SelectedIndex
-                        .Items.Remove(.Items(lstSchdIndex))
+                        .Items.RemoveAt(lstSchdIndex)
                         UpdateSCHFrms(SchCnt, lstSchdIndex, 0)
                         ' If the last item was removed, select the new last item. Otherwise
                         ' restore the remembered LIST_SCH2_INDEX.
@@ -142,7 +142,7 @@ Partial Public Class LIN_Configuration
                 If v("LIN_ScheduleList_EXIST") Then
                     Dim lstSLstIndex As Integer
                     lstSLstIndex = lstSLst.SelectedIndex
-                    lstSLst.Items.Remove(lstSLst.Items(lstSLstIndex))
+                    lstSLst.Items.RemoveAt(lstSLstIndex)
                     ' Must run before LIN_SCHCnt is decremented, because RemoveSchedule uses it as
                     ' the last occupied slot.
                     RemoveSchedule(lstSLstIndex + 1)

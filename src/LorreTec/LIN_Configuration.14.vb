@@ -164,7 +164,7 @@ Partial Public Class LIN_Configuration
         Dim sigARR As Object
         If v("LIN_Frame" & FrmIndex & "_SigCnt") Then
             sigARR = SplitForHash(v("LIN_Frame" & FrmIndex & "_Signal"))
-            For sigStep = 0 To v("LIN_Frame" & FrmIndex & "_SigCnt")
+            For sigStep = 0 To v("LIN_Frame" & FrmIndex & "_SigCnt") - 1
                 SigName = sigARR(sigStep)
                 For tmp = 1 To v("LIN_SigCnt")
                     If v("LIN_Sig" & tmp & "_Name") = SigName Then
@@ -230,7 +230,8 @@ Partial Public Class LIN_Configuration
     'Update the full schedule list for a event triggered fram change 5.3
     Public Sub UpdateScheduleCollisionResolver(ByVal ListFrameKey As Integer)
         Const temsg As String = "Only 60 schedules can be configured using this tool."
-        If v("LIN_SCHCnt") < 60 Then
+        ' The schedule rebuilt here already exists, so 60 schedules are no reason to refuse.
+        If v("LIN_SCHCnt") <= 60 Then
             If v("LIN_Frame" & ListFrameKey & "_FTyp").ToString = "Event_Triggered" Then
                 Dim Prefix As String = "LIN_SCH"
                 Dim fSchINdex As Integer
@@ -269,7 +270,8 @@ Partial Public Class LIN_Configuration
     Public Sub UpdateScheduleCollisionResolverName(ByVal ListFrameKey As Integer, ByVal ClsnRslvrName As String)
         Dim fSchINdex As Integer
         Dim Prefix As String = "LIN_SCH"
-        If v("LIN_SCHCnt") < 60 Then
+        ' Only an existing schedule is renamed, so 60 schedules are no reason to refuse.
+        If v("LIN_SCHCnt") <= 60 Then
             If v("LIN_Frame" & ListFrameKey & "_FTyp").ToString = "Event_Triggered" Then
                 For SchCnt As Integer = 1 To v("LIN_SCHCnt")
                     If v(Prefix & SchCnt & "_Name") = ClsnRslvrName Then fSchINdex = SchCnt

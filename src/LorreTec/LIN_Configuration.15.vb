@@ -39,7 +39,9 @@ Partial Public Class LIN_Configuration
                     If v("LIN_SCH" & t1 & "_FCnt") Then
                         ' Schedule lists keep each name wrapped in "#", e.g. "#F1##F2#". Replacing
                         ' "#F1#" with "" leaves "#F2#", so the delimiters stay consistent.
-                        If InStr(v("LIN_SCH" & t1 & "_Frms"), "#" & v("LIN_Frame" & Frm & "_Name") & "#") <> 0 And InStr(v("LIN_SCH" & t1 & "_Frms"), "#" & UnCdFrmNm & "#") <> 0 Then
+                        ' An FID that matches no frame leaves UnCdFrmNm empty, and "##" would match
+                        ' any schedule with two frames, so it removes nothing.
+                        If UnCdFrmNm <> "" And InStr(v("LIN_SCH" & t1 & "_Frms"), "#" & v("LIN_Frame" & Frm & "_Name") & "#") <> 0 And InStr(v("LIN_SCH" & t1 & "_Frms"), "#" & UnCdFrmNm & "#") <> 0 Then
                             v("LIN_SCH" & t1 & "_Frms") = Replace(v("LIN_SCH" & t1 & "_Frms"), "#" & v("LIN_Frame" & Frm & "_Name") & "#", "")
                             ' _FCnt is kept equal to the number of names left in _Frms.
                             v("LIN_SCH" & t1 & "_FCnt") = v("LIN_SCH" & t1 & "_FCnt") - 1
@@ -356,6 +358,8 @@ ErrorHandler:
         Dim respErr As String
 
         v("RespErrBitLocIsSet") = False
+        ' Cleared as well, so that a blank result leaves no frame reference from an earlier call.
+        v("RespErrInfo") = False
         If v("Frame_Cnt") Then
             For slv = 1 To v("Node_Cnt") - 1
                 If v("LIN_LIF0Nn") = v("LIN_Slave" & slv & "_Name") Then
@@ -389,9 +393,9 @@ ErrorHandler:
                 If v("LIN_NodeList_EXIST") Then
                     SlvCntn = v("LIST_ATT3_INDEX") + 1
                     SlvSig = lstSigLst.SelectedIndex
-                    ' A signal counts as present when its name occurs anywhere in the stored
-                    ' fault-state string.
-                    If InStr(v(slaveNm & SlvCntn & "_FltSt"), lstSigLst.Items.Item(SlvSig)) Then
+                    ' A signal counts as present when its "#"-wrapped name occurs in the stored
+                    ' fault-state string, so "Sig" is not found inside "#Signal1#".
+                    If InStr(v(slaveNm & SlvCntn & "_FltSt"), "#" & lstSigLst.Items.Item(SlvSig) & "#") Then
                         USERMESSAGE("The signal already exist. Please enter a different signal.")
                     Else
                         With lstFltSt

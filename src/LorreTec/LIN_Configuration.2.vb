@@ -40,6 +40,8 @@ Partial Public Class LIN_Configuration
                 UpdateVarsforLDF(CType(Me.Owner, frmLinAppTool).pControl.r)
             Else
                 MessageBox.Show("LDF Loading Unsuccessful !", "Lin Description File")
+                ' The LDF loaded before stays in use, so its name is kept.
+                Me.txtLldf.Text = CStr(CType(Me.Owner, frmLinAppTool).pControl.r.v("LIN_USR_LDF_File"))
             End If
 
         End If

@@ -164,7 +164,10 @@ Partial Public Class LIN_Configuration
                     xmin = 0
                     xmax = 65534
                     If IsInputFormatOK(vin, temp, tmp, xmin, xmax) Then
-                        If v("LIN_FrameList_EXIST") Then
+                        ' Transfer times are multiples of the base, so a base of 0 is refused.
+                        If CType(vin, Double) = 0 Then
+                            USERMESSAGE("The value of Master Time Base must be greater than 0")
+                        ElseIf v("LIN_FrameList_EXIST") Then
                             dValue = CType(vin, Double)
                             iValue = v("Frame_Cnt")
                             For iDefaultFrame = 1 To v("Frame_Cnt")

@@ -33,6 +33,13 @@ Partial Public Class LIN_Configuration
 								' A value that held the old name follows the rename, so it keeps
 								' pointing at this node.
 								If v("LIN_LIf0Nn").ToString = oldstring Then v("LIN_LIf0Nn") = vin.ToString
+								' Signals and frames this node publishes follow the rename too.
+								For i = 1 To Int32.Parse(v("LIN_SigCnt").ToString)
+									If v("LIN_Sig" & i & "_Pub") = oldstring Then v("LIN_Sig" & i & "_Pub") = vin.ToString
+								Next
+								For i = 1 To Int32.Parse(v("Frame_Cnt").ToString)
+									If v("LIN_Frame" & i & "_Pub") = oldstring Then v("LIN_Frame" & i & "_Pub") = vin.ToString
+								Next
 							Else
 								USERMESSAGE("Name already exists for other node. Enter a different name.")
 							End If
@@ -322,9 +329,9 @@ Partial Public Class LIN_Configuration
 			
 			Dim tmp As Object = Nothing
 			OnShowPageNode("", "Node", tmp)
-			
-			bBlockEvents = False
 		End If
+		
+		bBlockEvents = False
 	End Sub
 	
 	Private Sub tabLDF_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabLDF.SelectedIndexChanged

@@ -23,7 +23,8 @@ Namespace LorreTec
             Dim Count As Integer
             'END
 
-            If bBlockEvents Then
+            ' With no node selected there is nothing to delete.
+            If bBlockEvents Or lstLnslvs.SelectedIndex = -1 Then
                 Exit Sub
             End If
 
@@ -116,7 +117,7 @@ Namespace LorreTec
                 v.Item("Node_Cnt") = Integer.Parse(v.Item("Node_Cnt").ToString) - 1
             End If
 
-            ' If the list was already empty, neither branch runs and -1 is stored here.
+            ' When the last node was deleted, -1 is stored here.
             v.Item("LIST_NODE_INDEX") = lstLnslvs.SelectedIndex
             dummy = Nothing
             ' The refresh runs while bBlockEvents is still True, so control changes it causes are

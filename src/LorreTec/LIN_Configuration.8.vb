@@ -16,7 +16,7 @@ Partial Public Class LIN_Configuration
         bBlockEvents = True
         ' Controlname selects which field changed and vin carries its new value. After the change
         ' is applied, the whole signal page is refilled from v for the selected signal.
-        Dim i As Integer = 0
+        Dim i As Integer = -1
         Dim CheckArr(0 To 15) As CheckBox
 
         Dim expStart As Object = """"
@@ -392,6 +392,8 @@ Partial Public Class LIN_Configuration
                                             tmpStr = Strings.Right(tmpStr, Len(vin) - 1)
 
                                             rv1 = SplitArray(tmpStr, ",")
+                                            ' Braces without any number, such as {}, give no entries.
+                                            If rv1 Is Nothing Then rv1 = New Integer() {}
 
                                             For index = LBound(rv1) To UBound(rv1)
 
@@ -428,8 +430,10 @@ Partial Public Class LIN_Configuration
 
                                 If Not k Is Nothing Then
                                     ' One entry is taken per byte of the signal size. For example,
-                                    ' size 16 stores the first two entries and ignores the rest.
+                                    ' size 16 stores the first two entries and ignores the rest;
+                                    ' missing entries are stored as 0, so {5} stores "5,0".
                                     ByteNo = v(SignalListType & SignalCnt & "_Size") / 8
+                                    ReDim Preserve k(ByteNo - 1)
                                     ValueStr = ""
                                     For index = 0 To ByteNo - 1
 
@@ -821,7 +825,7 @@ Partial Public Class LIN_Configuration
                     If v(SignalListType & SignalCnt & "_Pub").ToString() = cboLspub.Items(index).ToString() Then
                         cboLspub.SelectedIndex = index
                         ' i records the publisher's node index for the subscriber checkboxes
-                        ' below. It stays 0 if no node matches.
+                        ' below. It stays -1 if no node matches.
                         i = index
                     End If
                 Next index

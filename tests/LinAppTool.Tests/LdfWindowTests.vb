@@ -153,10 +153,19 @@ Public Class LdfWindowTests
         Pick("cboLspub", "Slave1")
         Run(Sub() Ctl(Of CheckBox)(w, "chk2").Checked = True)
         Assert.Equal("Speed|0|8|200|Slave1|True", String.Join("|", {"Name", "Type", "Size", "ByteVal", "Pub", "Sub2"}.Select(Function(k) V("LIN_Sig1_" & k))))
+        ' A renamed node stays the publisher of its signals.
+        ShowTab("Node")
+        Pick("lstLnslvs", "Slave1")
+        Enter("txtLnode", "Door", "Node_TextBox_keyPres")
+        Assert.Equal("Door", V("LIN_Sig1_Pub"))
+        ShowTab("Signal")
         Run(Sub() Ctl(Of RadioButton)(w, "optLssigBA").Checked = True)
         Pick("cboLssigsize", "16")
         Enter("txtLsint", "{7,9}", "Signal_TextBox_keyPres")
         Assert.Equal("1|16|7,9", V("LIN_Sig1_Type") & "|" & V("LIN_Sig1_Size") & "|" & V("LIN_Sig1_ByteVal"))
+        ' Missing entries are 0.
+        Enter("txtLsint", "{5}", "Signal_TextBox_keyPres")
+        Assert.Equal("5,0", V("LIN_Sig1_ByteVal"))
         ' A rejected entry leaves the window taking the next one.
         Assert.Equal({"Value should be less than 256"}, Enter("txtLsint", "{300,1}", "Signal_TextBox_keyPres"))
         Enter("txtLsint", "{1,2}", "Signal_TextBox_keyPres")
@@ -188,6 +197,37 @@ Public Class LdfWindowTests
     End Sub
 
     <Fact>
+    Public Sub FaultStateTakesASignalNamedLikePartOfAnother()
+        BuildCluster()
+        Pick("lstLssiglst", "Signal2")
+        Enter("txtLssigname", "Signal", "Signal_TextBox_keyPres")
+        ShowTab("Attributes")
+        Pick("lstNodeLst", "Slave1")
+        Pick("lstSigLst", "Signal1")
+        Click("btnFltStAdd")
+        Pick("lstSigLst", "Signal")
+        Assert.Empty(Click("btnFltStAdd"))
+        Assert.Equal("#Signal1##Signal#|2", V("LIN_Slave1_FltSt") & "|" & V("LIN_Slave1_FltStCnt"))
+    End Sub
+
+    <Fact>
+    Public Sub ClearedResponseErrorSignalClearsItsFrame()
+        BuildCluster()
+        ShowTab("Frame")
+        Click("btnFrmAdd")
+        Enter("txtID", "16", "Frame_TextBox_keyPres")
+        Pick("lstSignal", "Signal2")
+        Click("btnSignalAdd")
+        SetV("LIN_LIf0Nn", "Slave1")
+        ShowTab("Attributes")
+        Pick("lstNodeLst", "Slave1")
+        Pick("cboRspErr", "Signal2")
+        Assert.Equal("16", V("LIN_LIf0REF"))
+        Pick("cboRspErr", "")
+        Assert.Equal("0", V("LIN_LIf0REF"))
+    End Sub
+
+    <Fact>
     Public Sub FrameTabBuildsFramesOfEachType()
         BuildCluster()
         ShowTab("Frame")
@@ -198,12 +238,18 @@ Public Class LdfWindowTests
         Assert.Equal("1", V("LIN_Frame1_Size"))
         Enter("txtID", "50", "Frame_TextBox_keyPres")
         Assert.Equal("7", V("LIN_Frame1_Size"))
-        Enter("txtID", "16", "Frame_TextBox_keyPres")
+        ' An ID in hex is taken too.
+        Enter("txtID", "0x10", "Frame_TextBox_keyPres")
         Enter("txt_msgid", "0x0020", "Frame_TextBox_keyPres")
         Pick("cbo_size", CShort(4))
         Enter("txtMinft", "20", "Frame_TextBox_keyPres")
         Enter("txtMaxft", "50", "Frame_TextBox_keyPres")
+        ' After an error the page still takes the next edit.
+        Assert.Equal({"Error - Frame"}, Enter("txtMinft", "40000", "Frame_TextBox_keyPres"))
         Assert.Equal({LIN_Configuration.TIMEBASE_ERROR}, Enter("txtMinft", "12", "Frame_TextBox_keyPres"))
+        ' A master time base of 0 is refused while frames exist.
+        Assert.Equal({"The value of Master Time Base must be greater than 0"}, Enter("txtLMtb", "0", "General_TextBox_keyPres"))
+        Assert.Equal("5", V("LIN_M_TBase"))
         Pick("lstSignal", "Signal1")
         Click("btnSignalAdd")
         Assert.Equal("Status|16|32|3|20|50|#Signal1#|1", String.Join("|", {"Name", "FID", "MID", "Size", "MinT", "MaxT", "Signal", "SigCnt"}.
@@ -250,8 +296,41 @@ Public Class LdfWindowTests
         Click("btnSchdAdd")
         ShowTab("Frame")
         Pick("lstFrmList", "Frame1")
+        ' Declined: the type stays and the page takes the next edit.
+        Answer = 1
+        Try
+            Assert.Equal({LIN_Configuration.FRAME_UNCD2EVNT}, Pick("cboFrmType", "Sporadic"))
+        Finally
+            Answer = 0
+        End Try
+        Enter("txtFrameName", "Status", "Frame_TextBox_keyPres")
+        Assert.Equal("Unconditional|Status", V("LIN_Frame1_FTyp") & "|" & V("LIN_Frame1_Name"))
         Assert.Equal({LIN_Configuration.FRAME_UNCD2EVNT}, Pick("cboFrmType", "Sporadic"))
         Assert.Equal("Sporadic|1", V("LIN_Frame1_FTyp") & "|" & V("LIN_Frame1_FIDs"))
+    End Sub
+
+    <Fact>
+    Public Sub LinkedIdThatMatchesNoFrameKeepsTheSchedule()
+        BuildCluster()
+        ShowTab("Frame")
+        Click("btnFrmAdd")
+        Click("btnFrmAdd")
+        Click("btnFrmAdd")
+        ' Frame3 becomes sporadic over Frame1's ID 0, and is scheduled with Frame2.
+        Pick("lstFrmList", "Frame3")
+        Pick("cboFrmType", "Sporadic")
+        ShowTab("Schedule")
+        Click("btnSLAdd")
+        Pick("lstFrmLst", "Frame2")
+        Click("btnSchdAdd")
+        Pick("lstFrmLst", "Frame3")
+        Click("btnSchdAdd")
+        ShowTab("Frame")
+        Pick("lstFrmList", "Frame1")
+        Enter("txtID", "5", "Frame_TextBox_keyPres")
+        Pick("lstFrmList", "Frame3")
+        Assert.Equal({LIN_Configuration.FRAME_NOTAVALIDFID4SPRD}, Enter("txtEvtSPRDid", "9", "Frame_TextBox_keyPres"))
+        Assert.Equal("#Frame2##Frame3#|2", V("LIN_SCH1_Frms") & "|" & V("LIN_SCH1_FCnt"))
     End Sub
 
     <Fact>
@@ -272,6 +351,14 @@ Public Class LdfWindowTests
         Pick("lstSchd", "Frame1")
         Click("btnSchdDel")
         Assert.Equal("#Frame2#|1", V("LIN_SCH2_Frms") & "|" & V("LIN_SCH2_FCnt"))
+        ' A frame twice: deleting the later one (selected after the add) keeps list and data alike.
+        Pick("lstFrmLst", "Frame1")
+        Click("btnSchdAdd")
+        Pick("lstFrmLst", "Frame2")
+        Click("btnSchdAdd")
+        Click("btnSchdDel")
+        Assert.Equal("#Frame2##Frame1#|2", V("LIN_SCH2_Frms") & "|" & V("LIN_SCH2_FCnt"))
+        Assert.Equal({"Frame2", "Frame1"}, Ctl(Of ListBox)(w, "lstSchd").Items.Cast(Of Object)())
         Pick("lstSLst", "Normal")
         Click("btnSLDel")
         Assert.Equal("1", V("LIN_SCHCnt"))

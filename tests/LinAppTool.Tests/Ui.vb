@@ -31,9 +31,13 @@ Public Module Ui
         Return CType(Member(form, name), T)
     End Function
 
+    ''' <summary>Which button Run presses in a message box that has it: 0 OK or Yes, 1 No.</summary>
+    Public Answer As Integer
+
     ''' <summary>
-    ''' Runs action. Every message box that opens meanwhile is answered with its first button (OK,
-    ''' Yes) and its text is returned; every file dialog is given the next of fileNames.
+    ''' Runs action. Every message box that opens meanwhile is answered with its button Answer (the
+    ''' first when it has no such button) and its text is returned; every file dialog is given the
+    ''' next of fileNames.
     ''' </summary>
     Public Function Run(ByVal action As Action, ParamArray fileNames() As String) As List(Of String)
         Dim said As New List(Of String)
@@ -46,7 +50,8 @@ Public Module Ui
                     Select Case f.GetType().Name
                         Case "MessageBoxForm"
                             said.Add(CStr(Member(f, "msgbox_text")))
-                            CType(Member(f, "buttons"), Button())(0).PerformClick()
+                            Dim buttons = CType(Member(f, "buttons"), Button())
+                            Call If(buttons(Answer), buttons(0)).PerformClick()
                         Case "DialogForm"
                             Dim d = Member(f, "owner")
                             CType(Member(d, "fileNameComboBox"), ComboBox).Text = If(names.Count > 0, names.Dequeue(), "")
