@@ -1,7 +1,5 @@
-Imports System.Drawing
 Imports System.Runtime.InteropServices
 Imports System.Text
-Imports System.Windows.Forms
 
 Namespace LorreTec
 	Partial Public Class CodeGeneration

@@ -1,4 +1,3 @@
-Imports System
 Imports System.Math
 Namespace LorreTec
 Partial Public Class CodeGeneration

@@ -1,6 +1,5 @@
 Imports System.Text
 Imports System.IO
-Imports LinAppTool.LorreTec
 
 Namespace LorreTec
 Partial Public Class CodeGeneration

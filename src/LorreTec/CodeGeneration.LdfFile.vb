@@ -1,5 +1,3 @@
-Imports LinAppTool.LINDataTypes
-
 Namespace LorreTec
     Partial Public Class CodeGeneration
         Public Function LINGenerateLDF(ByVal r As ProjectData) As Boolean

@@ -1,5 +1,4 @@
 Imports System.Text
-Imports LinAppTool.FileOperations
 
 Namespace LorreTec
 Partial Public Class CodeGeneration

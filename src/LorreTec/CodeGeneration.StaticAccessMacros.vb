@@ -1,5 +1,4 @@
 Imports System.Text
-Imports LinAppTool.LINTool
 
 Namespace LorreTec
     Partial Public Class CodeGeneration
