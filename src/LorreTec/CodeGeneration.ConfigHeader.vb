@@ -49,7 +49,7 @@ Partial Public Class CodeGeneration
             ' The project value itself is replaced with the node's version. The banner line, the
             ' LIN_V_2_x choice and the _TP_BUFF_SIZE test therefore all see the node's version. It
             ' stays replaced until the restore near the end.
-            r.v("LIN_Protocol_Version") = GetNodeProtcolVersion(r)
+            r.v("LIN_Protocol_Version") = GetNodeProtocolVersion(r)
         End If
 
         ' FreeFile gives the next unused file number. It stays bound to the output file until

@@ -32,23 +32,23 @@ Partial Public Class CodeGeneration
     ''' </summary>
     Public Shared Function Update_Parity(ByVal Value_str As String) As String
         Dim Val_arr(8) As Integer
-        Dim Value0x3C As Integer
+        Dim idValue As Integer
         Dim Loop_i As Integer
-        Value0x3C = Val(Replace(Value_str, "0x", "&H"))
+        idValue = Val(Replace(Value_str, "0x", "&H"))
         For Loop_i = 0 To 7
-            If ((Value0x3C) And (2 ^ Loop_i)) Then
+            If ((idValue) And (2 ^ Loop_i)) Then
                 Val_arr(Loop_i) = 1
             Else
                 Val_arr(Loop_i) = 0
             End If
         Next
         If (Val_arr(0) Xor Val_arr(1) Xor Val_arr(2) Xor Val_arr(4)) Then
-            Value0x3C = Value0x3C + 64  'result of powerof(2,6)
+            idValue = idValue + 64  'result of powerof(2,6)
         End If
         If (Val_arr(1) Xor Val_arr(3) Xor Val_arr(4) Xor Val_arr(5)) = 0 Then
-            Value0x3C = Value0x3C + 128
+            idValue = idValue + 128
         End If
-        Update_Parity = FormatTextOutput(Value0x3C, "H2")
+        Update_Parity = FormatTextOutput(idValue, "H2")
     End Function
 
     ''' <summary>
@@ -56,16 +56,16 @@ Partial Public Class CodeGeneration
     ''' Frames(0..CFRMcnt-1) in CfgFrame order. A name that isn't found leaves slot j unchanged.
     ''' </summary>
     Public Sub SortFrames(ByVal InterfaceNodeName As String)
-        Dim DummyTempFrame As Frame
+        Dim movedFrame As Frame
         For i As Integer = 0 To cLDF.iNAnodCnt - 1
             If LCase(cLDF.NodeAttributes(i).Name) = LCase(InterfaceNodeName) Then
                 For j As Integer = 0 To cLDF.NodeAttributes(i).CFRMcnt - 1
                     ' The search starts at j, so frames already placed are not moved again.
                     For k As Integer = j To cLDF.iFRMcnt - 1
                         If Not (LCase(cLDF.NodeAttributes(i).CfgFrame(j)) <> LCase(cLDF.Frames(k).Name)) Then
-                            DummyTempFrame = cLDF.Frames(k)
+                            movedFrame = cLDF.Frames(k)
                             cLDF.Frames(k) = cLDF.Frames(j)
-                            cLDF.Frames(j) = DummyTempFrame
+                            cLDF.Frames(j) = movedFrame
                             Exit For
                         End If
                     Next k
@@ -261,7 +261,7 @@ Partial Public Class CodeGeneration
     End Function
 
     ' to be consistent with ML DataProvider but not lib
-    Public Shared Function GetNodeProtcolVersion(ByVal r As ProjectData)
+    Public Shared Function GetNodeProtocolVersion(ByVal r As ProjectData)
         Dim i As Integer = 1
 
         ' Slaves 1 to 15 are searched. A name that no slave has, such as the master's, keeps the
@@ -270,7 +270,7 @@ Partial Public Class CodeGeneration
             i = i + 1
         End While
 
-        GetNodeProtcolVersion = If(i <= 15, r.v("LIN_Slave" & i & "_Protocol_Version"), r.v("LIN_Protocol_Version"))
+        GetNodeProtocolVersion = If(i <= 15, r.v("LIN_Slave" & i & "_Protocol_Version"), r.v("LIN_Protocol_Version"))
 
     End Function
 

@@ -25,7 +25,7 @@ Partial Public Class CodeGeneration
             ' this file. Every later "2.0"/"2.1" test sees that substituted value.
             If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then
                 temp = r.v("LIN_Protocol_Version")
-                r.v("LIN_Protocol_Version") = GetNodeProtcolVersion(r)
+                r.v("LIN_Protocol_Version") = GetNodeProtocolVersion(r)
             End If
             sb_File.Append(String.Format("{0,78}", "/*".PadRight(78, "*")))
             sb_File.Append(String.Format("{0,75}", ControlChars.Lf & "**   File       :  LIN_LDF.c"))

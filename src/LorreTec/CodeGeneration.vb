@@ -75,7 +75,7 @@ Namespace LorreTec
                 ' too.
                 If (r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name")) Then
                     ProtocolVersionOld = r.v("LIN_Protocol_Version")
-                    r.v("LIN_Protocol_Version") = GetNodeProtcolVersion(r)
+                    r.v("LIN_Protocol_Version") = GetNodeProtocolVersion(r)
                 End If
                 '--declaration and initialiaztion for signals
                 LIN_SYS_CFG_NUM_OF_SIGS_INode = 0
