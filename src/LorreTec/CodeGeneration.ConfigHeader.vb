@@ -38,14 +38,14 @@ Partial Public Class CodeGeneration
         Dim Pseg As Integer
         Dim BGvalue As Integer
 
-        Dim bcn As Object
+        Dim ProtocolVersionOld As Object
         ' The project's own protocol version, kept so the value overwritten below can be written
         ' back after the file is generated.
-        bcn = CType(r.v("LIN_Protocol_Version"), Object)
+        ProtocolVersionOld = r.v("LIN_Protocol_Version")
         ' Any logical node name that differs from Slave0's name takes this path, an empty name
         ' included.
         If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then            'Conditions to check cfg is generated for master
-            bcn = CType(r.v("LIN_Protocol_Version"), Object)
+            ProtocolVersionOld = r.v("LIN_Protocol_Version")
             ' The project value itself is replaced with the node's version. The banner line, the
             ' LIN_V_2_x choice and the _TP_BUFF_SIZE test therefore all see the node's version. It
             ' stays replaced until the restore near the end.
@@ -733,7 +733,7 @@ Partial Public Class CodeGeneration
         ' Same condition as at the top, so the saved version goes back only when it was replaced.
         ' The restore runs only when generation reaches this point.
         If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then
-            r.v("LIN_Protocol_Version") = bcn
+            r.v("LIN_Protocol_Version") = ProtocolVersionOld
         End If
         ' Set on normal completion. No path here returns False, so a failure shows up as an
         ' exception.

@@ -27,7 +27,7 @@ Namespace LorreTec
 				strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "/*@field Unconditional frame IDs associated with this"))
 				strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "event triggered frame.*/"))
 
-				If (CBool(r.v("LIN_Protocol_Version").Equals("2.1"))) Then
+				If (r.v("LIN_Protocol_Version").Equals("2.1")) Then
 					strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & vbTab & "uint8 asctd_uncd_frm_slot_time[LIN_SYS_CFG_MAX_FRM_PER_EVNT_FRM];"))
 					strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "/*@field Timeout for Unconditional frames associated with this"))
 					strLDFH.Append(String.Format("{0,75}", vbLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "event triggered frame.*/"))

@@ -17,14 +17,14 @@ Partial Public Class CodeGeneration
         Dim FrmType As String = String.Empty
         Dim curr_frm_count As String = String.Empty
         ' Keeps the project's protocol version so it can be restored at the end.
-        Dim temp As Object = r.v("LIN_Protocol_Version")
+        Dim ProtocolVersionOld As Object = r.v("LIN_Protocol_Version")
         Dim sb_File As StringBuilder = New StringBuilder()
         Dim file2 As System.IO.StreamWriter = Nothing
         Try
             ' When the active node is not slave 0, the node's own protocol version is used for
             ' this file. Every later "2.0"/"2.1" test sees that substituted value.
             If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then
-                temp = r.v("LIN_Protocol_Version")
+                ProtocolVersionOld = r.v("LIN_Protocol_Version")
                 r.v("LIN_Protocol_Version") = GetNodeProtocolVersion(r)
             End If
             sb_File.Append(String.Format("{0,78}", "/*".PadRight(78, "*")))
@@ -1384,7 +1384,7 @@ Partial Public Class CodeGeneration
             ' Puts back the saved version under the same condition as the swap at the top, on
             ' failure too. The two conditions must be kept identical.
             If r.v("LIN_LIF0Nn") <> r.v("LIN_Slave0_Name") Then
-                r.v("LIN_Protocol_Version") = temp
+                r.v("LIN_Protocol_Version") = ProtocolVersionOld
             End If
         End Try
     End Function

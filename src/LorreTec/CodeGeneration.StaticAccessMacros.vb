@@ -210,7 +210,6 @@ Namespace LorreTec
                                         For l = 0 To frm_New.FScnt - 1
                                             If frm_New.Signals(l).Equals(cLDF.Signals(k).Name) Then
                                                 iFieldTrackingIndex = frm_New.SigOff(l)
-                                                iFieldTrackingIndex = Int32.Parse(iFieldTrackingIndex.ToString)
 
                                                 IsSignalFound = True
                                                 'Found signal - break this loop
