@@ -915,20 +915,18 @@ Partial Public Class CodeGeneration
             ' No match takes the first node, as FindActiveNode does.
             If iNode = cLDF.iNODcnt Then iNode = 0
             Dim sGlobalVar As String = String.Empty
-            Dim sCurNode As String
+            Dim sCurSig As String
             Dim sSig As String
             Dim bLast60Slot As Boolean
             Dim i1 As Integer
             Dim i2 As Integer
             Dim j1 As Integer
-            Dim r18 As Integer
-            Dim r19 As Long
-            Dim r20 As Integer
+            Dim packedValue As Integer
+            Dim lowByte As Long
             If r.v("LIN_Protocol_Version") = "2.0" Then
                 For i7 As Integer = 0 To 63
                     bLast60Slot = False
                     For k As Integer = 0 To cLDF.iFRMcnt - 1
-                        r20 = 0
                         bFrmGotSignal = False
                         With cLDF.Frames(k)
                             bFOund = False
@@ -941,21 +939,21 @@ Partial Public Class CodeGeneration
                                     i2 = 0
                                     i1 = 0
                                     j1 = 1
-                                    r18 = 0
-                                    sCurNode = ""
+                                    packedValue = 0
+                                    sCurSig = ""
                                     sSig = ""
                                     If .FScnt <> 0 Then
                                         For ii As Integer = 0 To .FScnt - 1
-                                            sCurNode = .Signals(ii)
+                                            sCurSig = .Signals(ii)
                                             For N6 As Integer = 0 To cLDF.iSIGcnt - 1
-                                                If cLDF.Signals(N6).Name = sCurNode Then
+                                                If cLDF.Signals(N6).Name = sCurSig Then
                                                     ' sGlobalVar holds "#name#" for every signal already
                                                     ' packed. A signal's initial value goes only into
                                                     ' the first frame that carries it, and later frames
                                                     ' leave its bits at zero.
-                                                    If InStr(sGlobalVar, "#" + sCurNode + "#") <> 0 Then
+                                                    If InStr(sGlobalVar, "#" + sCurSig + "#") <> 0 Then
                                                     Else
-                                                        sGlobalVar = sGlobalVar + "#" + sCurNode + "#"
+                                                        sGlobalVar = sGlobalVar + "#" + sCurSig + "#"
                                                         bFrmGotSignal = True
                                                         ' A Type 0 signal becomes one entry with its own
                                                         ' size. Any other type is a comma-separated byte
@@ -1016,25 +1014,22 @@ Partial Public Class CodeGeneration
                                             ' Signals that share a byte are combined by adding
                                             ' their shifted values into it. This relies on their
                                             ' bit ranges not overlapping.
-                                            r18 = CInt(cLDF.FrmSig.SigVal(i4)) * 2 ^ (cLDF.FrmSig.SigOffset(i4) - (i1 * 8))
-                                            r18 = r18 + iByteSig(i1)
+                                            packedValue = CInt(cLDF.FrmSig.SigVal(i4)) * 2 ^ (cLDF.FrmSig.SigOffset(i4) - (i1 * 8))
+                                            packedValue = packedValue + iByteSig(i1)
                                             ' Carry loop: the low 8 bits stay in byte i1, and the
                                             ' rest moves to the next byte. Example: 0x3FF at bit 4
                                             ' is 16368, so byte 0 becomes 0xF0 and byte 1 becomes
                                             ' 0x3F. i1 is left at the last byte written, and the
                                             ' next signal's shift is measured from there.
-                                            Do While r18 > 255
-                                                r19 = r18 Mod 256
-                                                iByteSig(i1) = CInt(r19)
-                                                r18 = CInt(r18 - r19)
-                                                r18 = CInt(r18 / 256)
+                                            Do While packedValue > 255
+                                                lowByte = packedValue Mod 256
+                                                iByteSig(i1) = CInt(lowByte)
+                                                packedValue = CInt(packedValue - lowByte)
+                                                packedValue = CInt(packedValue / 256)
                                                 i1 = i1 + 1
                                             Loop
-                                            If r18 < 256 Then
-                                                iByteSig(i1) = r18
-                                                If r18 <> 0 Then
-                                                    r20 = 1
-                                                End If
+                                            If packedValue < 256 Then
+                                                iByteSig(i1) = packedValue
                                             End If
                                         Next i4
                                         ' Exactly .Size bytes are emitted for the frame. Bytes no
@@ -1060,7 +1055,6 @@ Partial Public Class CodeGeneration
                 ' offsets. 2.0 instead walks frame IDs 0–63 so its data lines up with the
                 ' FID-indexed offsets.
                 For i7 As Integer = 0 To (cLDF.iFRMcnt - 1)
-                    r20 = 0
                     bFrmGotSignal = False
                     With cLDF.Frames(i7)
                         bFOund = False
@@ -1072,17 +1066,17 @@ Partial Public Class CodeGeneration
                                 bLast60Slot = True
                                 i2 = 0
                                 i1 = 0
-                                r18 = 0
-                                sCurNode = ""
+                                packedValue = 0
+                                sCurSig = ""
                                 sSig = ""
                                 If .FScnt <> 0 Then
                                     For ii As Integer = 0 To .FScnt - 1
-                                        sCurNode = .Signals(ii)
+                                        sCurSig = .Signals(ii)
                                         For N6 As Integer = 0 To cLDF.iSIGcnt - 1
-                                            If cLDF.Signals(N6).Name = sCurNode Then
-                                                If InStr(sGlobalVar, "#" + sCurNode + "#") <> 0 Then
+                                            If cLDF.Signals(N6).Name = sCurSig Then
+                                                If InStr(sGlobalVar, "#" + sCurSig + "#") <> 0 Then
                                                 Else
-                                                    sGlobalVar = sGlobalVar + "#" + sCurNode + "#"
+                                                    sGlobalVar = sGlobalVar + "#" + sCurSig + "#"
                                                     bFrmGotSignal = True
                                                     If (cLDF.Signals(N6).Type = 0) Then
                                                         cLDF.FrmSig.SigCnt = cLDF.FrmSig.SigCnt + 1
@@ -1125,20 +1119,17 @@ Partial Public Class CodeGeneration
                                         If (i1 * 8 + 8) < cLDF.FrmSig.SigOffset(i4) Then
                                             i1 = CInt(cLDF.FrmSig.SigOffset(i4) / 8 - 0.5)
                                         End If
-                                        r18 = CInt(cLDF.FrmSig.SigVal(i4)) * 2 ^ (cLDF.FrmSig.SigOffset(i4) - (i1 * 8))
-                                        r18 = r18 + iByteSig(i1)
-                                        Do While r18 > 255
-                                            r19 = r18 Mod 256
-                                            iByteSig(i1) = CInt(r19)
-                                            r18 = CInt(r18 - r19)
-                                            r18 = CInt(r18 / 256)
+                                        packedValue = CInt(cLDF.FrmSig.SigVal(i4)) * 2 ^ (cLDF.FrmSig.SigOffset(i4) - (i1 * 8))
+                                        packedValue = packedValue + iByteSig(i1)
+                                        Do While packedValue > 255
+                                            lowByte = packedValue Mod 256
+                                            iByteSig(i1) = CInt(lowByte)
+                                            packedValue = CInt(packedValue - lowByte)
+                                            packedValue = CInt(packedValue / 256)
                                             i1 = i1 + 1
                                         Loop
-                                        If r18 < 256 Then
-                                            iByteSig(i1) = r18
-                                            If r18 <> 0 Then
-                                                r20 = 1
-                                            End If
+                                        If packedValue < 256 Then
+                                            iByteSig(i1) = packedValue
                                         End If
                                     Next i4
                                     For r21 As Integer = 0 To .Size - 1
