@@ -25,7 +25,7 @@ Partial Public Class CodeGeneration
         Dim param1$
         Dim TimerP$
         Dim k%
-        Dim Errout$
+        Dim SpeedText$
         Dim bg As Integer
 
         Dim Gamstl As Integer
@@ -314,9 +314,9 @@ Partial Public Class CodeGeneration
         Else
             ' Outside 4.8 to 20 the value goes through text as well: 2.4 gives 2400. A speed of 0
             ' leaves Gamstl at 0, and the TLE9832 search divides by it.
-            Errout = CStr(r.v("LIN_Speed"))
-            Errout = Replace(Errout, ",", ".")
-            Gamstl = CInt(Val(Errout) * 1000)
+            SpeedText = CStr(r.v("LIN_Speed"))
+            SpeedText = Replace(SpeedText, ",", ".")
+            Gamstl = CInt(Val(SpeedText) * 1000)
         End If
 
         ' TLE9832 only: tries prescaler exponent jj from 0 to 5 with 16 samples per bit and keeps

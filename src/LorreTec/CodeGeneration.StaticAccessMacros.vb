@@ -125,7 +125,7 @@ Namespace LorreTec
                     End If
 
                     Dim iCount As Integer = 0
-                    Dim iSignalOffsetBits As Integer = 0
+                    Dim iSignalOffsetBytes As Integer = 0
                     Dim IsSignalFound As Boolean = False
                     Dim iFieldTrackingIndex As Integer = 0
                     Dim IsFrameFound As Boolean = False
@@ -138,7 +138,7 @@ Namespace LorreTec
 
                         ' These are reset for each signal, so the frame Size sum and the found
                         ' flags start fresh.
-                        iSignalOffsetBits = 0
+                        iSignalOffsetBytes = 0
                         IsSignalFound = False
                         IsFrameFound = False
 
@@ -176,7 +176,7 @@ Namespace LorreTec
                                             ' their Size. Once IsSignalFound is set, later frame
                                             ' IDs add nothing.
                                             If (IsSignalFound = False) Then
-                                                iSignalOffsetBits = iSignalOffsetBits + cLDF.Frames(J_Frm).Size
+                                                iSignalOffsetBytes = iSignalOffsetBytes + cLDF.Frames(J_Frm).Size
                                             End If
                                         End If
                                     End If
@@ -219,7 +219,7 @@ Namespace LorreTec
                                         Next
                                     End If
                                     If (IsSignalFound = False) Then
-                                        iSignalOffsetBits = iSignalOffsetBits + frm_New.Size
+                                        iSignalOffsetBytes = iSignalOffsetBytes + frm_New.Size
                                     End If
                                 End If
 
@@ -231,19 +231,19 @@ Namespace LorreTec
                         End If
 
                         If (IsSignalFound = True) Then
-                            Dim l_string As String = cLDF.Signals(k).Name
+                            Dim sigName As String = cLDF.Signals(k).Name
                             ' SigOff is a bit position inside the frame. Example: earlier frames
                             ' of Size 2 and 4 with SigOff 11 give byte 11 \ 8 + 6 = 7 and bit 11
                             ' Mod 8 = 3.
-                            Dim diagByteOffset As Integer = (iFieldTrackingIndex) \ (8)
-                            Dim diagBitOffset As Integer = (iFieldTrackingIndex) Mod (8)
+                            Dim byteOffset As Integer = (iFieldTrackingIndex) \ (8)
+                            Dim bitOffset As Integer = (iFieldTrackingIndex) Mod (8)
                             ' Whole bytes of the bit offset are added to the summed Size of this
                             ' node's frames that come before the one holding the signal. So
                             ' Lin_FrmData holds those frames back to back.
-                            Dim diagFinalByteOffset As Integer = diagByteOffset + iSignalOffsetBits
-                            strLDFH.Append(String.Format("{0,75}", vbLf & "#define LIN_BYTE_OFFSET_" & l_string & "   " & diagFinalByteOffset))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & "#define LIN_BIT_OFFSET_" & l_string & "    " & diagBitOffset))
-                            strLDFH.Append(String.Format("{0,75}", vbLf & "#define LIN_SIGNAL_SIZE_" & l_string & "   " & cLDF.Signals(k).Size))
+                            Dim finalByteOffset As Integer = byteOffset + iSignalOffsetBytes
+                            strLDFH.Append(String.Format("{0,75}", vbLf & "#define LIN_BYTE_OFFSET_" & sigName & "   " & finalByteOffset))
+                            strLDFH.Append(String.Format("{0,75}", vbLf & "#define LIN_BIT_OFFSET_" & sigName & "    " & bitOffset))
+                            strLDFH.Append(String.Format("{0,75}", vbLf & "#define LIN_SIGNAL_SIZE_" & sigName & "   " & cLDF.Signals(k).Size))
                             strLDFH.Append(System.Environment.NewLine)
 
                             ' Cleared so the next signal starts from a zero field offset.
