@@ -1166,7 +1166,7 @@ Partial Public Class CodeGeneration
             End If
             ' RemoveEmptyEntries drops the blank item that the trailing comma of the last frame
             ' would otherwise produce.
-            frame_array = lin_frmdata.ToString().Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
+            frame_array = lin_frmdata.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
             ' With event frames or certification enabled, the array is declared 8 bytes larger,
             ' and 8 zero entries are appended to match. Example: 20 data bytes give 28
             ' initializers.
