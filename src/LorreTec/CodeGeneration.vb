@@ -205,14 +205,14 @@ Namespace LorreTec
 
                 Dim iTotBufferSize As Integer = 0
                 Dim iTotFrmLen As Integer = 0
-                Dim iTotSprFrmLen As Integer = 0
+                Dim iSchCntMax As Integer = 0
                 Dim iSprCount As Integer = 0
                 Dim iEvtSPRDTrCount As Integer = 0
                 Dim iEvtSPRDCntMax As Integer = 0
                 Dim iNode As Integer = 0
                 iNode = FindActiveNode(r, iNode)
                 iTotBufferSize = GetTotalBufferSize(r, iNode)
-                GetEventSprCount(iEvtSPRDTrCount, iEvtSPRDCntMax, iTotFrmLen, iSprCount, iTotSprFrmLen)
+                GetEventSprCount(iEvtSPRDTrCount, iEvtSPRDCntMax, iTotFrmLen, iSprCount, iSchCntMax)
                 ' For 2.1 and 2.0 the frame length is recomputed as the sum of sizes of the
                 ' unconditional frames the node publishes or subscribes to. For any other version,
                 ' iTotFrmLen keeps the value set by GetEventSprCount.
@@ -270,7 +270,7 @@ Namespace LorreTec
                 PrintLIN_EVNT_FRM_INFO(r, str, iEvtSPRDCntMax)
                 '---- Master Confiuguration Macros
                 PrintMasterModeConfiguration(r, str, iEvtSPRDTrCount, iSprCount)
-                Printtassctd_frm_info(str, iTotSprFrmLen)
+                Printtassctd_frm_info(str, iSchCntMax)
                 '---- Schedule Table info
                 PrintLin_SchTbl(str)
                 '--- Event schedule Table info
