@@ -8,35 +8,35 @@ Partial Public Class CodeGeneration
         ' Any runtime error, such as a missing setting or a divide that overflows the Long
         ' conversion, jumps to the handler, which writes all three defines as zero.
         On Error GoTo Err_fdv_calculation
-        Dim res1 As Double
+        Dim ClockHz As Double
         Dim cntFDVcenter As Integer
         Dim nDiv_Temp1, nDiv_Temp2, buffer As Long
         Dim iCurFDV, nDivSel, nFDV As Long
         Dim diffTemp1, diffTemp2, diffSel As Object
         Dim uart_num, uart_model As String
-        Dim MsgStr_1, MsgStr_2 As String
+        Dim MsgStr_1, PrescalerKey As String
         Dim lSpaceCount As Integer = 15
         uart_num = ""
         uart_model = "UART"
         MsgStr_1 = "UART_"
         ' uart_num is empty, so the prescaler setting is read under "BCON_BRPRE".
-        MsgStr_2 = uart_num & "BCON_BRPRE"
+        PrescalerKey = uart_num & "BCON_BRPRE"
 
         'uart Iterator1
         'fVCO/(16*Pyalbe_Fdiv * Required BAUD RATE)
-        res1 = r.v("MAIN_FCLK") * 1000000
+        ClockHz = r.v("MAIN_FCLK") * 1000000
         'L0: calculation  for FDV start value.
-        buffer = Fix(((res1) / (16 * (2 ^ r.v(MsgStr_2)) * (sUART_Req_Baudrate_Reg)) - 1) * 32)
+        buffer = Fix(((ClockHz) / (16 * (2 ^ r.v(PrescalerKey)) * (sUART_Req_Baudrate_Reg)) - 1) * 32)
         If (buffer = 0) Then buffer = 1
         buffer = 1
         ' This gives the integer part of the ideal divider after taking away FDSEL/32. For
         ' example, 20 MHz, prescaler 0 and 19200 baud give 65.104, and 65.104 - 1/32 truncates to
         ' 65.
-        nDiv_Temp1 = Fix((res1) / (16 * (2 ^ r.v(MsgStr_2)) * (sUART_Req_Baudrate_Reg)) - buffer / 32)
+        nDiv_Temp1 = Fix((ClockHz) / (16 * (2 ^ r.v(PrescalerKey)) * (sUART_Req_Baudrate_Reg)) - buffer / 32)
         nDiv_Temp2 = nDiv_Temp1 + 1
         'Find value of nDiv which X, X+1 is less.
-        If Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * (nDiv_Temp1 + (buffer / 32))) - sUART_Req_Baudrate_Reg) < _
-            Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * (nDiv_Temp2 + (buffer / 32))) - sUART_Req_Baudrate_Reg) Then
+        If Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * (nDiv_Temp1 + (buffer / 32))) - sUART_Req_Baudrate_Reg) < _
+            Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * (nDiv_Temp2 + (buffer / 32))) - sUART_Req_Baudrate_Reg) Then
             nDivSel = nDiv_Temp1
         Else
             nDivSel = nDiv_Temp2
@@ -53,15 +53,15 @@ Partial Public Class CodeGeneration
         ' The remaining fractional steps are tried up to 31. A strict "<" keeps the smaller FDSEL
         ' when errors tie.
         For iCurFDV = cntFDVcenter To 31
-            nDiv_Temp1 = Fix((res1) / (16 * 2 ^ (r.v(MsgStr_2)) * (sUART_Req_Baudrate_Reg)) - iCurFDV / 32)
+            nDiv_Temp1 = Fix((ClockHz) / (16 * 2 ^ (r.v(PrescalerKey)) * (sUART_Req_Baudrate_Reg)) - iCurFDV / 32)
             nDiv_Temp2 = nDiv_Temp1 + 1
             'Find value of nDiv which X, X+1 is less.
             If (nDiv_Temp1 < 2048 Or nDiv_Temp2 < 2048) Then
-                diffTemp1 = Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * ((nDiv_Temp1) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
-                diffTemp2 = Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * ((nDiv_Temp2) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
+                diffTemp1 = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDiv_Temp1) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
+                diffTemp2 = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDiv_Temp2) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
                 ' This is the error of the current choice. A candidate taken becomes the current
                 ' choice, so the second one must beat it.
-                diffSel = Math.Abs(res1 / (16 * (2 ^ r.v(MsgStr_2)) * ((nDivSel) + (nFDV / 32))) - sUART_Req_Baudrate_Reg)
+                diffSel = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDivSel) + (nFDV / 32))) - sUART_Req_Baudrate_Reg)
                 If diffTemp1 < diffSel And nDiv_Temp1 < 2048 Then
                     nDivSel = nDiv_Temp1
                     nFDV = iCurFDV
@@ -79,7 +79,7 @@ Partial Public Class CodeGeneration
         Print(f, Environment.NewLine & Extension.FormatText(0, "", "", "*" & Space(lSpaceCount - 10) & "@def _BAUD_BRPRE_VAL |", 100))
         Print(f, Environment.NewLine & Extension.FormatText(0, "", "", "*" & Space(lSpaceCount - 10) & "This value is used to provide baud rate Prescalar Value.", 100))
         Print(f, Environment.NewLine & Extension.FormatText(0, "", "", "*/", 5))
-        Print(f, Environment.NewLine & "#define _BAUD_BRPRE_VAL                      " & Extension.FormatTextOutput(r.v(MsgStr_2), "H2"))
+        Print(f, Environment.NewLine & "#define _BAUD_BRPRE_VAL                      " & Extension.FormatTextOutput(r.v(PrescalerKey), "H2"))
         Print(f, Environment.NewLine & "")
         Print(f, Environment.NewLine & Extension.FormatText(0, "", "", "/*", 5))
         Print(f, Environment.NewLine & Extension.FormatText(0, "", "", "*" & Space(lSpaceCount - 10) & "@def _BAUD_FDSEL_VAL |", 100))
