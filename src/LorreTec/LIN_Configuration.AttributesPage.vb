@@ -1,7 +1,3 @@
-Imports LinAppTool.Common_fn
-Imports LinAppTool.LINQ_fn
-
-
 Namespace LorreTec
 Partial Public Class LIN_Configuration
     Inherits System.Windows.Forms.Form

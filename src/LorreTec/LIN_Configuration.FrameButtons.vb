@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports System.Windows.Forms
 Namespace LorreTec
 Partial Public Class LIN_Configuration
     Inherits System.Windows.Forms.Form

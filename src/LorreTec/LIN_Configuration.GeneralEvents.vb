@@ -1,4 +1,3 @@
-Imports PIC32UpIo
 Namespace LorreTec
 Partial Public Class LIN_Configuration
     Inherits System.Windows.Forms.Form

@@ -1,6 +1,4 @@
-Imports LinAppTool.LinCommonClass.DataTypeLibs
 Imports System.Runtime.InteropServices
-Imports LinAppTool.LinCommonClass
 
 Namespace LorreTec
 Partial Public Class LIN_Configuration
