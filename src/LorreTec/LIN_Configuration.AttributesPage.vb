@@ -180,8 +180,7 @@ Partial Public Class LIN_Configuration
         ' Events are unblocked only after UpdateControls has filled the controls.
         bBlockEvents = False
 
-        Dim val As Object
-        OnShowPageGeneral("", "General", val)
+        OnShowPageGeneral("", "General", Nothing)
     End Sub
 #End Region
 

@@ -22,14 +22,13 @@ Partial Public Class LIN_Configuration
         Dim TmpSigStart, TmpSigLen, TmpFrmSigStart As Short
         Dim FrameID As Short
         Dim RespErrSigName As String
-        Dim PageObj As Object
 
         Select Case Controlname
             Case "btnFrmAdd"
                 ' Adding the first frame also fills slots 61 and 62, beyond the 60 signal-carrying
                 ' slots, with eight MasterReq and eight SlaveResp signals each.
                 If lstFrmList.Items.Count = 0 Then
-                    OnShowPageFrame("", "Frame", PageObj)
+                    OnShowPageFrame("", "Frame", Nothing)
                     v(NewFrameName & "61_Signal") = "MasterReq0#MasterReq1#MasterReq2#MasterReq3#MasterReq4#MasterReq5#MasterReq6#MasterReq7#"
                     v(NewFrameName & "62_Signal") = "SlaveResp8#SlaveResp9#SlaveResp10#SlaveResp11#SlaveResp12#SlaveResp13#SlaveResp14#SlaveResp15#"
                     v(NewFrameName & "61_SigCnt") = 8

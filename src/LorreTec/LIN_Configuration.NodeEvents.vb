@@ -18,7 +18,6 @@ Namespace LorreTec
             Dim ListIndex As Integer
             Dim ListString As String
             ' Added
-            Dim dummy As Object
             Dim Count As Integer
             'END
 
@@ -118,10 +117,9 @@ Namespace LorreTec
 
             ' When the last node was deleted, -1 is stored here.
             v.Item("LIST_NODE_INDEX") = lstLnslvs.SelectedIndex
-            dummy = Nothing
             ' The refresh runs while bBlockEvents is still True, so control changes it causes are
             ' not handled as user edits.
-            Call OnShowPageNode("", "Node", dummy)
+            Call OnShowPageNode("", "Node", Nothing)
             bBlockEvents = False
 
         End Sub

@@ -327,8 +327,7 @@ Partial Public Class LIN_Configuration
 			
 			v("LIST_NODE_INDEX") = lstLnslvs.SelectedIndex
 			
-			Dim tmp As Object = Nothing
-			OnShowPageNode("", "Node", tmp)
+			OnShowPageNode("", "Node", Nothing)
 		End If
 		
 		bBlockEvents = False

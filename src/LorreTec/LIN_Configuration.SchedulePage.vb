@@ -193,14 +193,13 @@ showPageErr:
 
     Private Sub btnSLAdd_Click(ByVal sender As System.Object, _
        ByVal e As System.EventArgs) Handles btnSLAdd.Click, btnSLDel.Click, btnSchdAdd.Click, btnSchdDel.Click
-        Dim vin As Object
         If bBlockEvents = True Then
             Return
         End If
 
         ' The page is refreshed with no control name, so no stored index changes before the action
         ' runs.
-        OnShowPageSchedule("", "Schedule", vin)
+        OnShowPageSchedule("", "Schedule", Nothing)
 
         ' Set again because OnShowPageSchedule clears the flag on its way out.
         bBlockEvents = True

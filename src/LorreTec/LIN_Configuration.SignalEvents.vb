@@ -7,13 +7,8 @@ Partial Public Class LIN_Configuration
 	
 	Private Sub btnLsiglsta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLsiglsta.Click
 		
-		Dim SigIndex As Integer
-		Dim sLin As String
 		Dim iLin As Integer
 		Dim sSig As String
-		Dim kk As Integer
-		Dim Nod As Object
-		Dim i As Integer
 		
 		' This flag is set even when the guard below ignores the click.
 		v("ECU_USE_Init") = 1
@@ -59,23 +54,16 @@ Partial Public Class LIN_Configuration
 		End If
 		
 		bBlockEvents = False
-		Nod = Nothing
-		OnShowPageSignal("", "Signal", Nod)
+		OnShowPageSignal("", "Signal", Nothing)
 		
 	End Sub
 	
 	Private Sub btnLsiglstd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLsiglstd.Click
 		Dim SigIndex As Integer
 		Dim List_SigIndex As Integer 'List Box ID
-		Dim jj As Integer
 		Dim sSig As String
 		Dim iLin As Integer
-		Dim kk As Integer
 		Dim SignalName As String
-		Dim Nod As Object
-		Dim j As Integer
-		Dim iMemberCnt As Integer
-		Dim i As Integer
 		
 		v("ECU_USE_Init") = 1
 		
@@ -136,12 +124,10 @@ Partial Public Class LIN_Configuration
 		End If
 		
 		bBlockEvents = False
-		Nod = Nothing
-		OnShowPageSignal("", "Signal", Nod)
+		OnShowPageSignal("", "Signal", Nothing)
 		
 	End Sub
 	Public Sub CallUpdateFrmSigVars(ByVal SigName As String)
-		Dim j As Integer
 		Dim i As Integer
 		
 		For i = 1 To Integer.Parse(v("Frame_Cnt").ToString)
@@ -182,7 +168,6 @@ Partial Public Class LIN_Configuration
 	Public Function IsThisCurrRespErrSig(ByVal sSigName As String) As Boolean
 		
 		Dim i As Integer
-		Dim sLin As String
 		Dim sRspErr As String
 		
 		IsThisCurrRespErrSig = False
@@ -252,12 +237,9 @@ OvrIsThisCurrRespErrSig:
 	End Sub
 	
 	Private Sub lstLssiglst_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-		Dim Nod As Object
-		
 		If bBlockEvents Then Exit Sub
 		
-		Nod = lstLssiglst.SelectedItem
-		OnShowPageSignal("lstLssiglst", "Signal", Nod)
+		OnShowPageSignal("lstLssiglst", "Signal", lstLssiglst.SelectedItem)
 	End Sub
 	
 	Public Function ChkifSigExistinFrm(ByVal SigName As String) As Boolean
@@ -283,7 +265,6 @@ OvrIsThisCurrRespErrSig:
 	End Sub
 	Public Sub ChkIfNewOffsetSizeOk(ByVal SignalName As String, ByVal SignalIndex As Integer, ByVal SigOffset As Integer, ByVal SigSize As Integer, ByVal OldOffset As Integer)
 		Dim iFrm As Integer
-		Dim i As Integer
 		
 		
 		Dim jj As Integer
@@ -364,19 +345,16 @@ OvrIsThisCurrRespErrSig:
 	
 	Private Sub btnFrm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSignalDel.Click, btnSignalAdd.Click, btnFrmDel.Click, btnFrmAdd.Click
 		
-		Dim Nod As Object
-		
 		If bBlockEvents Then Exit Sub
 		bBlockEvents = True
 		OnButtonClickOnPageFrame(sender.name)
 		bBlockEvents = False
-		OnShowPageFrame("", "Frame", Nod)
+		OnShowPageFrame("", "Frame", Nothing)
 	End Sub
 	
 	Public Function UpdateLstSignal(ByRef Index As Short) As Object
 		Dim i As Short
 		Dim sTmp As String
-		Dim iMemberCnt As Short
 		sTmp = "LIN_Frame"
 		With lstSignal
 			.Items.Clear()

@@ -30,7 +30,7 @@ Partial Public Class LIN_Configuration
         ' v is the shared configuration store owned by the main form. Owner must be a
         ' frmLinAppTool for this cast to succeed.
         v = CType(Owner, frmLinAppTool).pControl.r.v
-        Dim temp As String, tempval As String, TmpStr, ValueStr, SignalListType As String, Sub_Index As Integer, mmsg As String
+        Dim temp As String, tempval As String, TmpStr, ValueStr, SignalListType As String, Sub_Index As Integer
         Dim ByteArr As Integer, Index, ByteNo, onefourth As Integer
         bBlockEvents = True
 
