@@ -20,7 +20,7 @@ Partial Public Class LIN_Configuration
         ' Preset to False so that any jump to error_handler returns False, which ends the
         ' application.
         OnShowPageGeneral = False
-        Dim iNode As Integer, iSignal As Integer, sTmpScrapchar As String
+        Dim iNode As Integer, iSignal As Integer, sText As String
         Dim iFindName As Boolean
         Dim strErrOldUserName As String
         Dim PrefixName As String = "LIN"
@@ -33,7 +33,7 @@ Partial Public Class LIN_Configuration
 
         ' This text is only the confirmation shown before switching to generated mode. The
         ' variable is reused later as scratch for a slave version string.
-        sTmpScrapchar = v("DeviceName") & " LIN Configuration tool will generate LDF" & vbCrLf & "source and header files. Please copy the generated files" & vbCrLf & "to LIN LLD folder. For further details regarding LIN LLD" & vbCrLf & "Please contact Pelrebex Technologies."
+        sText = v("DeviceName") & " LIN Configuration tool will generate LDF" & vbCrLf & "source and header files. Please copy the generated files" & vbCrLf & "to LIN LLD folder. For further details regarding LIN LLD" & vbCrLf & "Please contact Pelrebex Technologies."
         'Do the action according to the control who has changed
         Dim iDefaultFrame As Integer, tempstring2 As String
         Dim dValue As Double
@@ -45,7 +45,7 @@ Partial Public Class LIN_Configuration
             Select Case Controlname
                 Case "optLdave"
                     'Activate the LIN display control
-                    If Ask(sTmpScrapchar) Then
+                    If Ask(sText) Then
                         'switch back user name
                         EnableDisablePageControls(True)
                         btnLldf.Enabled = False
@@ -258,10 +258,10 @@ Partial Public Class LIN_Configuration
                                 v("LIN_Slave" & iNode & "_Protocol_Version") = ("2.0")
                             Next
                             ' The flag is preset to 1 and must come back as 0 from
-                            ' RemScalarSignalsByteBound. Otherwise the master protocol and
+                            ' CheckScalarSignalsByteBound. Otherwise the master protocol and
                             ' language versions stay unchanged.
                             LIN_Scalar_Sig_ByteBound = 1
-                            RemScalarSignalsByteBound()
+                            CheckScalarSignalsByteBound()
                             If LIN_Scalar_Sig_ByteBound = 0 Then
                                 ' With any schedules present, a second confirmation is needed.
                                 ' MoveLinv2p1Tov2p0 runs only after both version keys already read
@@ -312,7 +312,7 @@ Partial Public Class LIN_Configuration
                     ' together.
                     If v(PrefixName & "_Language_Version") = ("2.1") And (CStr(vin) = "2.0") Then
                         LIN_Scalar_Sig_ByteBound = 1
-                        RemScalarSignalsByteBound()
+                        CheckScalarSignalsByteBound()
                         If LIN_Scalar_Sig_ByteBound = 0 Then
                             If v("LIN_SCHCnt") Then
                                 tempstring2 = ("Changing to v2.0, Collision resolving schedules will be removed.")
@@ -457,8 +457,8 @@ Partial Public Class LIN_Configuration
                         Do While v("LIN_Slave" & iNode & "_Name") <> v("LIN_LIF0Nn")
                             iNode = iNode + 1
                         Loop
-                        sTmpScrapchar = CStr(v("LIN_Slave" & iNode & "_Protocol_Version"))
-                        If sTmpScrapchar = ("2.1") Then
+                        sText = CStr(v("LIN_Slave" & iNode & "_Protocol_Version"))
+                        If sText = ("2.1") Then
                             .SelectedIndex = 0
                         Else
                             .SelectedIndex = 1
@@ -493,8 +493,8 @@ Partial Public Class LIN_Configuration
                         Do While v("LIN_Slave" & iNode & "_Name") <> v("LIN_LIF0Nn")
                             iNode = iNode + 1
                         Loop
-                        sTmpScrapchar = CStr(v("LIN_Slave" & iNode & "_Protocol_Version"))
-                        If sTmpScrapchar = ("2.1") Then
+                        sText = CStr(v("LIN_Slave" & iNode & "_Protocol_Version"))
+                        If sText = ("2.1") Then
                             .SelectedIndex = 0
                         Else
                             .SelectedIndex = 1

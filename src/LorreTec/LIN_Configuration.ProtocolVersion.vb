@@ -6,7 +6,7 @@ Partial Public Class LIN_Configuration
     ''' Checks scalar signals 1 to LIN_SigCnt against the two-byte limit and reports the ones that
     ''' fail. No signal is changed here.
     ''' </summary>
-    Public Sub RemScalarSignalsByteBound()
+    Public Sub CheckScalarSignalsByteBound()
         Dim SigList As String = "" 'Initialise Scalar signal list with NULL string
         Dim SigMsg As String = "The following Signal(s) is/are over Byte Boundary." & vbNewLine
         Dim SigMsg1 As String = "Protocol Version 2.0 does not support Signal crossing over 2 byte boundary." & vbNewLine & "Please resolve this to switch to Protocol Version 2.0" & vbNewLine
