@@ -20,7 +20,7 @@ Partial Public Class LIN_Configuration
         Dim FID_Rmvd As Boolean, Sign_Conflict As Boolean, Ev_UncFID_Rmvd As Boolean
         Dim Temp_Evnt_FID() As String, PIF_UncFm() As Short
         Dim Evnt_Cnt As Short
-        Dim Conflict_Sigs As Short, Event_Trig_Size As Short, Error_Msg_Shown As Boolean
+        Dim Conflict_Sigs As Short, Event_Trig_Size As Short, FID_Found As Boolean
         Dim Message_Different_Size As Object
         Dim Message_Not_Valid_FID As Object
         Dim Message_Same_FID As Object, Message_Same_MID As Object, Message_NO_Frame_Size As Object
@@ -52,7 +52,7 @@ Partial Public Class LIN_Configuration
             Dim Frame_Index As Object
             Dim Create_List_Index As Short
             Dim temp_end As Short
-            Dim Discont_Failed As Boolean
+            Dim FIDs_Accepted As Boolean
             Dim array_action() As String
             Dim Array_Result As Object
             Dim Discont As String
@@ -64,7 +64,7 @@ Partial Public Class LIN_Configuration
             Dim Frm_Type_Conflict As Boolean, evnt_Res As Boolean
             Dim Conflict_Frm_Type As Boolean, evnt_UnCnd As Boolean
             Dim FIDs_Array As Object, End_Cnt As Object, m1 As Short
-            Dim Conflict_end_cnt As Object, ClsnRslvr_Name As String, Temp_ClsnRslvr_Name As String
+            Dim Conflict_end_cnt As Object, RespErrSig_Name As String, Old_Frame_Name As String
 
             ' Frame keys count from 1 and the list index from 0. For example, list row 2 reads and
             ' writes "LIN_Frame3_...".
@@ -80,12 +80,12 @@ Partial Public Class LIN_Configuration
                         ElseIf Not CheckListNames(lstFrmList, vin) Then
                             ' Keep the old name so UpdateChangedFrmName can rename references to
                             ' it. An unchanged name skips that update.
-                            Temp_ClsnRslvr_Name = v(frmLIN_Config & Frame_Index & "_Name")
+                            Old_Frame_Name = v(frmLIN_Config & Frame_Index & "_Name")
                             v(frmLIN_Config & Frame_Index & "_Name") = Microsoft.VisualBasic.Trim(vin)
                             'Code added for bug fix CR#3136-17-08-05
-                            If Temp_ClsnRslvr_Name <> v(frmLIN_Config & Frame_Index & "_Name") Then
+                            If Old_Frame_Name <> v(frmLIN_Config & Frame_Index & "_Name") Then
                                 'End of code addition.17-08-05
-                                UpdateChangedFrmName(Temp_ClsnRslvr_Name, v(frmLIN_Config & Frame_Index & "_Name"))
+                                UpdateChangedFrmName(Old_Frame_Name, v(frmLIN_Config & Frame_Index & "_Name"))
                             End If
                         Else
                             USERMESSAGE(Message_Same_list_Name)
@@ -120,9 +120,9 @@ Partial Public Class LIN_Configuration
                     ' A change of ID, type or publisher can move the response-error signal, so its
                     ' frame and bit location are looked up again. When none is found, both
                     ' references are reset to 0.
-                    ClsnRslvr_Name = GetRespErrSigNameAndSetBitLocVar()
-                    If ClsnRslvr_Name <> "" Then
-                        SetRespErrFrmAndBitLoc(ClsnRslvr_Name)
+                    RespErrSig_Name = GetRespErrSigNameAndSetBitLocVar()
+                    If RespErrSig_Name <> "" Then
+                        SetRespErrFrmAndBitLoc(RespErrSig_Name)
                     End If
 
                     If Not v("RespErrInfo") Then
@@ -239,9 +239,9 @@ Partial Public Class LIN_Configuration
                         End If
                     End If
 
-                    ClsnRslvr_Name = GetRespErrSigNameAndSetBitLocVar()
-                    If ClsnRslvr_Name <> "" Then
-                        SetRespErrFrmAndBitLoc(ClsnRslvr_Name)
+                    RespErrSig_Name = GetRespErrSigNameAndSetBitLocVar()
+                    If RespErrSig_Name <> "" Then
+                        SetRespErrFrmAndBitLoc(RespErrSig_Name)
                     End If
 
                     If Not v("RespErrInfo") Then
@@ -316,8 +316,8 @@ Partial Public Class LIN_Configuration
                                     End If
                                     ' Set once any listed ID matched an existing frame. It
                                     ' separates "ID not found" from the other outcomes below.
-                                    If Error_Msg_Shown = False Then
-                                        Error_Msg_Shown = True
+                                    If FID_Found = False Then
+                                        FID_Found = True
                                     End If
                                 End If
                             End If
@@ -329,9 +329,9 @@ Partial Public Class LIN_Configuration
                             USERMESSAGE("Frame ID has to be of type Numeric")
                         Else
                             'This portion of the code if for validating the No of Sigmals of on Event Triggered frame
-                            If Error_Msg_Shown Then
+                            If FID_Found Then
 
-                                Discont_Failed = False
+                                FIDs_Accepted = False
                                 Discont = ""
                                 If Frmlisterr <> 0 Then
                                     For i = 0 To Frmlisterr - 1
@@ -345,18 +345,18 @@ Partial Public Class LIN_Configuration
                                 ' Otherwise it is accepted only if the user agrees to remove those
                                 ' signals.
                                 If Frmlisterr = 0 Then
-                                    Discont_Failed = True
+                                    FIDs_Accepted = True
                                 Else
                                     Array_Result = "All signals belonging to the first byte of frames (" & Discont & ") shall be removed!" & "(The first byte of any unconditional frame associated with an event triggered frame should contain its protected identifier (PID))"
                                     If Extension.Ask(Array_Result) Then
-                                        Discont_Failed = True
+                                        FIDs_Accepted = True
                                         For i = 0 To Frmlisterr - 1
                                             UpdateFrmSigVars(sSigname(i), PIF_Bitlo(i), 100)
 
                                         Next
                                     End If
                                 End If
-                                If Discont_Failed Then
+                                If FIDs_Accepted Then
                                     v(frmLIN_Config & Frame_Index & "_FIDs") = FIDs_Array
                                     v(frmLIN_Config & Frame_Index & "_FIDCnt") = Create_List_Index
                                     If v("LIN_Protocol_Version") = "2.1" Then
@@ -452,9 +452,9 @@ Partial Public Class LIN_Configuration
                             v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
                         Next
                     End If
-                    ClsnRslvr_Name = GetRespErrSigNameAndSetBitLocVar()
-                    If ClsnRslvr_Name <> "" Then
-                        SetRespErrFrmAndBitLoc(ClsnRslvr_Name)
+                    RespErrSig_Name = GetRespErrSigNameAndSetBitLocVar()
+                    If RespErrSig_Name <> "" Then
+                        SetRespErrFrmAndBitLoc(RespErrSig_Name)
                     End If
 
                     If Not v("RespErrInfo") Then
