@@ -117,10 +117,9 @@ Partial Public Class LIN_Configuration
     Private Sub Frame_Combo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbo_publish.SelectedIndexChanged, cboFrmType.SelectedIndexChanged, cbo_size.SelectedIndexChanged
         '/** Test for BLOCK EVENTS FLAG in form load, unload and config-read
         If bBlockEvents Then Exit Sub
-        ' This local v hides the form's Vars field v inside this handler.
-        Dim v As Object = CType(sender, ComboBox).SelectedItem
+        Dim vin As Object = CType(sender, ComboBox).SelectedItem
         ' The control name tells the page handler which frame field was edited.
-        OnShowPageFrame(DirectCast(sender, ComboBox).Name, "Frame", v)
+        OnShowPageFrame(DirectCast(sender, ComboBox).Name, "Frame", vin)
     End Sub
 
     Private Sub Frame_TextBox_keyPres(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMaxft.KeyPress, txtMinft.KeyPress, txtClsnRslvr.KeyPress, txtEvtSPRDid.KeyPress, txt_msgid.KeyPress, txtID.KeyPress, txtFrameName.KeyPress
@@ -128,8 +127,8 @@ Partial Public Class LIN_Configuration
         If bBlockEvents Then Exit Sub
         ' Text is committed only on Enter; other keys are typed normally.
         If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Enter) Then
-            Dim v As Object = CType(sender, TextBox).Text
-            OnShowPageFrame(DirectCast(sender, TextBox).Name, "Frame", v)
+            Dim vin As Object = CType(sender, TextBox).Text
+            OnShowPageFrame(DirectCast(sender, TextBox).Name, "Frame", vin)
             ' Focus and selection are restored so the user can retype at once if the value was
             ' rejected or changed.
             DirectCast(sender, TextBox).Focus()
@@ -144,8 +143,8 @@ Partial Public Class LIN_Configuration
     Private Sub Frame_lst_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstData.SelectedIndexChanged, lstSignal.SelectedIndexChanged, lstFrmList.SelectedIndexChanged
         '/** Test for BLOCK EVENTS FLAG in form load, unload and config-read
         If bBlockEvents Then Exit Sub
-        Dim v As Object = CType(sender, ListBox).SelectedItem
-        OnShowPageFrame(DirectCast(sender, ListBox).Name, "Frame", v)
+        Dim vin As Object = CType(sender, ListBox).SelectedItem
+        OnShowPageFrame(DirectCast(sender, ListBox).Name, "Frame", vin)
     End Sub
 
 
