@@ -9,7 +9,7 @@ Namespace LorreTec
         ' String with key "LIN_Slave<n>_FltSt" records the names of the response error flags
         ' associated with each slave node in cluster, each enclosed in "#".
         '--------------
-        Public Sub UpdateNodeFltst(ByVal Sch As Integer, ByVal l As Integer, ByVal key As Integer)
+        Public Sub UpdateNodeFltst(ByVal Slv As Integer, ByVal l As Integer, ByVal key As Integer)
             Dim a, n As Integer
             Dim L0 As Integer
             Dim s As Object = "LIN_Slave"
@@ -19,10 +19,10 @@ Namespace LorreTec
             If key <> False Then
                 ' Each flag is wrapped in its own pair of "#", so the stored string reads
                 ' "#a##b#". Flag names must not contain "#".
-                v(s & Sch & "_FltSt") = v(s & Sch & "_FltSt") & "#" & lstSigLst.Items.Item(l) & "#"
+                v(s & Slv & "_FltSt") = v(s & Slv & "_FltSt") & "#" & lstSigLst.Items.Item(l) & "#"
             Else
                 ' Remove the response error from the vars....
-                str = Replace(v(s & Sch & "_FltSt"), "##", "#")
+                str = Replace(v(s & Slv & "_FltSt"), "##", "#")
                 ' Collapsing the doubled marks and dropping the first mark leaves one "#" after
                 ' each name, so "#a##b##c#" becomes "a#b#c#".
                 str = Strings.Right(str, Len(str) - 1)
@@ -53,7 +53,7 @@ Namespace LorreTec
                 str = Replace(str, "#", "##")
                 str = "#" & str
                 str = Strings.Left(str, Len(str) - 1)
-                v(s & Sch & "_FltSt") = str
+                v(s & Slv & "_FltSt") = str
 
             End If
             '-----------

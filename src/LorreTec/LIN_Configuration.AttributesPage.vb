@@ -10,22 +10,22 @@ Partial Public Class LIN_Configuration
     ''' </summary>
     Public Sub ChangeUNCD2Evnt(ByVal Frm As Integer)
         Dim i2 As Integer
-        Dim strFile As String
+        Dim strFIDs As String
         Dim UnCdFrmNm As String
-        Dim test4 As Object
+        Dim FIDList As Object
         Dim delimiter As String
         Dim i1 As Integer
         Dim t1 As Integer
 
         If v("LIN_Frame" & Frm & "_FIDCnt") Then
-            strFile = v("LIN_Frame" & Frm & "_FIDs")
+            strFIDs = v("LIN_Frame" & Frm & "_FIDs")
             delimiter = ","
-            test4 = strFile.Split_Fn(delimiter)
+            FIDList = strFIDs.Split_Fn(delimiter)
             For i1 = 0 To v("LIN_Frame" & Frm & "_FIDCnt") - 1
                 For i2 = 1 To v("Frame_Cnt")
                     ' Reset on each FID so that a name found for an earlier FID is never reused.
                     UnCdFrmNm = ""
-                    If v("LIN_Frame" & i2 & "_FID") = test4(i1) Then
+                    If v("LIN_Frame" & i2 & "_FID") = FIDList(i1) Then
                         UnCdFrmNm = v("LIN_Frame" & i2 & "_Name")
                         Exit For
                     End If

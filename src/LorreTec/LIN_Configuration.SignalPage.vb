@@ -31,7 +31,7 @@ Partial Public Class LIN_Configuration
         ' frmLinAppTool for this cast to succeed.
         v = CType(Owner, frmLinAppTool).pControl.r.v
         Dim temp As String, tempval As String, TmpStr, ValueStr, SignalListType As String, Sub_Index As Integer
-        Dim ByteArr As Integer, Index, ByteNo, onefourth As Integer
+        Dim ByteArr As Integer, Index, ByteNo, OldByteCnt As Integer
         bBlockEvents = True
 
         If Not v Is Nothing Then
@@ -79,11 +79,11 @@ Partial Public Class LIN_Configuration
                                                         ' Growing a byte array appends one "0" per added
                                                         ' byte, from the old byte count up to the new one.
                                                         ' For example, going from size 16 to 32 gives
-                                                        ' onefourth 2 and ByteNo 4, so "12,34" becomes
+                                                        ' OldByteCnt 2 and ByteNo 4, so "12,34" becomes
                                                         ' "12,34,0,0".
-                                                        onefourth = ByteArr \ 8
+                                                        OldByteCnt = ByteArr \ 8
                                                         temp = ""
-                                                        For index = onefourth To ByteNo - 1
+                                                        For index = OldByteCnt To ByteNo - 1
                                                             temp &= "0,"
                                                         Next index
                                                         ' Drops the trailing comma left by the loop.
@@ -151,9 +151,9 @@ Partial Public Class LIN_Configuration
                                                 v(SignalListType & SignalCnt & "_Size") = vin
                                                 ByteNo = CInt(v(SignalListType & SignalCnt & "_Size") \ 8)
                                                 If ByteArr < v(SignalListType & SignalCnt & "_Size") Then
-                                                    onefourth = ByteArr \ 8
+                                                    OldByteCnt = ByteArr \ 8
                                                     temp = ""
-                                                    For index = onefourth To ByteNo - 1
+                                                    For index = OldByteCnt To ByteNo - 1
                                                         temp &= "0,"
                                                     Next index
                                                     temp = Strings.Left(temp, Len(temp) - 1)
@@ -208,9 +208,9 @@ Partial Public Class LIN_Configuration
                                                     v(SignalListType & SignalCnt & "_Size") = vin
                                                     ByteNo = CInt(v(SignalListType & SignalCnt & "_Size") \ 8)
                                                     If ByteArr < v(SignalListType & SignalCnt & "_Size") Then
-                                                        onefourth = ByteArr \ 8
+                                                        OldByteCnt = ByteArr \ 8
                                                         temp = ""
-                                                        For index = onefourth To ByteNo - 1
+                                                        For index = OldByteCnt To ByteNo - 1
                                                             temp &= "0,"
                                                         Next index
                                                         temp = Strings.Left(temp, Len(temp) - 1)
@@ -265,11 +265,11 @@ Partial Public Class LIN_Configuration
                                                 v(SignalListType & SignalCnt & "_Size") = Int32.Parse(vin.ToString())
                                                 ByteNo = Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) \ 8
                                                 If ByteArr < Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) Then
-                                                    onefourth = ByteArr \ 8
+                                                    OldByteCnt = ByteArr \ 8
                                                     temp = ""
                                                     ' For example, going from size 8 to 24 runs the loop
                                                     ' for bytes 1 and 2 and appends "0,0".
-                                                    For index = onefourth To ByteNo - 1 'checking available bytes in byte value and appending zero(s)
+                                                    For index = OldByteCnt To ByteNo - 1 'checking available bytes in byte value and appending zero(s)
                                                         temp += "0,"
                                                     Next
                                                     temp = temp.Substring(0, temp.Length - 1)
