@@ -66,8 +66,7 @@ Namespace LorreTec
             End If
             'get selected index value
             ' trigger the common Form 2 method
-            Dim ComboObject As Object = DirectCast(sender, ListBox).SelectedItem
-            OnShowPageAttributes(DirectCast(sender, ListBox).Name, "Attributes", ComboObject)
+            OnShowPageAttributes(DirectCast(sender, ListBox).Name, "Attributes", DirectCast(sender, ListBox).SelectedItem)
         End Sub
         Private Sub Attributes_Combo_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cboRspErr.SelectedIndexChanged
             ' avoid event handling during initialization
@@ -76,8 +75,7 @@ Namespace LorreTec
             End If
             'get selected index value
             ' trigger the common Form 2 method
-            Dim ComboObject As Object = DirectCast(sender, ComboBox).SelectedItem
-            OnShowPageAttributes(DirectCast(sender, ComboBox).Name, "Attributes", ComboObject)
+            OnShowPageAttributes(DirectCast(sender, ComboBox).Name, "Attributes", DirectCast(sender, ComboBox).SelectedItem)
         End Sub
         ''' <summary>
         ''' Implementation of Click Events on Page Attributes.

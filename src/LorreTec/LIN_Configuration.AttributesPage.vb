@@ -116,58 +116,43 @@ Partial Public Class LIN_Configuration
 #Region "page handles"
 
     Private Sub Signal_Combo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLssigsize.SelectedIndexChanged, cboLspub.SelectedIndexChanged
-        Dim val As Object
-
         With CType(sender, ComboBox)
             ' bBlockEvents is set while the form refills its controls, so changes made by code are
             ' not forwarded as user edits.
             If bBlockEvents Then Exit Sub
-            val = .SelectedItem
-            OnShowPageSignal(.Name, "Signal", val)
+            OnShowPageSignal(.Name, "Signal", .SelectedItem)
         End With
     End Sub
     Private Sub Signal_TextBox_keyPres(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLssigOff.KeyPress, txtLsint.KeyPress, txtLssigname.KeyPress
-        Dim val As Object
-
         With CType(sender, TextBox)
             If bBlockEvents Then Exit Sub
             ' Text boxes forward only on Enter. Reselecting the text lets the next value overwrite
             ' it.
             If e.KeyChar = vbCr Then
-                val = .Text
-                OnShowPageSignal(.Name, "Signal", val)
+                OnShowPageSignal(.Name, "Signal", .Text)
                 .Focus()
                 .SelectAll()
             End If
         End With
     End Sub
     Private Sub Signal_lst_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstLssub.SelectedIndexChanged, lstLssiglst.SelectedIndexChanged, lstLssub1.SelectedIndexChanged
-        Dim val As Object
-
         With CType(sender, ListBox)
             If bBlockEvents Then Exit Sub
-            val = .SelectedItem
-            OnShowPageSignal(.Name, "Signal", val)
+            OnShowPageSignal(.Name, "Signal", .SelectedItem)
         End With
     End Sub
     Private Sub Signal_CheckBox_Onshow(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk0.CheckedChanged, chk1.CheckedChanged, chk10.CheckedChanged, chk11.CheckedChanged, chk12.CheckedChanged, chk13.CheckedChanged, chk14.CheckedChanged, chk15.CheckedChanged, chk9.CheckedChanged, chk8.CheckedChanged, chk7.CheckedChanged, chk6.CheckedChanged, chk5.CheckedChanged, chk4.CheckedChanged, chk3.CheckedChanged, chk2.CheckedChanged
-        Dim val As Object
-
         With CType(sender, CheckBox)
             If bBlockEvents Then Exit Sub
-            val = .Checked
-            OnShowPageSignal(.Name, "Signal", val)
+            OnShowPageSignal(.Name, "Signal", .Checked)
         End With
     End Sub
     Private Sub Signal_Option_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optLssigS.CheckedChanged, optLssigBA.CheckedChanged
-        Dim val As Object
-
         With CType(sender, RadioButton)
             ' Switching options raises CheckedChanged on both buttons. Only the newly checked one
             ' is forwarded.
             If bBlockEvents Or Not .Checked Then Exit Sub
-            val = .Checked
-            OnShowPageSignal(.Name, "Signal", val)
+            OnShowPageSignal(.Name, "Signal", .Checked)
         End With
     End Sub
 

@@ -117,9 +117,8 @@ Partial Public Class LIN_Configuration
     Private Sub Frame_Combo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbo_publish.SelectedIndexChanged, cboFrmType.SelectedIndexChanged, cbo_size.SelectedIndexChanged
         '/** Test for BLOCK EVENTS FLAG in form load, unload and config-read
         If bBlockEvents Then Exit Sub
-        Dim vin As Object = CType(sender, ComboBox).SelectedItem
         ' The control name tells the page handler which frame field was edited.
-        OnShowPageFrame(DirectCast(sender, ComboBox).Name, "Frame", vin)
+        OnShowPageFrame(DirectCast(sender, ComboBox).Name, "Frame", CType(sender, ComboBox).SelectedItem)
     End Sub
 
     Private Sub Frame_TextBox_keyPres(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMaxft.KeyPress, txtMinft.KeyPress, txtClsnRslvr.KeyPress, txtEvtSPRDid.KeyPress, txt_msgid.KeyPress, txtID.KeyPress, txtFrameName.KeyPress
@@ -127,8 +126,7 @@ Partial Public Class LIN_Configuration
         If bBlockEvents Then Exit Sub
         ' Text is committed only on Enter; other keys are typed normally.
         If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Enter) Then
-            Dim vin As Object = CType(sender, TextBox).Text
-            OnShowPageFrame(DirectCast(sender, TextBox).Name, "Frame", vin)
+            OnShowPageFrame(DirectCast(sender, TextBox).Name, "Frame", CType(sender, TextBox).Text)
             ' Focus and selection are restored so the user can retype at once if the value was
             ' rejected or changed.
             DirectCast(sender, TextBox).Focus()
@@ -143,8 +141,7 @@ Partial Public Class LIN_Configuration
     Private Sub Frame_lst_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstData.SelectedIndexChanged, lstSignal.SelectedIndexChanged, lstFrmList.SelectedIndexChanged
         '/** Test for BLOCK EVENTS FLAG in form load, unload and config-read
         If bBlockEvents Then Exit Sub
-        Dim vin As Object = CType(sender, ListBox).SelectedItem
-        OnShowPageFrame(DirectCast(sender, ListBox).Name, "Frame", vin)
+        OnShowPageFrame(DirectCast(sender, ListBox).Name, "Frame", CType(sender, ListBox).SelectedItem)
     End Sub
 
 

@@ -113,10 +113,8 @@ Partial Public Class LIN_Configuration
         ' The flag starts True, so nothing is forwarded until the caller clears it. While it is
         ' True, changes made in code, such as those from UpdateControls, are not echoed back.
         If bBlockEvents = True Then Return
-        Dim v1 As Object
         ' SelectedItem is Nothing when the selection is cleared, and Nothing is forwarded as is.
-        v1 = CType(sender, ComboBox).SelectedItem
-        OnShowPageGeneral(CType(sender, ComboBox).Name, "General", v1)
+        OnShowPageGeneral(CType(sender, ComboBox).Name, "General", CType(sender, ComboBox).SelectedItem)
 
     End Sub
 
@@ -128,9 +126,7 @@ Partial Public Class LIN_Configuration
         ' selected button, once per switch, so the value sent is always True.
         If CType(sender, RadioButton).Checked = False Then Return
 
-        Dim v1 As Object
-        v1 = CType(sender, RadioButton).Checked
-        OnShowPageGeneral(CType(sender, RadioButton).Name, "General", v1)
+        OnShowPageGeneral(CType(sender, RadioButton).Name, "General", CType(sender, RadioButton).Checked)
 
     End Sub
 
@@ -143,9 +139,7 @@ Partial Public Class LIN_Configuration
         If bBlockEvents = True Then Return
         ' Only Enter forwards the text. Other keys edit the box normally.
         If e.KeyChar <> ChrW(Keys.Enter) Then Exit Sub
-        Dim v1 As Object
-        v1 = CType(sender, TextBox).Text
-        OnShowPageGeneral(CType(sender, TextBox).Name, "General", v1)
+        OnShowPageGeneral(CType(sender, TextBox).Name, "General", CType(sender, TextBox).Text)
         ' Keeping focus with the text selected lets the next entry replace the value.
         CType(sender, TextBox).Focus()
         CType(sender, TextBox).SelectAll()

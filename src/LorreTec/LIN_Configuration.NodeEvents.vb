@@ -138,15 +138,11 @@ Namespace LorreTec
         End Function
         Private Sub Node_lstLnslvs_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstLnslvs.SelectedIndexChanged
             If bBlockEvents Then Exit Sub
-            Dim temp As Object
-            temp = lstLnslvs.SelectedItem
-            Call OnShowPageNode("lstLnslvs", "Node", temp)
+            Call OnShowPageNode("lstLnslvs", "Node", lstLnslvs.SelectedItem)
         End Sub
         Private Sub Node_Combo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLPver1.SelectedIndexChanged
             If bBlockEvents Then Exit Sub
-            Dim temp As Object
-            temp = CType(sender, System.Windows.Forms.ComboBox).SelectedItem
-            Call OnShowPageNode(CType(sender, System.Windows.Forms.ComboBox).Name, "Node", temp)
+            Call OnShowPageNode(CType(sender, System.Windows.Forms.ComboBox).Name, "Node", CType(sender, System.Windows.Forms.ComboBox).SelectedItem)
         End Sub
 
         ''' <summary>
@@ -154,11 +150,9 @@ Namespace LorreTec
         ''' </summary>
         Private Sub Node_TextBox_keyPres(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLN_Cr.KeyPress, txtLN_As.KeyPress, _
             txtLstmin.KeyPress, txtLp2min.KeyPress, txtLnad.KeyPress, txtLvid.KeyPress, txtLfid.KeyPress, txtLsid.KeyPress, txtLrmrk.KeyPress, txtLnode.KeyPress
-            Dim temp As Object
             If bBlockEvents Then Exit Sub
             If e.KeyChar = ChrW(Keys.Enter) Then
-                temp = CType(sender, System.Windows.Forms.TextBox).Text
-                Call OnShowPageNode(CType(sender, System.Windows.Forms.TextBox).Name, "Node", temp)
+                Call OnShowPageNode(CType(sender, System.Windows.Forms.TextBox).Name, "Node", CType(sender, System.Windows.Forms.TextBox).Text)
                 ' Focus and selection are restored so the next typing replaces the value just
                 ' applied.
                 CType(sender, System.Windows.Forms.TextBox).Focus()
