@@ -64,7 +64,7 @@ Partial Public Class LIN_Configuration
 
         Dim i As Short, d As Short
         Dim showPageReturnCode As Boolean = False
-        Dim linFrmName As String = "LIN_SCH"
+        Dim linSchName As String = "LIN_SCH"
         Dim frms As Object
 
         ' Stays True while lists are refilled. btnSLAdd_Click returns at once while it is set.
@@ -85,7 +85,7 @@ Partial Public Class LIN_Configuration
                     If Trim(vin) <> "" Then
                         ' The name is stored only if no entry in lstSLst already has it.
                         If CheckListNames(lstSLst, vin) = False Then
-                            v(linFrmName & CStr(d) & "_Name") = vin
+                            v(linSchName & CStr(d) & "_Name") = vin
                         Else
                             USERMESSAGE(SAME_LIST_NAME)
                         End If
@@ -125,7 +125,7 @@ Partial Public Class LIN_Configuration
 
             With txtSchd
                 If v("LIN_ScheduleList_EXIST") Then
-                    .Text = v(linFrmName & CStr(d) & "_Name")
+                    .Text = v(linSchName & CStr(d) & "_Name")
                 Else
                     .Text = ""
                 End If
@@ -135,9 +135,9 @@ Partial Public Class LIN_Configuration
             With lstSchd
                 .Items.Clear()
                 If v("LIN_ScheduleList_EXIST") Then
-                    If v(linFrmName & CStr(d) & "_FCnt") Then
-                        frms = SplitForHash(v(linFrmName & CStr(d) & "_Frms"))
-                        For i = 0 To v(linFrmName & CStr(d) & "_FCnt") - 1
+                    If v(linSchName & CStr(d) & "_FCnt") Then
+                        frms = SplitForHash(v(linSchName & CStr(d) & "_Frms"))
+                        For i = 0 To v(linSchName & CStr(d) & "_FCnt") - 1
                             .Items.Add(frms(i))
                         Next
                         If .Items.Count <> 0 Then
@@ -162,7 +162,7 @@ Partial Public Class LIN_Configuration
                 .Items.Clear()
                 If v("LIN_ScheduleList_EXIST") Then
                     For i = 1 To v("LIN_SCHCnt")
-                        .Items.Add(v(linFrmName & CStr(i) & "_Name"))
+                        .Items.Add(v(linSchName & CStr(i) & "_Name"))
                     Next
                     If .Items.Count <> 0 Then
                         If .Items.Count <= v("LIST_SCH3_INDEX") Then
