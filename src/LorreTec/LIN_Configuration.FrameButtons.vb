@@ -39,7 +39,7 @@ Partial Public Class LIN_Configuration
                 ' button instead of adding.
                 If lstFrmList.Items.Count < 60 Then
                     v("LIN_FrameList_EXIST") = True
-                    FrameKey = GetIndex(lstFrmList) + 1
+                    FrameKey = GetHighestItemNumber(lstFrmList) + 1
                     With lstFrmList
                         .Items.Add("Frame" & FrameKey)
                         .SelectedIndex = .Items.Count - 1

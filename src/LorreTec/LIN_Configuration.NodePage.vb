@@ -297,7 +297,7 @@ Partial Public Class LIN_Configuration
 					' The new name number is one above the highest trailing number in the list,
 					' for example Slave1 and Slave3 give Slave4. The store key is the list
 					' position instead, which here is 3.
-					NodKey = GetIndex(lstLnslvs) + 1
+					NodKey = GetHighestItemNumber(lstLnslvs) + 1
 
 					lstLnslvs.Items.Add("Slave" & NodKey)
 					lstLnslvs.SelectedIndex = lstLnslvs.Items.Count - 1
@@ -352,7 +352,7 @@ Partial Public Class LIN_Configuration
 	''' <summary>
 	''' Returns 0 for an empty list or when no item ends in digits.
 	''' </summary>
-	Public Function GetIndex(ByVal ControlIndex As ListBox) As Integer
+	Public Function GetHighestItemNumber(ByVal lstBox As ListBox) As Integer
 		Dim s As String
 		Dim q As String
 		Dim t As String
@@ -363,10 +363,10 @@ Partial Public Class LIN_Configuration
 		Dim tempIdx As Integer = 0
 		Dim maxIdx As Integer = 0
 		
-		endidx = ControlIndex.Items.Count - 1
+		endidx = lstBox.Items.Count - 1
 
 		For index = 0 To endidx
-			s = ControlIndex.Items(index).ToString
+			s = lstBox.Items(index).ToString
 			q = ""
 			' Tries ever longer suffixes and keeps the longest one that parses, so "Slave12" gives
 			' 12.
@@ -383,9 +383,9 @@ Partial Public Class LIN_Configuration
 			If (tempIdx > maxIdx) Then maxIdx = tempIdx
 		Next
 
-		GetIndex = maxIdx
+		GetHighestItemNumber = maxIdx
 
-		Return GetIndex
+		Return GetHighestItemNumber
 	End Function
 	
 	Public Function ChkIfNodeAddrExist(ByVal NodeAddr As Integer) As Boolean

@@ -104,7 +104,7 @@ Partial Public Class LIN_Configuration
                 ' again.
                 If v("LIN_SCHCnt") < 60 Then
                     If lstSLst.Items.Count Then
-                        SchKey = GetIndex(lstSLst) + 1
+                        SchKey = GetHighestItemNumber(lstSLst) + 1
                     Else
                         SchKey = 1
                         ' An empty list resets the slot counter, so numbering restarts at slot 1.

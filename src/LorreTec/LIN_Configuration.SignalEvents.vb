@@ -23,7 +23,7 @@ Partial Public Class LIN_Configuration
 			'Set new SignalID and Add Signal
 			
 			If lstLssiglst.Items.Count Then
-				SigKey = GetIndex(lstLssiglst) + 1
+				SigKey = GetHighestItemNumber(lstLssiglst) + 1
 			Else
 				SigKey = 1
 				' With an empty list the count restarts, so the new signal lands in slot 1.
