@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Windows.Forms
 Imports System.text
 
 
@@ -19,7 +18,6 @@ Namespace LorreTec
             Dim ListIndex As Integer
             Dim ListString As String
             ' Added
-            Dim dummy As Object
             Dim Count As Integer
             'END
 
@@ -119,10 +117,9 @@ Namespace LorreTec
 
             ' When the last node was deleted, -1 is stored here.
             v.Item("LIST_NODE_INDEX") = lstLnslvs.SelectedIndex
-            dummy = Nothing
             ' The refresh runs while bBlockEvents is still True, so control changes it causes are
             ' not handled as user edits.
-            Call OnShowPageNode("", "Node", dummy)
+            Call OnShowPageNode("", "Node", Nothing)
             bBlockEvents = False
 
         End Sub
@@ -141,15 +138,11 @@ Namespace LorreTec
         End Function
         Private Sub Node_lstLnslvs_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstLnslvs.SelectedIndexChanged
             If bBlockEvents Then Exit Sub
-            Dim temp As Object
-            temp = lstLnslvs.SelectedItem
-            Call OnShowPageNode("lstLnslvs", "Node", temp)
+            Call OnShowPageNode("lstLnslvs", "Node", lstLnslvs.SelectedItem)
         End Sub
         Private Sub Node_Combo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLPver1.SelectedIndexChanged
             If bBlockEvents Then Exit Sub
-            Dim temp As Object
-            temp = CType(sender, System.Windows.Forms.ComboBox).SelectedItem
-            Call OnShowPageNode(CType(sender, System.Windows.Forms.ComboBox).Name, "Node", temp)
+            Call OnShowPageNode(CType(sender, System.Windows.Forms.ComboBox).Name, "Node", CType(sender, System.Windows.Forms.ComboBox).SelectedItem)
         End Sub
 
         ''' <summary>
@@ -157,11 +150,9 @@ Namespace LorreTec
         ''' </summary>
         Private Sub Node_TextBox_keyPres(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLN_Cr.KeyPress, txtLN_As.KeyPress, _
             txtLstmin.KeyPress, txtLp2min.KeyPress, txtLnad.KeyPress, txtLvid.KeyPress, txtLfid.KeyPress, txtLsid.KeyPress, txtLrmrk.KeyPress, txtLnode.KeyPress
-            Dim temp As Object
             If bBlockEvents Then Exit Sub
             If e.KeyChar = ChrW(Keys.Enter) Then
-                temp = CType(sender, System.Windows.Forms.TextBox).Text
-                Call OnShowPageNode(CType(sender, System.Windows.Forms.TextBox).Name, "Node", temp)
+                Call OnShowPageNode(CType(sender, System.Windows.Forms.TextBox).Name, "Node", CType(sender, System.Windows.Forms.TextBox).Text)
                 ' Focus and selection are restored so the next typing replaces the value just
                 ' applied.
                 CType(sender, System.Windows.Forms.TextBox).Focus()

@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports System.Windows.Forms
 Namespace LorreTec
 Partial Public Class LIN_Configuration
     Inherits System.Windows.Forms.Form
@@ -23,14 +22,13 @@ Partial Public Class LIN_Configuration
         Dim TmpSigStart, TmpSigLen, TmpFrmSigStart As Short
         Dim FrameID As Short
         Dim RespErrSigName As String
-        Dim PageObj As Object
 
         Select Case Controlname
             Case "btnFrmAdd"
                 ' Adding the first frame also fills slots 61 and 62, beyond the 60 signal-carrying
                 ' slots, with eight MasterReq and eight SlaveResp signals each.
                 If lstFrmList.Items.Count = 0 Then
-                    OnShowPageFrame("", "Frame", PageObj)
+                    OnShowPageFrame("", "Frame", Nothing)
                     v(NewFrameName & "61_Signal") = "MasterReq0#MasterReq1#MasterReq2#MasterReq3#MasterReq4#MasterReq5#MasterReq6#MasterReq7#"
                     v(NewFrameName & "62_Signal") = "SlaveResp8#SlaveResp9#SlaveResp10#SlaveResp11#SlaveResp12#SlaveResp13#SlaveResp14#SlaveResp15#"
                     v(NewFrameName & "61_SigCnt") = 8
@@ -41,7 +39,7 @@ Partial Public Class LIN_Configuration
                 ' button instead of adding.
                 If lstFrmList.Items.Count < 60 Then
                     v("LIN_FrameList_EXIST") = True
-                    FrameKey = GetIndex(lstFrmList) + 1
+                    FrameKey = GetHighestItemNumber(lstFrmList) + 1
                     With lstFrmList
                         .Items.Add("Frame" & FrameKey)
                         .SelectedIndex = .Items.Count - 1
