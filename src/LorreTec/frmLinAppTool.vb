@@ -14,7 +14,7 @@ Partial Public Class frmLinAppTool
     Private fSave As Boolean = True
     Private fLoad As Boolean = False
     Private cgFlag As Boolean = False
-    Private fselectCtrl As Boolean = False
+    Private fDeviceSelected As Boolean = False
     Private prjLocation As String = String.Empty
     Private bdevice As String
     Private bdisableAllEvents As String = CStr(False)
@@ -61,7 +61,7 @@ Partial Public Class frmLinAppTool
 
         Try
 
-            If fselectCtrl Then
+            If fDeviceSelected Then
 
                 ecu = New ECU_Configuration
 
@@ -85,7 +85,7 @@ Partial Public Class frmLinAppTool
         Try
 
 
-            If fselectCtrl Then
+            If fDeviceSelected Then
 
                 ldf = New LIN_Configuration
 
@@ -104,7 +104,7 @@ Partial Public Class frmLinAppTool
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                                                                           Handles btnExit.Click, ExitToolStripMenuItem.Click
 
-        If fselectCtrl Then
+        If fDeviceSelected Then
             savedata()
         End If
 
@@ -132,9 +132,9 @@ Partial Public Class frmLinAppTool
 
             pControl.LoadVars(datafilename)
             pControl.Ldf.r = pControl.r
-            initilize_value(pControl.Ldf.r)
+            InitializeValues(pControl.Ldf.r)
             cgFlag = True
-            fselectCtrl = True
+            fDeviceSelected = True
             Device = cbo_device.Text.Trim
             If pControl.Ldf.r.v("DeviceName") = "TLE9832" Then
                 pControl.Ldf.r.v("MAIN_FCLK") = 40.0
@@ -158,7 +158,7 @@ Partial Public Class frmLinAppTool
 
     Private Sub btnCodeGen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCodeGen.Click
 
-        If fselectCtrl Then
+        If fDeviceSelected Then
 
             If fSave = True Then
 
@@ -198,7 +198,7 @@ Partial Public Class frmLinAppTool
 
     Private Sub SaveProjectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveProjectToolStripMenuItem.Click
         Try
-            If fselectCtrl Then
+            If fDeviceSelected Then
 
                 If currentFile = String.Empty Then
                     SaveAsProjectToolStripMenuItem_Click(Me, e)
@@ -234,7 +234,7 @@ Partial Public Class frmLinAppTool
         fSave = True
         fLoad = False
         cgFlag = False
-        fselectCtrl = False
+        fDeviceSelected = False
         bdisableAllEvents = CStr(True)
         cbo_device.SelectedIndex = -1
         cbo_device.Text = String.Empty
@@ -246,7 +246,7 @@ Partial Public Class frmLinAppTool
     Private Sub OpenProjectToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenProjectToolStripMenuItem.Click
 
         Dim openFromFile As DialogResult
-        Dim htmlReader As System.IO.Stream = Nothing
+        Dim projectReader As System.IO.Stream = Nothing
         Dim s() As String
         Dim i As Integer
         Dim oldControl As ProjectController = pControl, oldDevice As Object = Device
@@ -275,14 +275,14 @@ Partial Public Class frmLinAppTool
             Try
                 Me.Cursor = Cursors.WaitCursor
 
-                htmlReader = System.IO.File.Open(filename, System.IO.FileMode.Open)
+                projectReader = System.IO.File.Open(filename, System.IO.FileMode.Open)
 
                 Dim formatter As New BinaryFormatter With {.Binder = New ProjectFileBinder}
                 pControl = New ProjectController
-                Device = CStr(formatter.Deserialize(htmlReader))
-                pControl.LDFFileName = CStr(formatter.Deserialize(htmlReader))
-                pControl.r.v = CType(formatter.Deserialize(htmlReader), Vars)
-                htmlReader.Close()
+                Device = CStr(formatter.Deserialize(projectReader))
+                pControl.LDFFileName = CStr(formatter.Deserialize(projectReader))
+                pControl.r.v = CType(formatter.Deserialize(projectReader), Vars)
+                projectReader.Close()
 
                 pControl.Ldf.r = pControl.r
                 'LDF file to load
@@ -296,15 +296,15 @@ Partial Public Class frmLinAppTool
                 currentFile = pControl.LDFFileName
                 Me.Cursor = Cursors.Default
                 fLoad = True
-                fselectCtrl = True
+                fDeviceSelected = True
                 cbo_device.Text = Device
                 bdisableAllEvents = CStr(False)
             Catch ex As Exception
                 MessageBox.Show("LIN Configuration File Open Error", "LIN GUI Configurator", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 pControl = oldControl
                 Device = oldDevice
-                If htmlReader IsNot Nothing Then
-                    htmlReader.Close()
+                If projectReader IsNot Nothing Then
+                    projectReader.Close()
                 End If
                 bdisableAllEvents = CStr(False)
                 Me.Cursor = Cursors.Default
@@ -344,32 +344,32 @@ Partial Public Class frmLinAppTool
 
     Private Sub WriteFile()
 
-        Dim htmlWriter As System.IO.Stream = Nothing
+        Dim projectWriter As System.IO.Stream = Nothing
         Try
 
             Me.Cursor = Cursors.WaitCursor
-            htmlWriter = System.IO.File.Open(filename, System.IO.FileMode.Create)
+            projectWriter = System.IO.File.Open(filename, System.IO.FileMode.Create)
 
             Dim formatter As New BinaryFormatter
-            formatter.Serialize(htmlWriter, TryCast(Device, String))
-            formatter.Serialize(htmlWriter, pControl.LDFFileName)
-            formatter.Serialize(htmlWriter, pControl.r.v)
-            htmlWriter.Close()
+            formatter.Serialize(projectWriter, TryCast(Device, String))
+            formatter.Serialize(projectWriter, pControl.LDFFileName)
+            formatter.Serialize(projectWriter, pControl.r.v)
+            projectWriter.Close()
             fSave = True
             currentFile = filename
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             MessageBox.Show("LIN Configuration File Save Error", "LIN GUI Configurator", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             currentFile = String.Empty
-            If htmlWriter IsNot Nothing Then
-                htmlWriter.Close()
+            If projectWriter IsNot Nothing Then
+                projectWriter.Close()
             End If
             Me.Cursor = Cursors.Default
         End Try
 
 
     End Sub
-    Public Sub initilize_value(ByVal r As ProjectData)
+    Public Sub InitializeValues(ByVal r As ProjectData)
         r.v("LIN_Sig1_Name") = ""
         r.v("LIN_Sig1_Pub") = ""
         r.v("LIN_Slave1_RspErr") = ""
@@ -381,7 +381,7 @@ Partial Public Class frmLinAppTool
         Try
             Dim s() As String
             Dim i As Integer
-            If fselectCtrl Then
+            If fDeviceSelected Then
 
                 SaveFileDialog1.Title = "Save As..."
                 SaveFileDialog1.Filter = "LIN Configuration|*.IFX"
