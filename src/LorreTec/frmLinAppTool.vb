@@ -17,7 +17,7 @@ Partial Public Class frmLinAppTool
     Private fDeviceSelected As Boolean = False
     Private prjLocation As String = String.Empty
     Private bdevice As String
-    Private bdisableAllEvents As String = CStr(False)
+    Private bdisableAllEvents As Boolean = False
 
 #End Region
     Public Property Device() As Object
@@ -127,7 +127,7 @@ Partial Public Class frmLinAppTool
         btnCodeGen.Enabled = False
 
         Dim datafilename As String
-        If (Not (cbo_device.Text.Equals(String.Empty)) And Not (CBool(bdisableAllEvents))) Then
+        If (Not (cbo_device.Text.Equals(String.Empty)) And Not (bdisableAllEvents)) Then
             datafilename = ".\DATA\" & cbo_device.Text.Trim & ".VARS"
 
             pControl.LoadVars(datafilename)
@@ -235,10 +235,10 @@ Partial Public Class frmLinAppTool
         fLoad = False
         cgFlag = False
         fDeviceSelected = False
-        bdisableAllEvents = CStr(True)
+        bdisableAllEvents = True
         cbo_device.SelectedIndex = -1
         cbo_device.Text = String.Empty
-        bdisableAllEvents = CStr(False)
+        bdisableAllEvents = False
         txt_sys_clk.Text = String.Empty
         txt_sys_clk.Enabled = False
     End Sub
@@ -251,7 +251,7 @@ Partial Public Class frmLinAppTool
         Dim i As Integer
         Dim oldControl As ProjectController = pControl, oldDevice As Object = Device
         If fSave = True Then
-            bdisableAllEvents = CStr(True)
+            bdisableAllEvents = True
 
             Me.OpenFileDialog1.Filter = "LIN Configuration|*.IFX"
 
@@ -260,14 +260,14 @@ Partial Public Class frmLinAppTool
             If openFromFile = Windows.Forms.DialogResult.Cancel Then
 
                 currentFile = String.Empty
-                bdisableAllEvents = CStr(False)
+                bdisableAllEvents = False
                 Exit Sub
 
             End If
 
             filename = OpenFileDialog1.FileName
             prjLocation = String.Empty
-            s = OpenFileDialog1.FileName.ToString.Split(New Char() {"\"c}, StringSplitOptions.RemoveEmptyEntries)
+            s = OpenFileDialog1.FileName.Split(New Char() {"\"c}, StringSplitOptions.RemoveEmptyEntries)
             For i = 0 To s.Length - 2
                 prjLocation += s(i) + "\"
             Next
@@ -298,7 +298,7 @@ Partial Public Class frmLinAppTool
                 fLoad = True
                 fDeviceSelected = True
                 cbo_device.Text = Device
-                bdisableAllEvents = CStr(False)
+                bdisableAllEvents = False
             Catch ex As Exception
                 MessageBox.Show("LIN Configuration File Open Error", "LIN GUI Configurator", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 pControl = oldControl
@@ -306,7 +306,7 @@ Partial Public Class frmLinAppTool
                 If projectReader IsNot Nothing Then
                     projectReader.Close()
                 End If
-                bdisableAllEvents = CStr(False)
+                bdisableAllEvents = False
                 Me.Cursor = Cursors.Default
 
             End Try
@@ -331,7 +331,7 @@ Partial Public Class frmLinAppTool
             End If
 
             filename = SaveFileDialog1.FileName
-            s = SaveFileDialog1.FileName.ToString.Split(New Char() {"\"c}, StringSplitOptions.RemoveEmptyEntries)
+            s = SaveFileDialog1.FileName.Split(New Char() {"\"c}, StringSplitOptions.RemoveEmptyEntries)
             For i = 0 To s.Length - 2
                 prjLocation += s(i) + "\"
             Next
@@ -390,7 +390,7 @@ Partial Public Class frmLinAppTool
 
                     filename = SaveFileDialog1.FileName
                     prjLocation = String.Empty
-                    s = SaveFileDialog1.FileName.ToString.Split(New Char() {"\"c}, StringSplitOptions.RemoveEmptyEntries)
+                    s = SaveFileDialog1.FileName.Split(New Char() {"\"c}, StringSplitOptions.RemoveEmptyEntries)
                     For i = 0 To s.Length - 2
                         prjLocation += s(i) + "\"
                     Next
@@ -412,7 +412,7 @@ Partial Public Class frmLinAppTool
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
 
         MessageBox.Show("LIN GUI Configurator" & Environment.NewLine & Environment.NewLine & _
-                        "Version: " & Application.ProductVersion.ToString.Substring(0, 5) & Environment.NewLine & Environment.NewLine & _
+                        "Version: " & Application.ProductVersion.Substring(0, 5) & Environment.NewLine & Environment.NewLine & _
                          "Copyrights @ " & Environment.NewLine & _
                         "Pelrebex Technologies", "LIN GUI Configurator", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
