@@ -8,7 +8,7 @@ Public Class ECU_Configuration
     ''' programmatic refresh of the controls.
     ''' </summary>
     Public bBlockEvents As Boolean = False
-    Dim bDisabled As Boolean = False
+    Dim bUartEnabled As Boolean = False
     Private populatingDisplay As Boolean = False
     Dim txSelIndex As Integer = 0
     Dim rxSelIndex As Integer = 0
@@ -449,13 +449,13 @@ Public Class ECU_Configuration
                 ' LIN_UARTen must hold a Boolean or the text "True"/"False"; a stored 0 or 1 makes
                 ' Boolean.Parse throw.
                 Me.chkUARTen.Checked = Boolean.Parse(var("LIN_UARTen").ToString)
-                ' bDisabled holds the UART enable state and gates the pin, mode, timer, node and
+                ' bUartEnabled holds the UART enable state and gates the pin, mode, timer, node and
                 ' NAD controls.
-                bDisabled = Boolean.Parse(var("LIN_UARTen").ToString)
+                bUartEnabled = Boolean.Parse(var("LIN_UARTen").ToString)
                 '#### uart
 
                 With cboUARTTx
-                    .Enabled = bDisabled
+                    .Enabled = bUartEnabled
                     .Items.Clear()
                     .Items.Add("No pins")
                     For j As Integer = 0 To pins.TXD.Length - 1
@@ -468,7 +468,7 @@ Public Class ECU_Configuration
                 End With
 
                 With cboUARTRx
-                    .Enabled = bDisabled
+                    .Enabled = bUartEnabled
                     .Items.Clear()
                     .Items.Add("No pins")
 
@@ -479,7 +479,7 @@ Public Class ECU_Configuration
                     .SelectedIndex = CInt(var("LIN_RX_Index"))
                 End With
 
-                UpdateInterfaeMode()
+                UpdateInterfaceMode()
                 UpdatePrimaryTimer()
                 UpdateSecondaryTimer()
                 UpdateNADNAC()
@@ -505,7 +505,7 @@ Public Class ECU_Configuration
                 If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
                     Me.txtLif0NAD.Text = CStr(var("LIN_LIf0NAD").ToString)
                 End If
-                UpdateResponeErrorFrame()
+                UpdateResponseErrorFrame()
                 UpdateRespErrFrameBitLoc()
                 UpdateSID()
                 UpdateFID()
@@ -681,7 +681,7 @@ Public Class ECU_Configuration
 
     Private Sub UpdateInterfaceNodeName()
         With cboLif0IND
-            .Enabled = bDisabled
+            .Enabled = bUartEnabled
             .Items.Clear()
             '#### New LDF
             If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
@@ -714,7 +714,7 @@ Public Class ECU_Configuration
         End With
     End Sub
 
-    Private Sub UpdateResponeErrorFrame()
+    Private Sub UpdateResponseErrorFrame()
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLif0REF.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
@@ -751,16 +751,16 @@ Public Class ECU_Configuration
     End Sub
 
     Private Sub UpdateNADNAC()
-        Me.txtLif0NAD.Enabled = bDisabled
+        Me.txtLif0NAD.Enabled = bUartEnabled
         Me.txtLif0NAD.Text = FormatTextOutput(var("LIN_if0NAD"), "D")
         ' NAC is display only; this form never enables it.
         Me.txtNAC.Enabled = False
         Me.txtNAC.Text = FormatTextOutput(var("LIN_NAC"), "H")
     End Sub
 
-    Private Sub UpdateInterfaeMode()
+    Private Sub UpdateInterfaceMode()
         With cboLif0Mod
-            .Enabled = bDisabled
+            .Enabled = bUartEnabled
             .Items.Clear()
             .Items.Add("Master")
             .Items.Add("Slave")
@@ -777,7 +777,7 @@ Public Class ECU_Configuration
 
     Private Sub UpdatePrimaryTimer()
         With cboLif0Tmrp
-            .Enabled = bDisabled
+            .Enabled = bUartEnabled
             .Items.Clear()
             .Text = String.Empty
 
@@ -804,7 +804,7 @@ Public Class ECU_Configuration
     Private Sub UpdateSecondaryTimer()
         With cboLif0Tmrs
             ' A secondary timer is offered only in slave mode with the UART enabled.
-            .Enabled = (var("LIN_If0mode").ToString.Equals("Slave")) And bDisabled
+            .Enabled = (var("LIN_If0mode").ToString.Equals("Slave")) And bUartEnabled
             .Items.Clear()
             .Text = String.Empty
 
