@@ -489,13 +489,13 @@ Public Class ECU_Configuration
                 If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
                     If var("LIN_LIf0Nn").ToString.Equals("LINMaster") Then
                         Me.txtLif0NAD.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                        Me.txtLif0NAD.Text = CStr(var("LIN_LIf0NAD").ToString)
+                        Me.txtLif0NAD.Text = var("LIN_LIf0NAD").ToString
                     Else
                         If var("LIN_LIf0Nn").ToString <> "" Then
                             Me.txtLif0NAD.Enabled = False
                             For i As Integer = 1 To Integer.Parse(var("Node_Cnt").ToString) - 1
                                 If String.Compare(var("LIN_LIf0Nn").ToString, var("LIN_Slave" + i.ToString + "_Name").ToString) = 0 Then
-                                    Me.txtLif0NAD.Text = CStr(var("LIN_Slave" + i.ToString + "_NAD").ToString)
+                                    Me.txtLif0NAD.Text = var("LIN_Slave" + i.ToString + "_NAD").ToString
                                 End If
                             Next
                         End If
@@ -503,7 +503,7 @@ Public Class ECU_Configuration
                     End If
                 End If
                 If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
-                    Me.txtLif0NAD.Text = CStr(var("LIN_LIf0NAD").ToString)
+                    Me.txtLif0NAD.Text = var("LIN_LIf0NAD").ToString
                 End If
                 UpdateResponseErrorFrame()
                 UpdateRespErrFrameBitLoc()
@@ -527,9 +527,9 @@ Public Class ECU_Configuration
                 Me.chkFID.Enabled = (var("LIN_ECERT")) Or (var("LIN_EDGNST"))
                 Me.chkFID.Checked = var("LIN_ELLDFID")
                 Me.txtDTb.Enabled = (var("LIN_ECERT")) Or (var("LIN_EDGNST"))
-                Me.txtDTb.Text = CStr(var("LIN_diagnosticTB").ToString)
+                Me.txtDTb.Text = var("LIN_diagnosticTB").ToString
                 Me.txtDRb.Enabled = (var("LIN_ECERT")) Or (var("LIN_EDGNST"))
-                Me.txtDRb.Text = CStr(var("LIN_diagnosticRB").ToString)
+                Me.txtDRb.Text = var("LIN_diagnosticRB").ToString
                 Me.optStatic.Enabled = var("LIN_ERDWR")
                 Me.optStatic.Checked = Convert.ToInt16(var("LIN_SigProto")) = 0
                 Me.optDynamic.Enabled = var("LIN_ERDWR")
@@ -542,7 +542,7 @@ Public Class ECU_Configuration
                 Me.optApplication.Enabled = var("LIN_LIf0en") And var("LIN_Protocol_Version").ToString = "2.1"
                 Me.optApplication.Checked = Convert.ToInt16(var("LIN_TPBuff")) = 0
                 Me.txtTPBuffsz.Enabled = var("LIN_LIf0en") And (var("LIN_Protocol_Version").ToString = "2.1" And Convert.ToInt16(var("LIN_TPBuff")) = 1)
-                Me.txtTPBuffsz.Text = CStr(var("LIN_TPBuffsz").ToString)
+                Me.txtTPBuffsz.Text = var("LIN_TPBuffsz").ToString
                 populatingDisplay = False
             Catch
                 populatingDisplay = False
@@ -555,13 +555,13 @@ Public Class ECU_Configuration
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLvid.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                Me.txtLvid.Text = CStr(var("LIN_variantID").ToString)
+                Me.txtLvid.Text = var("LIN_variantID").ToString
             Else
                 If var("LIN_LIf0Nn").ToString <> "" Then
                     Me.txtLvid.Enabled = False
                     For i As Integer = 1 To Integer.Parse(var("Node_Cnt").ToString) - 1
                         If var("LIN_LIf0Nn").ToString = var("LIN_Slave" + i.ToString + "_Name").ToString Then
-                            Me.txtLvid.Text = CStr(var("LIN_Slave" + i.ToString + "_VID").ToString)
+                            Me.txtLvid.Text = var("LIN_Slave" + i.ToString + "_VID").ToString
                         End If
                     Next
                 End If
@@ -585,13 +585,13 @@ Public Class ECU_Configuration
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLfid.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                Me.txtLfid.Text = CStr(var("LIN_functionID").ToString)
+                Me.txtLfid.Text = var("LIN_functionID").ToString
             Else
                 If var("LIN_LIf0Nn").ToString <> "" Then
                     Me.txtLfid.Enabled = False
                     For i As Integer = 1 To Integer.Parse(var("Node_Cnt").ToString) - 1
                         If var("LIN_LIf0Nn").ToString = var("LIN_Slave" + i.ToString + "_Name").ToString Then
-                            Me.txtLfid.Text = CStr(var("LIN_Slave" + i.ToString + "_FID").ToString)
+                            Me.txtLfid.Text = var("LIN_Slave" + i.ToString + "_FID").ToString
                         End If
                     Next
                 End If
@@ -615,13 +615,13 @@ Public Class ECU_Configuration
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLsid.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                Me.txtLsid.Text = CStr(var("LIN_supplierID").ToString)
+                Me.txtLsid.Text = var("LIN_supplierID").ToString
             Else
                 If var("LIN_LIf0Nn").ToString <> "" Then
                     Me.txtLsid.Enabled = False
                     For i As Integer = 0 To Integer.Parse(var("Node_Cnt").ToString) - 1
                         If var("LIN_LIf0Nn").ToString = var("LIN_Slave" + i.ToString + "_Name").ToString Then
-                            Me.txtLsid.Text = CStr(var("LIN_Slave" + i.ToString + "_SID").ToString)
+                            Me.txtLsid.Text = var("LIN_Slave" + i.ToString + "_SID").ToString
                         End If
                     Next
                 End If
@@ -656,7 +656,7 @@ Public Class ECU_Configuration
                     End If
                 End If
             End If
-            Me.txtLif0REFbl.Text = CStr(var("LIN_LIf0REFbl").ToString)
+            Me.txtLif0REFbl.Text = var("LIN_LIf0REFbl").ToString
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
@@ -727,7 +727,7 @@ Public Class ECU_Configuration
                     End If
                 End If
             End If
-            Me.txtLif0REF.Text = CStr(var("LIN_LIf0REF").ToString)
+            Me.txtLif0REF.Text = var("LIN_LIf0REF").ToString
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
