@@ -231,7 +231,7 @@ Public Class ECU_Configuration
                         ElseIf Trim(v(1)) = "Slave" Then
                             ' If declined, var keeps the old mode and the following UpdateUI puts
                             ' the old selection back in the combo.
-                            If Ask("By default Timer2 is selected as primary timer. " & vbCrLf & vbCrLf & "Do you want to continue?") Then
+                            If Ask(GlobalConstant.ECU_Timer2) Then
                                 var("LIN_if0mode") = v(1)
                                 var("LIN_LIf0Mode") = v(1) '** LIN_LIf0Mode used in LIN_IF_<Ch>.c file
                                 var("LIN_if0timerp") = "Timer T2"
