@@ -20,7 +20,7 @@ Namespace LorreTec
 
             LINGenerateLDF = False
 
-            Dim lArrayTemp As Object = r.ArrayA
+            Dim lArrayTemp As Object = r.Settings
 
             ''Datei offnen
             MyFN_Renamed = FreeFile()

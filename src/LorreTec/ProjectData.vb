@@ -1,11 +1,11 @@
 Namespace LorreTec
 ''' <summary>
-''' The settings of one project. ArrayA is the same store as v, indexed by setting name.
+''' The settings of one project. Settings is the same store as v, indexed by setting name.
 ''' </summary>
 Public Class ProjectData
     Public v As New Vars
 
-    Public ReadOnly Property ArrayA() As Object
+    Public ReadOnly Property Settings() As Object
         Get
             Return v
         End Get
