@@ -201,7 +201,6 @@ Public Class Vars            ' represents a collection of variables
     ''' <remarks></remarks>
     Public Function LoadDescription(ByVal szVariablesdescription As String) As Boolean
         Try
-            Dim sb As New StringBuilder()
             Dim szLine As String = ""
             ' Zerlegen des Eingangsstrings am Zeilenende
             Dim a_szLines As String() = SplitFileByLine(szVariablesdescription)
@@ -217,7 +216,7 @@ Public Class Vars            ' represents a collection of variables
                         Dim arrType = New mvarArrType()                         'Deklarationzeilen identifizieren und verarbeiten
                         ' Tokens are split on spaces only, so tab-separated tokens stay joined.
                         ' Tokens after the third are ignored.
-                        Dim a_szTokens As String() = szLine.ToString().Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim a_szTokens As String() = szLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                         ' Resets DefaultValue and Value to Nothing, which they keep when no third
                         ' token follows.
                         arrType.Clear()
