@@ -103,7 +103,6 @@ Public Module Extension
     End Function
     Public Function StripFilenameAndExtension(ByRef szFile As String) As String
         On Error GoTo 1
-        Dim szTemp$ = ""
         ' Returns the folder part without the final backslash: "C:\a\b.txt" gives "C:\a". Without
         ' any backslash the length is negative, which ends in "".
         StripFilenameAndExtension = Mid(szFile, 1, Len(szFile) - Len(StripPath(szFile)) - 1)
@@ -373,7 +372,7 @@ falsch: MergeSort = False
     ''' </summary>
     Public Function BinarySearch(ByRef sKey As String, ByRef sArr() As String, ByRef lIndexArr() As Integer) As Integer
         On Error GoTo falsch
-        BinarySearch = CInt(-1)
+        BinarySearch = -1
         Dim lSearchResult As Short
         Dim low As Integer = 1
         Dim high As Integer = UBound(sArr)
@@ -396,7 +395,7 @@ falsch: MergeSort = False
             End If
         Loop
         Exit Function
-falsch: BinarySearch = CInt(-1)
+falsch: BinarySearch = -1
 
     End Function
     Friend Function NoProductsInstalled() As Boolean
@@ -625,7 +624,6 @@ msgerr: Return ""
     <System.Runtime.CompilerServices.Extension()>
     Public Function SplitForHash(sData As String) As String()
         Dim firstIndex As Long
-        Dim ua As Long
         Dim sKey As String
         Dim sTemp() As String
         Dim i As Long
@@ -656,7 +654,6 @@ msgerr: Return ""
     <System.Runtime.CompilerServices.Extension()>
     Public Function Split_Fn(ByVal sData As String, ByRef sKey As String) As String()
         Dim firstIndex As Integer
-        Dim ua As Integer
         Dim sTemp(2) As String
         Dim i
         i = 0 ' element count
