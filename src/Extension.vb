@@ -225,7 +225,7 @@ con_fl: Max = 0
     ''' reads to the end of the file; a missing key or unreadable file gives "".
     ''' </summary>
     Public Function GetUserCode(ByRef szFile As String, ByRef szKey As String) As String
-        On Error GoTo sdf
+        On Error GoTo falsch
         Dim s As String = ""
         Dim iFile As Object
         Dim szLine, szCode As String
@@ -261,7 +261,7 @@ con_fl: Max = 0
         FileClose(iFile)
         GetUserCode = (szCode)
         Exit Function
-sdf:    GetUserCode = (szCode)
+falsch: GetUserCode = (szCode)
 
     End Function
     Public Function RemoveTabs(ByRef szLine As String) As String
