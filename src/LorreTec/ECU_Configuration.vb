@@ -159,16 +159,16 @@ Public Class ECU_Configuration
                                 End If
                             Case Else
 
-                                Dim str As String = ""
+                                Dim strTx As String = ""
                                 Dim strRx As String = ""
                                 ' Only the first three characters, the port.pin part, are
                                 ' compared, so "0.6 (TXD0)" and "0.6 (RXD1)" count as the same
                                 ' pin. An Rx item must be selected; with none, ToString fails and
                                 ' the Catch shows the error box.
-                                str = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
+                                strTx = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
                                 strRx = cboUARTRx.SelectedItem.ToString.Substring(0, 3) 'Rx Pin
 
-                                If Not str.Equals(strRx) Then
+                                If Not strTx.Equals(strRx) Then
                                     Dim TXCount As Integer
                                     ' The channel digit is the character just before the closing
                                     ' bracket, plus one so that 0 stays free for "No pins". For
@@ -199,12 +199,12 @@ Public Class ECU_Configuration
                                 End If
                             Case Else
 
-                                Dim str As String = ""
                                 Dim strRx As String = ""
-                                strRx = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
-                                str = cboUARTRx.SelectedItem.ToString.Substring(0, 3) 'Rx Pin
+                                Dim strTx As String = ""
+                                strTx = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
+                                strRx = cboUARTRx.SelectedItem.ToString.Substring(0, 3) 'Rx Pin
 
-                                If Not str.Equals(strRx) Then
+                                If Not strRx.Equals(strTx) Then
                                     Dim RXCount As Integer
                                     RXCount = CInt(Val(Me.cboUARTRx.SelectedItem.ToString.Substring(Me.cboUARTRx.SelectedItem.ToString.Length - 2, 1)))
                                     '#### uart
