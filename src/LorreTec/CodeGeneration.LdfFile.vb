@@ -15,7 +15,7 @@ Namespace LorreTec
 
             LINGenerateLDF = False
 
-            Dim lArrayTemp As Object = r.ArrayA
+            Dim lArrayTemp As Object = r.Settings
 
             ''Datei offnen
             FileNum = FreeFile()

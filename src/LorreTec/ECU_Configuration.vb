@@ -8,7 +8,7 @@ Public Class ECU_Configuration
     ''' programmatic refresh of the controls.
     ''' </summary>
     Public bBlockEvents As Boolean = False
-    Dim bDisabled As Boolean = False
+    Dim bUartEnabled As Boolean = False
     Private populatingDisplay As Boolean = False
     Dim txSelIndex As Integer = 0
     Dim rxSelIndex As Integer = 0
@@ -159,16 +159,16 @@ Public Class ECU_Configuration
                                 End If
                             Case Else
 
-                                Dim str As String = ""
+                                Dim strTx As String = ""
                                 Dim strRx As String = ""
                                 ' Only the first three characters, the port.pin part, are
                                 ' compared, so "0.6 (TXD0)" and "0.6 (RXD1)" count as the same
                                 ' pin. An Rx item must be selected; with none, ToString fails and
                                 ' the Catch shows the error box.
-                                str = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
+                                strTx = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
                                 strRx = cboUARTRx.SelectedItem.ToString.Substring(0, 3) 'Rx Pin
 
-                                If Not str.Equals(strRx) Then
+                                If Not strTx.Equals(strRx) Then
                                     Dim TXCount As Integer
                                     ' The channel digit is the character just before the closing
                                     ' bracket, plus one so that 0 stays free for "No pins". For
@@ -199,12 +199,12 @@ Public Class ECU_Configuration
                                 End If
                             Case Else
 
-                                Dim str As String = ""
                                 Dim strRx As String = ""
-                                strRx = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
-                                str = cboUARTRx.SelectedItem.ToString.Substring(0, 3) 'Rx Pin
+                                Dim strTx As String = ""
+                                strTx = cboUARTTx.SelectedItem.ToString.Substring(0, 3) 'Tx Pin
+                                strRx = cboUARTRx.SelectedItem.ToString.Substring(0, 3) 'Rx Pin
 
-                                If Not str.Equals(strRx) Then
+                                If Not strRx.Equals(strTx) Then
                                     Dim RXCount As Integer
                                     RXCount = CInt(Val(Me.cboUARTRx.SelectedItem.ToString.Substring(Me.cboUARTRx.SelectedItem.ToString.Length - 2, 1)))
                                     '#### uart
@@ -231,7 +231,7 @@ Public Class ECU_Configuration
                         ElseIf Trim(v(1)) = "Slave" Then
                             ' If declined, var keeps the old mode and the following UpdateUI puts
                             ' the old selection back in the combo.
-                            If Ask("By default Timer2 is selected as primary timer. " & vbCrLf & vbCrLf & "Do you want to continue?") Then
+                            If Ask(GlobalConstant.ECU_Timer2) Then
                                 var("LIN_if0mode") = v(1)
                                 var("LIN_LIf0Mode") = v(1) '** LIN_LIf0Mode used in LIN_IF_<Ch>.c file
                                 var("LIN_if0timerp") = "Timer T2"
@@ -449,13 +449,13 @@ Public Class ECU_Configuration
                 ' LIN_UARTen must hold a Boolean or the text "True"/"False"; a stored 0 or 1 makes
                 ' Boolean.Parse throw.
                 Me.chkUARTen.Checked = Boolean.Parse(var("LIN_UARTen").ToString)
-                ' bDisabled holds the UART enable state and gates the pin, mode, timer, node and
+                ' bUartEnabled holds the UART enable state and gates the pin, mode, timer, node and
                 ' NAD controls.
-                bDisabled = Boolean.Parse(var("LIN_UARTen").ToString)
+                bUartEnabled = Boolean.Parse(var("LIN_UARTen").ToString)
                 '#### uart
 
                 With cboUARTTx
-                    .Enabled = bDisabled
+                    .Enabled = bUartEnabled
                     .Items.Clear()
                     .Items.Add("No pins")
                     For j As Integer = 0 To pins.TXD.Length - 1
@@ -468,7 +468,7 @@ Public Class ECU_Configuration
                 End With
 
                 With cboUARTRx
-                    .Enabled = bDisabled
+                    .Enabled = bUartEnabled
                     .Items.Clear()
                     .Items.Add("No pins")
 
@@ -479,7 +479,7 @@ Public Class ECU_Configuration
                     .SelectedIndex = CInt(var("LIN_RX_Index"))
                 End With
 
-                UpdateInterfaeMode()
+                UpdateInterfaceMode()
                 UpdatePrimaryTimer()
                 UpdateSecondaryTimer()
                 UpdateNADNAC()
@@ -489,13 +489,13 @@ Public Class ECU_Configuration
                 If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
                     If var("LIN_LIf0Nn").ToString.Equals("LINMaster") Then
                         Me.txtLif0NAD.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                        Me.txtLif0NAD.Text = CStr(var("LIN_LIf0NAD").ToString)
+                        Me.txtLif0NAD.Text = var("LIN_LIf0NAD").ToString
                     Else
                         If var("LIN_LIf0Nn").ToString <> "" Then
                             Me.txtLif0NAD.Enabled = False
                             For i As Integer = 1 To Integer.Parse(var("Node_Cnt").ToString) - 1
                                 If String.Compare(var("LIN_LIf0Nn").ToString, var("LIN_Slave" + i.ToString + "_Name").ToString) = 0 Then
-                                    Me.txtLif0NAD.Text = CStr(var("LIN_Slave" + i.ToString + "_NAD").ToString)
+                                    Me.txtLif0NAD.Text = var("LIN_Slave" + i.ToString + "_NAD").ToString
                                 End If
                             Next
                         End If
@@ -503,9 +503,9 @@ Public Class ECU_Configuration
                     End If
                 End If
                 If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
-                    Me.txtLif0NAD.Text = CStr(var("LIN_LIf0NAD").ToString)
+                    Me.txtLif0NAD.Text = var("LIN_LIf0NAD").ToString
                 End If
-                UpdateResponeErrorFrame()
+                UpdateResponseErrorFrame()
                 UpdateRespErrFrameBitLoc()
                 UpdateSID()
                 UpdateFID()
@@ -527,9 +527,9 @@ Public Class ECU_Configuration
                 Me.chkFID.Enabled = (var("LIN_ECERT")) Or (var("LIN_EDGNST"))
                 Me.chkFID.Checked = var("LIN_ELLDFID")
                 Me.txtDTb.Enabled = (var("LIN_ECERT")) Or (var("LIN_EDGNST"))
-                Me.txtDTb.Text = CStr(var("LIN_diagnosticTB").ToString)
+                Me.txtDTb.Text = var("LIN_diagnosticTB").ToString
                 Me.txtDRb.Enabled = (var("LIN_ECERT")) Or (var("LIN_EDGNST"))
-                Me.txtDRb.Text = CStr(var("LIN_diagnosticRB").ToString)
+                Me.txtDRb.Text = var("LIN_diagnosticRB").ToString
                 Me.optStatic.Enabled = var("LIN_ERDWR")
                 Me.optStatic.Checked = Convert.ToInt16(var("LIN_SigProto")) = 0
                 Me.optDynamic.Enabled = var("LIN_ERDWR")
@@ -542,7 +542,7 @@ Public Class ECU_Configuration
                 Me.optApplication.Enabled = var("LIN_LIf0en") And var("LIN_Protocol_Version").ToString = "2.1"
                 Me.optApplication.Checked = Convert.ToInt16(var("LIN_TPBuff")) = 0
                 Me.txtTPBuffsz.Enabled = var("LIN_LIf0en") And (var("LIN_Protocol_Version").ToString = "2.1" And Convert.ToInt16(var("LIN_TPBuff")) = 1)
-                Me.txtTPBuffsz.Text = CStr(var("LIN_TPBuffsz").ToString)
+                Me.txtTPBuffsz.Text = var("LIN_TPBuffsz").ToString
                 populatingDisplay = False
             Catch
                 populatingDisplay = False
@@ -555,13 +555,13 @@ Public Class ECU_Configuration
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLvid.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                Me.txtLvid.Text = CStr(var("LIN_variantID").ToString)
+                Me.txtLvid.Text = var("LIN_variantID").ToString
             Else
                 If var("LIN_LIf0Nn").ToString <> "" Then
                     Me.txtLvid.Enabled = False
                     For i As Integer = 1 To Integer.Parse(var("Node_Cnt").ToString) - 1
                         If var("LIN_LIf0Nn").ToString = var("LIN_Slave" + i.ToString + "_Name").ToString Then
-                            Me.txtLvid.Text = CStr(var("LIN_Slave" + i.ToString + "_VID").ToString)
+                            Me.txtLvid.Text = var("LIN_Slave" + i.ToString + "_VID").ToString
                         End If
                     Next
                 End If
@@ -585,13 +585,13 @@ Public Class ECU_Configuration
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLfid.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                Me.txtLfid.Text = CStr(var("LIN_functionID").ToString)
+                Me.txtLfid.Text = var("LIN_functionID").ToString
             Else
                 If var("LIN_LIf0Nn").ToString <> "" Then
                     Me.txtLfid.Enabled = False
                     For i As Integer = 1 To Integer.Parse(var("Node_Cnt").ToString) - 1
                         If var("LIN_LIf0Nn").ToString = var("LIN_Slave" + i.ToString + "_Name").ToString Then
-                            Me.txtLfid.Text = CStr(var("LIN_Slave" + i.ToString + "_FID").ToString)
+                            Me.txtLfid.Text = var("LIN_Slave" + i.ToString + "_FID").ToString
                         End If
                     Next
                 End If
@@ -615,13 +615,13 @@ Public Class ECU_Configuration
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLsid.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
-                Me.txtLsid.Text = CStr(var("LIN_supplierID").ToString)
+                Me.txtLsid.Text = var("LIN_supplierID").ToString
             Else
                 If var("LIN_LIf0Nn").ToString <> "" Then
                     Me.txtLsid.Enabled = False
                     For i As Integer = 0 To Integer.Parse(var("Node_Cnt").ToString) - 1
                         If var("LIN_LIf0Nn").ToString = var("LIN_Slave" + i.ToString + "_Name").ToString Then
-                            Me.txtLsid.Text = CStr(var("LIN_Slave" + i.ToString + "_SID").ToString)
+                            Me.txtLsid.Text = var("LIN_Slave" + i.ToString + "_SID").ToString
                         End If
                     Next
                 End If
@@ -656,7 +656,7 @@ Public Class ECU_Configuration
                     End If
                 End If
             End If
-            Me.txtLif0REFbl.Text = CStr(var("LIN_LIf0REFbl").ToString)
+            Me.txtLif0REFbl.Text = var("LIN_LIf0REFbl").ToString
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
@@ -681,7 +681,7 @@ Public Class ECU_Configuration
 
     Private Sub UpdateInterfaceNodeName()
         With cboLif0IND
-            .Enabled = bDisabled
+            .Enabled = bUartEnabled
             .Items.Clear()
             '#### New LDF
             If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
@@ -714,7 +714,7 @@ Public Class ECU_Configuration
         End With
     End Sub
 
-    Private Sub UpdateResponeErrorFrame()
+    Private Sub UpdateResponseErrorFrame()
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 1 Then
             If var("LIN_LIf0Nn").ToString = "LINMaster" Then
                 Me.txtLif0REF.Enabled = Boolean.Parse(var("LIN_LIf0en").ToString)
@@ -727,7 +727,7 @@ Public Class ECU_Configuration
                     End If
                 End If
             End If
-            Me.txtLif0REF.Text = CStr(var("LIN_LIf0REF").ToString)
+            Me.txtLif0REF.Text = var("LIN_LIf0REF").ToString
         End If
         If Integer.Parse(var("LIN_GEN_LDF").ToString) = 2 Then
             If ldf.iNAnodCnt <> Nothing Then
@@ -751,16 +751,16 @@ Public Class ECU_Configuration
     End Sub
 
     Private Sub UpdateNADNAC()
-        Me.txtLif0NAD.Enabled = bDisabled
+        Me.txtLif0NAD.Enabled = bUartEnabled
         Me.txtLif0NAD.Text = FormatTextOutput(var("LIN_if0NAD"), "D")
         ' NAC is display only; this form never enables it.
         Me.txtNAC.Enabled = False
         Me.txtNAC.Text = FormatTextOutput(var("LIN_NAC"), "H")
     End Sub
 
-    Private Sub UpdateInterfaeMode()
+    Private Sub UpdateInterfaceMode()
         With cboLif0Mod
-            .Enabled = bDisabled
+            .Enabled = bUartEnabled
             .Items.Clear()
             .Items.Add("Master")
             .Items.Add("Slave")
@@ -777,7 +777,7 @@ Public Class ECU_Configuration
 
     Private Sub UpdatePrimaryTimer()
         With cboLif0Tmrp
-            .Enabled = bDisabled
+            .Enabled = bUartEnabled
             .Items.Clear()
             .Text = String.Empty
 
@@ -804,7 +804,7 @@ Public Class ECU_Configuration
     Private Sub UpdateSecondaryTimer()
         With cboLif0Tmrs
             ' A secondary timer is offered only in slave mode with the UART enabled.
-            .Enabled = (var("LIN_If0mode").ToString.Equals("Slave")) And bDisabled
+            .Enabled = (var("LIN_If0mode").ToString.Equals("Slave")) And bUartEnabled
             .Items.Clear()
             .Text = String.Empty
 
