@@ -140,7 +140,7 @@ Namespace LorreTec
                     FrmSig = New tmpSIG
                     tmp = New tmpSIG
                     bFrmGotSignal = False
-                    FillLDFParametes(ldfArray)
+                    FillLDFParameters(ldfArray)
                 Else
                     Return False
                 End If
@@ -343,7 +343,7 @@ Namespace LorreTec
         ''' section and its inner lines are never dispatched as top-level keywords. Any exception is
         ''' rethrown as IOException for LoadDescription.
         ''' </summary>
-        Private Function FillLDFParametes(ByVal ldfArray As String()) As Boolean
+        Private Function FillLDFParameters(ByVal ldfArray As String()) As Boolean
             Try
                 For index = 0 To ldfArray.Length - 1
                     Dim fileLine As String = ldfArray(index).Trim()
