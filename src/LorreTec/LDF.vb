@@ -438,9 +438,9 @@ Namespace LorreTec
                         separatorsCharArray(2) = ","c
                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
 
-                        Dim ndatr As New NodeAttribute()
+                        Dim nodeAttr As New NodeAttribute()
                         ' "{" is removed so both "Node1 {" and "Node1{" give the name Node1.
-                        ndatr.Name = varContents(0).Replace("{", String.Empty)
+                        nodeAttr.Name = varContents(0).Replace("{", String.Empty)
 
                         While Not fileLine.Equals("}")
 
@@ -466,7 +466,7 @@ Namespace LorreTec
                                         ' section, so until it is set again it holds the value
                                         ' from the previous node.
                                         Lin_Protocol = varContents(2).Replace("""", String.Empty)
-                                        ndatr.LinProtocol = Lin_Protocol
+                                        nodeAttr.LinProtocol = Lin_Protocol
                                     Case "configured_nad"
                                         ' configured_NAD is decimal, or hexadecimal with the
                                         ' prefix: 10 and 0x0A both give NAD 10.
@@ -474,7 +474,7 @@ Namespace LorreTec
                                         varContents(2) = varContents(2).Replace("0X", "&H")
 
                                         Dim NAD As Integer = Int32.Parse(CStr(Val(varContents(2))))
-                                        ndatr.INad = NAD
+                                        nodeAttr.INad = NAD
 
                                     Case "product_id"
                                         For k = 2 To varContents.Length - 1
@@ -482,22 +482,22 @@ Namespace LorreTec
                                             ' 0x1E gives "&H1E" and PID 30. (Val would read four
                                             ' hex digits from 0x8000 up as a negative number.)
                                             varContents(k) = varContents(k).Replace("0x", "&H")
-                                            ndatr.PID.Add(CInt(varContents(k)))
+                                            nodeAttr.PID.Add(CInt(varContents(k)))
                                         Next
                                         ' The variant is optional in the file: without it, variant 0.
-                                        If ndatr.PID.Count = 2 Then ndatr.PID.Add(0)
+                                        If nodeAttr.PID.Count = 2 Then nodeAttr.PID.Add(0)
 
                                     Case "response_error"
-                                        ndatr.ResPerrSig = varContents(2)
+                                        nodeAttr.ResPerrSig = varContents(2)
                                     Case "n_as_timeout"
                                         If Lin_Protocol.Equals("2.1") Then
                                             ' Only the number is kept: `N_As_timeout = 1000 ms;`
                                             ' gives "1000", and the "ms" token is ignored.
-                                            ndatr.N_As_time = varContents(2)
+                                            nodeAttr.N_As_time = varContents(2)
                                         End If
                                     Case "n_cr_timeout"
                                         If Lin_Protocol.Equals("2.1") Then
-                                            ndatr.N_Cr_Time = varContents(2)
+                                            nodeAttr.N_Cr_Time = varContents(2)
                                         End If
                                     Case "configurable_frames", "configurable_frames{"
                                         If Lin_Protocol.Equals("2.1") Then
@@ -516,10 +516,10 @@ Namespace LorreTec
                                                     ' A listed frame is recorded only if its exact name
                                                     ' matches one of the first iFRMcnt entries of
                                                     ' m_frames; unknown names are dropped.
-                                                    For index3 As Integer = 0 To iFRMcnt - 1
-                                                        If m_frames(index3).Name.Equals(varContents(0)) Then
-                                                            ndatr.CfgFrame.Add(varContents(0))
-                                                            ndatr.CFRMcnt += 1
+                                                    For frameIndex As Integer = 0 To iFRMcnt - 1
+                                                        If m_frames(frameIndex).Name.Equals(varContents(0)) Then
+                                                            nodeAttr.CfgFrame.Add(varContents(0))
+                                                            nodeAttr.CFRMcnt += 1
                                                         End If
                                                     Next
                                                 End If
@@ -539,19 +539,19 @@ Namespace LorreTec
                                                         separatorsCharArray(1) = ControlChars.Tab
                                                         separatorsCharArray(2) = ","c
                                                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
-                                                        For index3 As Integer = 0 To iFRMcnt - 1
-                                                            If m_frames(index3).Name.Equals(varContents(0)) Then
-                                                                ndatr.CFRM.Add(varContents(0))
-                                                                ndatr.CfgFrame.Add(varContents(0))
-                                                                ndatr.CfgFID.Add(If(varContents.Length > 2, varContents(2), ""))
+                                                        For frameIndex As Integer = 0 To iFRMcnt - 1
+                                                            If m_frames(frameIndex).Name.Equals(varContents(0)) Then
+                                                                nodeAttr.CFRM.Add(varContents(0))
+                                                                nodeAttr.CfgFrame.Add(varContents(0))
+                                                                nodeAttr.CfgFID.Add(If(varContents.Length > 2, varContents(2), ""))
 
                                                                 If varContents.Length > 2 Then
                                                                     ' In the 2.0 form, `Frame1 = 0x1234;` gives Frame1,
                                                                     ' = and 0x1234, and that third token is written as
                                                                     ' text onto the matching frame's FMID.
-                                                                    m_frames(index3).FMID = varContents(2)
+                                                                    m_frames(frameIndex).FMID = varContents(2)
                                                                 End If
-                                                                ndatr.CFRMcnt += 1
+                                                                nodeAttr.CFRMcnt += 1
                                                             End If
                                                         Next
                                                     End If
@@ -572,7 +572,7 @@ Namespace LorreTec
                                 End Select
                             End If
                         End While
-                        m_nodeAttributes.Add(ndatr)
+                        m_nodeAttributes.Add(nodeAttr)
                         iNAnodCnt += 1
                         ' Read ahead to the next node header or the section's "}", which the While
                         ' above tests.
@@ -605,8 +605,8 @@ Namespace LorreTec
                         separatorsCharArray(1) = ControlChars.Tab
                         separatorsCharArray(2) = ","c
                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
-                        Dim node As New Schedule()
-                        node.Name = varContents(0).Replace("{", String.Empty)
+                        Dim table As New Schedule()
+                        table.Name = varContents(0).Replace("{", String.Empty)
 
                         While Not fileLine.Equals("}")
                             index += 1
@@ -628,13 +628,13 @@ Namespace LorreTec
                                 If varContents.Length > 4 Then
 
                                 Else
-                                    node.Frames.Add(varContents(0))
-                                    node.MaxT.Add(CInt(Val(varContents(2))))
-                                    node.SFcnt += 1
+                                    table.Frames.Add(varContents(0))
+                                    table.MaxT.Add(CInt(Val(varContents(2))))
+                                    table.SFcnt += 1
                                 End If
                             End If
                         End While
-                        m_schedules.Add(node)
+                        m_schedules.Add(table)
                         iSCHcnt += 1
                         index += 1
                         fileLine = ldfArray(index).Trim()
@@ -756,24 +756,24 @@ Namespace LorreTec
                             iNODcnt += 1
                         Next
                     ElseIf varContents(0).ToLower().Equals("master") Then
-                        Dim mast As New Node()
-                        Dim frst As Boolean = False
-                        mast.Name = varContents(1)
-                        r.v("LIN_Slave0_Name") = mast.Name
+                        Dim master As New Node()
+                        Dim timeBaseRead As Boolean = False
+                        master.Name = varContents(1)
+                        r.v("LIN_Slave0_Name") = master.Name
                         For i = 2 To varContents.Length - 1
 
                             ' "ms" units are skipped; the first number is the time base and any
                             ' later one the jitter. The example above gives LIN_M_TBase "5" and
                             ' LIN_M_Jitter "0.1".
                             If varContents(i).ToLower().Equals("ms") Then
-                            ElseIf frst = False Then
+                            ElseIf timeBaseRead = False Then
                                 r.v("LIN_M_TBase") = varContents(i)
-                                frst = True
+                                timeBaseRead = True
                             Else
                                 r.v("LIN_M_Jitter") = varContents(i)
                             End If
                         Next
-                        m_nodes.Add(mast)
+                        m_nodes.Add(master)
                         iNODcnt += 1
                     End If
                 End If
@@ -1029,13 +1029,13 @@ Namespace LorreTec
 
                                             If m_signals(i).SScnt > 0 Then
                                                 For p = 0 To m_signals(i).SScnt - 1
-                                                    Dim flag As Boolean = False
+                                                    Dim alreadyListed As Boolean = False
                                                     For f = 0 To frm.Scnt - 1
                                                         If frm.Subs(f).Equals(m_signals(i).Subs(p)) Then
-                                                            flag = True
+                                                            alreadyListed = True
                                                         End If
                                                     Next
-                                                    If Not flag Then
+                                                    If Not alreadyListed Then
                                                         frm.Subs.Add(m_signals(i).Subs(p))
                                                         frm.Scnt += 1
                                                     End If
