@@ -37,7 +37,6 @@ Namespace LorreTec
             iSIGcnt = 0
             iNODcnt = 0
             iNAnodCnt = 0
-            prjData = Nothing
             m_nodes = New List(Of Node)()
             m_signals = New List(Of Signal)()
             m_frames = New List(Of Frame)()
@@ -99,7 +98,6 @@ Namespace LorreTec
         Public Function LoadDescription(ByVal ldfFilename As String) As Boolean
 
             Try
-                Dim sReadline As New StringBuilder()
                 Dim fileLine As String = ""
                 Dim ldfArray As String() = SplitFileByLine(ldfFilename)
                 Dim newList As List(Of String) = New List(Of String)()
@@ -127,16 +125,10 @@ Namespace LorreTec
                     iEVNcnt = 0
                     iFRMcnt = 0
                     iNAnodCnt = 0
-                    iNODcnt = 0
                     iSCHcnt = 0
                     iSIGcnt = 0
                     iSPRcnt = 0
                     bDiagFrm = False
-                    Frames.Clear()
-                    NodeAttributes.Clear()
-                    Nodes.Clear()
-                    Schedules.Clear()
-                    Signals.Clear()
                     FrmSig = New tmpSIG
                     tmp = New tmpSIG
                     bFrmGotSignal = False
@@ -149,7 +141,7 @@ Namespace LorreTec
                     fileLine = ldfArray(index).Trim()
                     ' split the buffer at the white space characters
                     If fileLine.Length > 0 Then
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(1) {}
                         separatorsCharArray(0) = ControlChars.Tab
                         separatorsCharArray(1) = " "c
@@ -256,7 +248,7 @@ Namespace LorreTec
                         ' gives LIN_protocol_version, = and "2.1". The quotes are then stripped
                         ' and "2.1" is compared exactly.
                         fileLine = fileLine.Replace(";", String.Empty)
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(1) {}
                         separatorsCharArray(0) = ControlChars.Tab
                         separatorsCharArray(1) = " "c
@@ -351,7 +343,7 @@ Namespace LorreTec
                     If fileLine.Length > 0 Then
 
                         fileLine = fileLine.Replace(";", String.Empty)
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(1) {}
                         separatorsCharArray(0) = ControlChars.Tab
                         separatorsCharArray(1) = " "c
@@ -431,7 +423,7 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(":", String.Empty)
 
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
@@ -451,7 +443,7 @@ Namespace LorreTec
 
                                 fileLine = fileLine.Replace(";", String.Empty)
                                 fileLine = fileLine.Replace(":", String.Empty)
-                                lineContents = fileLine.ToString()
+                                lineContents = fileLine
                                 separatorsCharArray(0) = " "c
                                 separatorsCharArray(1) = ControlChars.Tab
                                 separatorsCharArray(2) = ","c
@@ -508,7 +500,7 @@ Namespace LorreTec
 
                                                     fileLine = fileLine.Replace(";", String.Empty)
                                                     fileLine = fileLine.Replace(":", String.Empty)
-                                                    lineContents = fileLine.ToString()
+                                                    lineContents = fileLine
                                                     separatorsCharArray(0) = " "c
                                                     separatorsCharArray(1) = ControlChars.Tab
                                                     separatorsCharArray(2) = ","c
@@ -534,7 +526,7 @@ Namespace LorreTec
                                                         fileLine = fileLine.Replace(";", String.Empty)
                                                         fileLine = fileLine.Replace(":", String.Empty)
 
-                                                        lineContents = fileLine.ToString()
+                                                        lineContents = fileLine
                                                         separatorsCharArray(0) = " "c
                                                         separatorsCharArray(1) = ControlChars.Tab
                                                         separatorsCharArray(2) = ","c
@@ -599,7 +591,7 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(":", String.Empty)
 
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
@@ -615,7 +607,7 @@ Namespace LorreTec
 
                                 fileLine = fileLine.Replace(";", String.Empty)
                                 fileLine = fileLine.Replace(":", String.Empty)
-                                lineContents = fileLine.ToString()
+                                lineContents = fileLine
                                 separatorsCharArray(0) = " "c
                                 separatorsCharArray(1) = ControlChars.Tab
                                 separatorsCharArray(2) = ","c
@@ -663,7 +655,7 @@ Namespace LorreTec
                     If fileLine.Equals("}") Then Exit While
 
 
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(1) {}
                     separatorsCharArray(0) = " "c
                     separatorsCharArray(1) = ControlChars.Tab
@@ -735,7 +727,7 @@ Namespace LorreTec
                         Exit While
                     End If
 
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(2) {}
                     separatorsCharArray(0) = " "c
                     separatorsCharArray(1) = ControlChars.Tab
@@ -796,7 +788,7 @@ Namespace LorreTec
                     ' Hexadecimal values become decimal text, which the code generator reads.
                     fileLine = Regex.Replace(fileLine, "\b0[xX][0-9A-Fa-f]+\b", Function(m) CStr(Convert.ToInt64(m.Value, 16)))
 
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(2) {}
                     separatorsCharArray(0) = ","c
                     separatorsCharArray(1) = ControlChars.Tab
@@ -892,7 +884,7 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(":", String.Empty)
                     fileLine = fileLine.Replace(",", String.Empty)
                     If fileLine.Equals("}") Then Exit While
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(1) {}
                     separatorsCharArray(0) = ControlChars.Tab
                     separatorsCharArray(1) = " "c
@@ -917,7 +909,7 @@ Namespace LorreTec
                     If fileLine.Equals("}") Then Exit While
 
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
@@ -1006,7 +998,7 @@ Namespace LorreTec
                                     If fileLine.Equals("}") Then
                                         Exit While
                                     End If
-                                    Dim lineContentsFrame As String = fileLine.ToString()
+                                    Dim lineContentsFrame As String = fileLine
                                     Dim separatorsCharArrayFrame As Char() = New Char(2) {}
                                     separatorsCharArrayFrame(0) = ":"c
                                     separatorsCharArrayFrame(1) = ControlChars.Tab
@@ -1075,7 +1067,7 @@ Namespace LorreTec
                         Exit While
                     End If
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
