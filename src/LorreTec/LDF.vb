@@ -37,7 +37,6 @@ Namespace LorreTec
             iSIGcnt = 0
             iNODcnt = 0
             iNAnodCnt = 0
-            prjData = Nothing
             m_nodes = New List(Of Node)()
             m_signals = New List(Of Signal)()
             m_frames = New List(Of Frame)()
@@ -99,7 +98,6 @@ Namespace LorreTec
         Public Function LoadDescription(ByVal ldfFilename As String) As Boolean
 
             Try
-                Dim sReadline As New StringBuilder()
                 Dim fileLine As String = ""
                 Dim ldfArray As String() = SplitFileByLine(ldfFilename)
                 Dim newList As List(Of String) = New List(Of String)()
@@ -127,20 +125,14 @@ Namespace LorreTec
                     iEVNcnt = 0
                     iFRMcnt = 0
                     iNAnodCnt = 0
-                    iNODcnt = 0
                     iSCHcnt = 0
                     iSIGcnt = 0
                     iSPRcnt = 0
                     bDiagFrm = False
-                    Frames.Clear()
-                    NodeAttributes.Clear()
-                    Nodes.Clear()
-                    Schedules.Clear()
-                    Signals.Clear()
                     FrmSig = New tmpSIG
                     tmp = New tmpSIG
                     bFrmGotSignal = False
-                    FillLDFParametes(ldfArray)
+                    FillLDFParameters(ldfArray)
                 Else
                     Return False
                 End If
@@ -149,7 +141,7 @@ Namespace LorreTec
                     fileLine = ldfArray(index).Trim()
                     ' split the buffer at the white space characters
                     If fileLine.Length > 0 Then
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(1) {}
                         separatorsCharArray(0) = ControlChars.Tab
                         separatorsCharArray(1) = " "c
@@ -256,7 +248,7 @@ Namespace LorreTec
                         ' gives LIN_protocol_version, = and "2.1". The quotes are then stripped
                         ' and "2.1" is compared exactly.
                         fileLine = fileLine.Replace(";", String.Empty)
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(1) {}
                         separatorsCharArray(0) = ControlChars.Tab
                         separatorsCharArray(1) = " "c
@@ -343,7 +335,7 @@ Namespace LorreTec
         ''' section and its inner lines are never dispatched as top-level keywords. Any exception is
         ''' rethrown as IOException for LoadDescription.
         ''' </summary>
-        Private Function FillLDFParametes(ByVal ldfArray As String()) As Boolean
+        Private Function FillLDFParameters(ByVal ldfArray As String()) As Boolean
             Try
                 For index = 0 To ldfArray.Length - 1
                     Dim fileLine As String = ldfArray(index).Trim()
@@ -351,7 +343,7 @@ Namespace LorreTec
                     If fileLine.Length > 0 Then
 
                         fileLine = fileLine.Replace(";", String.Empty)
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(1) {}
                         separatorsCharArray(0) = ControlChars.Tab
                         separatorsCharArray(1) = " "c
@@ -431,16 +423,16 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(":", String.Empty)
 
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
                         separatorsCharArray(2) = ","c
                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
 
-                        Dim ndatr As New NodeAttribute()
+                        Dim nodeAttr As New NodeAttribute()
                         ' "{" is removed so both "Node1 {" and "Node1{" give the name Node1.
-                        ndatr.Name = varContents(0).Replace("{", String.Empty)
+                        nodeAttr.Name = varContents(0).Replace("{", String.Empty)
 
                         While Not fileLine.Equals("}")
 
@@ -451,7 +443,7 @@ Namespace LorreTec
 
                                 fileLine = fileLine.Replace(";", String.Empty)
                                 fileLine = fileLine.Replace(":", String.Empty)
-                                lineContents = fileLine.ToString()
+                                lineContents = fileLine
                                 separatorsCharArray(0) = " "c
                                 separatorsCharArray(1) = ControlChars.Tab
                                 separatorsCharArray(2) = ","c
@@ -466,7 +458,7 @@ Namespace LorreTec
                                         ' section, so until it is set again it holds the value
                                         ' from the previous node.
                                         Lin_Protocol = varContents(2).Replace("""", String.Empty)
-                                        ndatr.LinProtocol = Lin_Protocol
+                                        nodeAttr.LinProtocol = Lin_Protocol
                                     Case "configured_nad"
                                         ' configured_NAD is decimal, or hexadecimal with the
                                         ' prefix: 10 and 0x0A both give NAD 10.
@@ -474,7 +466,7 @@ Namespace LorreTec
                                         varContents(2) = varContents(2).Replace("0X", "&H")
 
                                         Dim NAD As Integer = Int32.Parse(CStr(Val(varContents(2))))
-                                        ndatr.INad = NAD
+                                        nodeAttr.INad = NAD
 
                                     Case "product_id"
                                         For k = 2 To varContents.Length - 1
@@ -482,22 +474,22 @@ Namespace LorreTec
                                             ' 0x1E gives "&H1E" and PID 30. (Val would read four
                                             ' hex digits from 0x8000 up as a negative number.)
                                             varContents(k) = varContents(k).Replace("0x", "&H")
-                                            ndatr.PID.Add(CInt(varContents(k)))
+                                            nodeAttr.PID.Add(CInt(varContents(k)))
                                         Next
                                         ' The variant is optional in the file: without it, variant 0.
-                                        If ndatr.PID.Count = 2 Then ndatr.PID.Add(0)
+                                        If nodeAttr.PID.Count = 2 Then nodeAttr.PID.Add(0)
 
                                     Case "response_error"
-                                        ndatr.ResPerrSig = varContents(2)
+                                        nodeAttr.ResPerrSig = varContents(2)
                                     Case "n_as_timeout"
                                         If Lin_Protocol.Equals("2.1") Then
                                             ' Only the number is kept: `N_As_timeout = 1000 ms;`
                                             ' gives "1000", and the "ms" token is ignored.
-                                            ndatr.N_As_time = varContents(2)
+                                            nodeAttr.N_As_time = varContents(2)
                                         End If
                                     Case "n_cr_timeout"
                                         If Lin_Protocol.Equals("2.1") Then
-                                            ndatr.N_Cr_Time = varContents(2)
+                                            nodeAttr.N_Cr_Time = varContents(2)
                                         End If
                                     Case "configurable_frames", "configurable_frames{"
                                         If Lin_Protocol.Equals("2.1") Then
@@ -508,7 +500,7 @@ Namespace LorreTec
 
                                                     fileLine = fileLine.Replace(";", String.Empty)
                                                     fileLine = fileLine.Replace(":", String.Empty)
-                                                    lineContents = fileLine.ToString()
+                                                    lineContents = fileLine
                                                     separatorsCharArray(0) = " "c
                                                     separatorsCharArray(1) = ControlChars.Tab
                                                     separatorsCharArray(2) = ","c
@@ -516,10 +508,10 @@ Namespace LorreTec
                                                     ' A listed frame is recorded only if its exact name
                                                     ' matches one of the first iFRMcnt entries of
                                                     ' m_frames; unknown names are dropped.
-                                                    For index3 As Integer = 0 To iFRMcnt - 1
-                                                        If m_frames(index3).Name.Equals(varContents(0)) Then
-                                                            ndatr.CfgFrame.Add(varContents(0))
-                                                            ndatr.CFRMcnt += 1
+                                                    For frameIndex As Integer = 0 To iFRMcnt - 1
+                                                        If m_frames(frameIndex).Name.Equals(varContents(0)) Then
+                                                            nodeAttr.CfgFrame.Add(varContents(0))
+                                                            nodeAttr.CFRMcnt += 1
                                                         End If
                                                     Next
                                                 End If
@@ -534,24 +526,24 @@ Namespace LorreTec
                                                         fileLine = fileLine.Replace(";", String.Empty)
                                                         fileLine = fileLine.Replace(":", String.Empty)
 
-                                                        lineContents = fileLine.ToString()
+                                                        lineContents = fileLine
                                                         separatorsCharArray(0) = " "c
                                                         separatorsCharArray(1) = ControlChars.Tab
                                                         separatorsCharArray(2) = ","c
                                                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
-                                                        For index3 As Integer = 0 To iFRMcnt - 1
-                                                            If m_frames(index3).Name.Equals(varContents(0)) Then
-                                                                ndatr.CFRM.Add(varContents(0))
-                                                                ndatr.CfgFrame.Add(varContents(0))
-                                                                ndatr.CfgFID.Add(If(varContents.Length > 2, varContents(2), ""))
+                                                        For frameIndex As Integer = 0 To iFRMcnt - 1
+                                                            If m_frames(frameIndex).Name.Equals(varContents(0)) Then
+                                                                nodeAttr.CFRM.Add(varContents(0))
+                                                                nodeAttr.CfgFrame.Add(varContents(0))
+                                                                nodeAttr.CfgFID.Add(If(varContents.Length > 2, varContents(2), ""))
 
                                                                 If varContents.Length > 2 Then
                                                                     ' In the 2.0 form, `Frame1 = 0x1234;` gives Frame1,
                                                                     ' = and 0x1234, and that third token is written as
                                                                     ' text onto the matching frame's FMID.
-                                                                    m_frames(index3).FMID = varContents(2)
+                                                                    m_frames(frameIndex).FMID = varContents(2)
                                                                 End If
-                                                                ndatr.CFRMcnt += 1
+                                                                nodeAttr.CFRMcnt += 1
                                                             End If
                                                         Next
                                                     End If
@@ -572,7 +564,7 @@ Namespace LorreTec
                                 End Select
                             End If
                         End While
-                        m_nodeAttributes.Add(ndatr)
+                        m_nodeAttributes.Add(nodeAttr)
                         iNAnodCnt += 1
                         ' Read ahead to the next node header or the section's "}", which the While
                         ' above tests.
@@ -599,14 +591,14 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(":", String.Empty)
 
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
                         separatorsCharArray(2) = ","c
                         varContents = lineContents.Split(separatorsCharArray, StringSplitOptions.RemoveEmptyEntries)
-                        Dim node As New Schedule()
-                        node.Name = varContents(0).Replace("{", String.Empty)
+                        Dim table As New Schedule()
+                        table.Name = varContents(0).Replace("{", String.Empty)
 
                         While Not fileLine.Equals("}")
                             index += 1
@@ -615,7 +607,7 @@ Namespace LorreTec
 
                                 fileLine = fileLine.Replace(";", String.Empty)
                                 fileLine = fileLine.Replace(":", String.Empty)
-                                lineContents = fileLine.ToString()
+                                lineContents = fileLine
                                 separatorsCharArray(0) = " "c
                                 separatorsCharArray(1) = ControlChars.Tab
                                 separatorsCharArray(2) = ","c
@@ -628,13 +620,13 @@ Namespace LorreTec
                                 If varContents.Length > 4 Then
 
                                 Else
-                                    node.Frames.Add(varContents(0))
-                                    node.MaxT.Add(CInt(Val(varContents(2))))
-                                    node.SFcnt += 1
+                                    table.Frames.Add(varContents(0))
+                                    table.MaxT.Add(CInt(Val(varContents(2))))
+                                    table.SFcnt += 1
                                 End If
                             End If
                         End While
-                        m_schedules.Add(node)
+                        m_schedules.Add(table)
                         iSCHcnt += 1
                         index += 1
                         fileLine = ldfArray(index).Trim()
@@ -663,7 +655,7 @@ Namespace LorreTec
                     If fileLine.Equals("}") Then Exit While
 
 
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(1) {}
                     separatorsCharArray(0) = " "c
                     separatorsCharArray(1) = ControlChars.Tab
@@ -735,7 +727,7 @@ Namespace LorreTec
                         Exit While
                     End If
 
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(2) {}
                     separatorsCharArray(0) = " "c
                     separatorsCharArray(1) = ControlChars.Tab
@@ -756,24 +748,24 @@ Namespace LorreTec
                             iNODcnt += 1
                         Next
                     ElseIf varContents(0).ToLower().Equals("master") Then
-                        Dim mast As New Node()
-                        Dim frst As Boolean = False
-                        mast.Name = varContents(1)
-                        r.v("LIN_Slave0_Name") = mast.Name
+                        Dim master As New Node()
+                        Dim timeBaseRead As Boolean = False
+                        master.Name = varContents(1)
+                        r.v("LIN_Slave0_Name") = master.Name
                         For i = 2 To varContents.Length - 1
 
                             ' "ms" units are skipped; the first number is the time base and any
                             ' later one the jitter. The example above gives LIN_M_TBase "5" and
                             ' LIN_M_Jitter "0.1".
                             If varContents(i).ToLower().Equals("ms") Then
-                            ElseIf frst = False Then
+                            ElseIf timeBaseRead = False Then
                                 r.v("LIN_M_TBase") = varContents(i)
-                                frst = True
+                                timeBaseRead = True
                             Else
                                 r.v("LIN_M_Jitter") = varContents(i)
                             End If
                         Next
-                        m_nodes.Add(mast)
+                        m_nodes.Add(master)
                         iNODcnt += 1
                     End If
                 End If
@@ -796,7 +788,7 @@ Namespace LorreTec
                     ' Hexadecimal values become decimal text, which the code generator reads.
                     fileLine = Regex.Replace(fileLine, "\b0[xX][0-9A-Fa-f]+\b", Function(m) CStr(Convert.ToInt64(m.Value, 16)))
 
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(2) {}
                     separatorsCharArray(0) = ","c
                     separatorsCharArray(1) = ControlChars.Tab
@@ -892,7 +884,7 @@ Namespace LorreTec
                     fileLine = fileLine.Replace(":", String.Empty)
                     fileLine = fileLine.Replace(",", String.Empty)
                     If fileLine.Equals("}") Then Exit While
-                    Dim lineContents As String = fileLine.ToString()
+                    Dim lineContents As String = fileLine
                     Dim separatorsCharArray As Char() = New Char(1) {}
                     separatorsCharArray(0) = ControlChars.Tab
                     separatorsCharArray(1) = " "c
@@ -917,7 +909,7 @@ Namespace LorreTec
                     If fileLine.Equals("}") Then Exit While
 
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
@@ -1006,7 +998,7 @@ Namespace LorreTec
                                     If fileLine.Equals("}") Then
                                         Exit While
                                     End If
-                                    Dim lineContentsFrame As String = fileLine.ToString()
+                                    Dim lineContentsFrame As String = fileLine
                                     Dim separatorsCharArrayFrame As Char() = New Char(2) {}
                                     separatorsCharArrayFrame(0) = ":"c
                                     separatorsCharArrayFrame(1) = ControlChars.Tab
@@ -1029,13 +1021,13 @@ Namespace LorreTec
 
                                             If m_signals(i).SScnt > 0 Then
                                                 For p = 0 To m_signals(i).SScnt - 1
-                                                    Dim flag As Boolean = False
+                                                    Dim alreadyListed As Boolean = False
                                                     For f = 0 To frm.Scnt - 1
                                                         If frm.Subs(f).Equals(m_signals(i).Subs(p)) Then
-                                                            flag = True
+                                                            alreadyListed = True
                                                         End If
                                                     Next
-                                                    If Not flag Then
+                                                    If Not alreadyListed Then
                                                         frm.Subs.Add(m_signals(i).Subs(p))
                                                         frm.Scnt += 1
                                                     End If
@@ -1075,7 +1067,7 @@ Namespace LorreTec
                         Exit While
                     End If
                     While Not fileLine.Equals("}")
-                        Dim lineContents As String = fileLine.ToString()
+                        Dim lineContents As String = fileLine
                         Dim separatorsCharArray As Char() = New Char(2) {}
                         separatorsCharArray(0) = " "c
                         separatorsCharArray(1) = ControlChars.Tab
