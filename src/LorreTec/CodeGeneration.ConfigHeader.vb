@@ -28,14 +28,14 @@ Partial Public Class CodeGeneration
         Dim SpeedText$
         Dim bg As Integer
 
-        Dim Gamstl As Integer
-        Dim Gamsth As Integer
-        Dim Psegjj As Integer
-        Dim Gamstjj As Double
-        Dim Cfgtd As Double
-        Dim VALU As Double
-        Dim Jv As Integer
-        Dim Pseg As Integer
+        Dim BitRate As Integer
+        Dim Bg13Bit As Integer
+        Dim BgCandidate As Integer
+        Dim CandidateBitRate As Double
+        Dim DeviationPct As Double
+        Dim LeastDeviation As Double
+        Dim PrescalerExp As Integer
+        Dim SamplesPerBit As Integer
         Dim BGvalue As Integer
 
         Dim ProtocolVersionOld As Object
@@ -305,58 +305,56 @@ Partial Public Class CodeGeneration
         Print(c_s, NewLine & "#define _TMR_BASE                            " & r.v("LIN_TimeBase"))
         Print(c_s, NewLine & "")
 
-        ' LIN_Speed is in kbit/s. Gamstl is the bit rate in bit/s for both baud-rate paths, e.g.
+        ' LIN_Speed is in kbit/s. BitRate is in bit/s, for both baud-rate paths, e.g.
         ' 19.2 gives 19200. Val reads the text after a comma is swapped for a dot, so "19.2" and
         ' "19,2" give the same on any culture.
-        Gamstl = 0
+        BitRate = 0
         If (Val(Replace(r.v("LIN_Speed"), ",", ".")) >= 4.8 And Val(Replace(r.v("LIN_Speed"), ",", ".")) <= 20) Then
-            Gamstl = CInt(Val(Replace(r.v("LIN_Speed"), ",", ".")) * 1000)
+            BitRate = CInt(Val(Replace(r.v("LIN_Speed"), ",", ".")) * 1000)
         Else
             ' Outside 4.8 to 20 the value goes through text as well: 2.4 gives 2400. A speed of 0
-            ' leaves Gamstl at 0, and the TLE9832 search divides by it.
+            ' leaves BitRate at 0, and the TLE9832 search divides by it.
             SpeedText = CStr(r.v("LIN_Speed"))
             SpeedText = Replace(SpeedText, ",", ".")
-            Gamstl = CInt(Val(SpeedText) * 1000)
+            BitRate = CInt(Val(SpeedText) * 1000)
         End If
 
         ' TLE9832 only: tries prescaler exponent jj from 0 to 5 with 16 samples per bit and keeps
-        ' the 8-bit divider whose baud rate deviates least from Gamstl. Example with MAIN_FCLK 24
+        ' the 8-bit divider whose baud rate deviates least from BitRate. Example with MAIN_FCLK 24
         ' and 19200 bit/s: jj 0 gives divider 77 and 19230.7692 bit/s, a 0.1603 percent deviation.
         ' jj 1 gives divider 38 with the same deviation. jj 2 gives divider 19 and 18750 bit/s,
-        ' about 2.34 percent. So Jv 0 and BGvalue 77 are written.
+        ' about 2.34 percent. So PrescalerExp 0 and BGvalue 77 are written.
         If r.v("DeviceName") = "TLE9832" Then
-            Pseg = 16
-            ' VALU starts at 100 percent, so only deviations below 100 can be taken. If no jj
-            ' qualifies, Jv and BGvalue keep 0 and 0 is written for both.
-            VALU = 100
+            SamplesPerBit = 16
+            ' LeastDeviation starts at 100 percent, so only deviations below 100 can be taken. If
+            ' no jj qualifies, PrescalerExp and BGvalue keep 0 and 0 is written for both.
+            LeastDeviation = 100
             BGvalue = 0
-            Psegjj = 0
-            Gamsth = 0
+            BgCandidate = 0
+            Bg13Bit = 0
             For jj As Integer = 0 To 5
                 ' Divider minus one for this jj. Math.Round rounds halves to even. Example:
                 ' 24000000 / (16 * 19200) = 78.125, rounded to 78, minus 1 gives 77.
-                Psegjj = (Math.Round((r.v("MAIN_FCLK") * 1000000) / ((Pseg * Gamstl) * 2 ^ (jj))) - 1)
+                BgCandidate = (Math.Round((r.v("MAIN_FCLK") * 1000000) / ((SamplesPerBit * BitRate) * 2 ^ (jj))) - 1)
                 ' Only dividers that fit the 8-bit register range 0 to 255 are considered.
-                If Psegjj <= 255 Then
-                    ' Baud rate the rounded divider actually produces: for 77 at jj 0 this is
-                    ' 24000000 / (16 * 78) = 19230.769...
-                    Gamstjj = ((r.v("MAIN_FCLK") * 1000000) / (Pseg * 2 ^ (jj) * (Psegjj + 1)))
-                    ' Deviation from the wanted rate in percent, rounded to four decimals. The
-                    ' subtraction turns the four-decimal text back into a Double. 19230.7692
-                    ' against 19200 gives 0.1603.
-                    Cfgtd = CDbl(Format((Format(Gamstjj, "0.0000") - Gamstl) / Gamstl * 100, "0.0000"))
+                If BgCandidate <= 255 Then
+                    ' For 77 at jj 0 this is 24000000 / (16 * 78) = 19230.769...
+                    CandidateBitRate = ((r.v("MAIN_FCLK") * 1000000) / (SamplesPerBit * 2 ^ (jj) * (BgCandidate + 1)))
+                    ' Rounded to four decimals. The subtraction turns the four-decimal text back into a
+                    ' Double. 19230.7692 against 19200 gives 0.1603.
+                    DeviationPct = CDbl(Format((Format(CandidateBitRate, "0.0000") - BitRate) / BitRate * 100, "0.0000"))
 
                     ' Assigning the 13/8 scaled divider to an Integer rounds it: 77 gives 124.125,
                     ' stored as 124. The test below requires this to stay under 256, which accepts
                     ' dividers up to 157. For 158 the result is 255.75, which rounds to 256.
-                    Gamsth = (((Psegjj * 13) / 8) - 1)
-                    If Cfgtd < 0 Then Cfgtd = Cfgtd * -1
+                    Bg13Bit = (((BgCandidate * 13) / 8) - 1)
+                    If DeviationPct < 0 Then DeviationPct = DeviationPct * -1
                     ' Only a strictly smaller deviation replaces the current choice, so on a tie
                     ' the lower jj found first is kept. In the example jj 0 wins over jj 1.
-                    If (VALU > Cfgtd And Gamsth < 256) Then
-                        VALU = Cfgtd
-                        BGvalue = Psegjj
-                        Jv = jj
+                    If (LeastDeviation > DeviationPct And Bg13Bit < 256) Then
+                        LeastDeviation = DeviationPct
+                        BGvalue = BgCandidate
+                        PrescalerExp = jj
                     End If
                 End If
 
@@ -366,7 +364,7 @@ Partial Public Class CodeGeneration
             Print(c_s, NewLine & FormatText(0, "", "", "*" & Space(bg - 10) & "This value is used to divide the system frequency before providing to UART module.", 100))
             Print(c_s, NewLine & FormatText(0, "", "", "*" & Space(bg - 10) & "For Master, The value selection condition: 13bit BG value shall not exceed 255.", 100))
             Print(c_s, NewLine & FormatText(0, "", "", "*/", 5))
-            Print(c_s, NewLine & "#define _BAUD_BRPRE_VAL                      " & Jv)
+            Print(c_s, NewLine & "#define _BAUD_BRPRE_VAL                      " & PrescalerExp)
             Print(c_s, NewLine & "")
             Print(c_s, NewLine & FormatText(0, "", "", "/*", 5))
             Print(c_s, NewLine & FormatText(0, "", "", "*" & Space(bg - 10) & "@def _8BIT_BG_VAL |", 100))
@@ -381,7 +379,7 @@ Partial Public Class CodeGeneration
         ' The XC8xx devices in this list get their baud-rate defines from FDV_Calculation with the
         ' bit rate above. XC866 and any unlisted name get baud-rate defines from neither path.
         If r.v("DeviceName") = "XC836" Or r.v("DeviceName") = "XC835" Or r.v("DeviceName") = "XC824" Or r.v("DeviceName") = "XC822" Or r.v("DeviceName") = "XC878" Or r.v("DeviceName") = "XC874" Or r.v("DeviceName") = "XC886" Then
-            FDV_Calculation(c_s, r, Gamstl)
+            FDV_Calculation(c_s, r, BitRate)
         End If
 
 
