@@ -4,21 +4,19 @@ Partial Public Class CodeGeneration
     ''' f is the file number used by Print. The result is baud = fclk / (16 * 2^BRPRE * (BG +
     ''' FDSEL/32)), with BG at most 2047.
     ''' </summary>
-    Public Shared Sub FDV_Calculation(ByVal f As Integer, ByVal r As ProjectData, ByVal sUART_Req_Baudrate_Reg As Long)
+    Public Shared Sub FDV_Calculation(ByVal f As Integer, ByVal r As ProjectData, ByVal WantedBaud As Long)
         ' Any runtime error, such as a missing setting or a divide that overflows the Long
         ' conversion, jumps to the handler, which writes all three defines as zero.
         On Error GoTo Err_fdv_calculation
         Dim ClockHz As Double
         Dim cntFDVcenter As Integer
-        Dim nDiv_Temp1, nDiv_Temp2, buffer As Long
+        Dim nDiv_Temp1, nDiv_Temp2, FdvStart As Long
         Dim iCurFDV, nDivSel, nFDV As Long
         Dim diffTemp1, diffTemp2, diffSel As Object
-        Dim uart_num, uart_model As String
-        Dim MsgStr_1, PrescalerKey As String
+        Dim uart_num As String
+        Dim PrescalerKey As String
         Dim lSpaceCount As Integer = 15
         uart_num = ""
-        uart_model = "UART"
-        MsgStr_1 = "UART_"
         ' uart_num is empty, so the prescaler setting is read under "BCON_BRPRE".
         PrescalerKey = uart_num & "BCON_BRPRE"
 
@@ -26,17 +24,17 @@ Partial Public Class CodeGeneration
         'fVCO/(16*Pyalbe_Fdiv * Required BAUD RATE)
         ClockHz = r.v("MAIN_FCLK") * 1000000
         'L0: calculation  for FDV start value.
-        buffer = Fix(((ClockHz) / (16 * (2 ^ r.v(PrescalerKey)) * (sUART_Req_Baudrate_Reg)) - 1) * 32)
-        If (buffer = 0) Then buffer = 1
-        buffer = 1
+        FdvStart = Fix(((ClockHz) / (16 * (2 ^ r.v(PrescalerKey)) * (WantedBaud)) - 1) * 32)
+        If (FdvStart = 0) Then FdvStart = 1
+        FdvStart = 1
         ' This gives the integer part of the ideal divider after taking away FDSEL/32. For
         ' example, 20 MHz, prescaler 0 and 19200 baud give 65.104, and 65.104 - 1/32 truncates to
         ' 65.
-        nDiv_Temp1 = Fix((ClockHz) / (16 * (2 ^ r.v(PrescalerKey)) * (sUART_Req_Baudrate_Reg)) - buffer / 32)
+        nDiv_Temp1 = Fix((ClockHz) / (16 * (2 ^ r.v(PrescalerKey)) * (WantedBaud)) - FdvStart / 32)
         nDiv_Temp2 = nDiv_Temp1 + 1
         'Find value of nDiv which X, X+1 is less.
-        If Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * (nDiv_Temp1 + (buffer / 32))) - sUART_Req_Baudrate_Reg) < _
-            Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * (nDiv_Temp2 + (buffer / 32))) - sUART_Req_Baudrate_Reg) Then
+        If Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * (nDiv_Temp1 + (FdvStart / 32))) - WantedBaud) < _
+            Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * (nDiv_Temp2 + (FdvStart / 32))) - WantedBaud) Then
             nDivSel = nDiv_Temp1
         Else
             nDivSel = nDiv_Temp2
@@ -47,21 +45,21 @@ Partial Public Class CodeGeneration
             nDivSel = 0
             nFDV = 32
         Else
-            nFDV = buffer
+            nFDV = FdvStart
         End If
-        cntFDVcenter = buffer + 1
+        cntFDVcenter = FdvStart + 1
         ' The remaining fractional steps are tried up to 31. A strict "<" keeps the smaller FDSEL
         ' when errors tie.
         For iCurFDV = cntFDVcenter To 31
-            nDiv_Temp1 = Fix((ClockHz) / (16 * 2 ^ (r.v(PrescalerKey)) * (sUART_Req_Baudrate_Reg)) - iCurFDV / 32)
+            nDiv_Temp1 = Fix((ClockHz) / (16 * 2 ^ (r.v(PrescalerKey)) * (WantedBaud)) - iCurFDV / 32)
             nDiv_Temp2 = nDiv_Temp1 + 1
             'Find value of nDiv which X, X+1 is less.
             If (nDiv_Temp1 < 2048 Or nDiv_Temp2 < 2048) Then
-                diffTemp1 = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDiv_Temp1) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
-                diffTemp2 = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDiv_Temp2) + (iCurFDV / 32))) - sUART_Req_Baudrate_Reg)
+                diffTemp1 = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDiv_Temp1) + (iCurFDV / 32))) - WantedBaud)
+                diffTemp2 = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDiv_Temp2) + (iCurFDV / 32))) - WantedBaud)
                 ' This is the error of the current choice. A candidate taken becomes the current
                 ' choice, so the second one must beat it.
-                diffSel = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDivSel) + (nFDV / 32))) - sUART_Req_Baudrate_Reg)
+                diffSel = Math.Abs(ClockHz / (16 * (2 ^ r.v(PrescalerKey)) * ((nDivSel) + (nFDV / 32))) - WantedBaud)
                 If diffTemp1 < diffSel And nDiv_Temp1 < 2048 Then
                     nDivSel = nDiv_Temp1
                     nFDV = iCurFDV
