@@ -139,9 +139,6 @@ Partial Public Class CodeGeneration
             ' schedule lists them.
             If (r.v("LIN_EDGNST") = True) And (bF61M = False) Then bF61M = True
             If (r.v("LIN_EDGNST") = True) And (bF62S = False) Then bF62S = True
-            For iSlot As Integer = 0 To 62
-                Dim gFrameAdded As Boolean = False
-            Next
 
             Dim iEvtFrmCnt As Integer = 0
             Dim iTotEvtFrmCnt As Integer = 0
@@ -917,15 +914,11 @@ Partial Public Class CodeGeneration
             Dim sGlobalVar As String = String.Empty
             Dim sCurSig As String
             Dim sSig As String
-            Dim bLast60Slot As Boolean
             Dim i1 As Integer
-            Dim i2 As Integer
-            Dim j1 As Integer
             Dim packedValue As Integer
             Dim lowByte As Long
             If r.v("LIN_Protocol_Version") = "2.0" Then
                 For i7 As Integer = 0 To 63
-                    bLast60Slot = False
                     For k As Integer = 0 To cLDF.iFRMcnt - 1
                         bFrmGotSignal = False
                         With cLDF.Frames(k)
@@ -935,10 +928,7 @@ Partial Public Class CodeGeneration
                                     If .Subs(jj) = cLDF.Nodes(iNode).Name Then bFOund = True
                                 Next jj
                                 If (.Pub = cLDF.Nodes(iNode).Name) Or (bFOund = True) Then
-                                    bLast60Slot = True
-                                    i2 = 0
                                     i1 = 0
-                                    j1 = 1
                                     packedValue = 0
                                     sCurSig = ""
                                     sSig = ""
@@ -1063,8 +1053,6 @@ Partial Public Class CodeGeneration
                                 If .Subs(jj) = cLDF.Nodes(iNode).Name Then bFOund = True
                             Next jj
                             If (.Pub = cLDF.Nodes(iNode).Name) Or (bFOund = True) Then
-                                bLast60Slot = True
-                                i2 = 0
                                 i1 = 0
                                 packedValue = 0
                                 sCurSig = ""
