@@ -918,12 +918,12 @@ Partial Public Class CodeGeneration
             Dim packedValue As Integer
             Dim lowByte As Long
             If r.v("LIN_Protocol_Version") = "2.0" Then
-                For i7 As Integer = 0 To 63
+                For iFid As Integer = 0 To 63
                     For k As Integer = 0 To cLDF.iFRMcnt - 1
                         bFrmGotSignal = False
                         With cLDF.Frames(k)
                             bFOund = False
-                            If (.Type = "UNCD") And (.FID = i7) Then
+                            If (.Type = "UNCD") And (.FID = iFid) Then
                                 For jj As Integer = 0 To .Scnt - 1
                                     If .Subs(jj) = cLDF.Nodes(iNode).Name Then bFOund = True
                                 Next jj
@@ -935,8 +935,8 @@ Partial Public Class CodeGeneration
                                     If .FScnt <> 0 Then
                                         For ii As Integer = 0 To .FScnt - 1
                                             sCurSig = .Signals(ii)
-                                            For N6 As Integer = 0 To cLDF.iSIGcnt - 1
-                                                If cLDF.Signals(N6).Name = sCurSig Then
+                                            For iSig As Integer = 0 To cLDF.iSIGcnt - 1
+                                                If cLDF.Signals(iSig).Name = sCurSig Then
                                                     ' sGlobalVar holds "#name#" for every signal already
                                                     ' packed. A signal's initial value goes only into
                                                     ' the first frame that carries it, and later frames
@@ -950,7 +950,7 @@ Partial Public Class CodeGeneration
                                                         ' list, with one 8-bit entry per value at
                                                         ' consecutive bytes. Example: "1,2" at bit 16 gives
                                                         ' entries at bits 16 and 24.
-                                                        If (cLDF.Signals(N6).Type = 0) Then
+                                                        If (cLDF.Signals(iSig).Type = 0) Then
                                                             ' FrmSig arrays are used from index 1 and slot 0 is
                                                             ' left empty. The packing loop below starts at 1 to
                                                             ' match.
@@ -958,26 +958,26 @@ Partial Public Class CodeGeneration
                                                             ReDim Preserve cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt)
                                                             ReDim Preserve cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt)
                                                             ReDim Preserve cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt)
-                                                            cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = CInt(cLDF.Signals(N6).Val)
-                                                            cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt) = cLDF.Signals(N6).Size
+                                                            cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = CInt(cLDF.Signals(iSig).Val)
+                                                            cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt) = cLDF.Signals(iSig).Size
                                                             cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt) = .SigOff(ii)
                                                         Else
                                                             Dim Larray() As Integer
-                                                            Larray = SplitArray(cLDF.Signals(N6).Val, ",")
-                                                            Dim i8 As Integer
-                                                            For i8 = LBound(Larray) To UBound(Larray)
+                                                            Larray = SplitArray(cLDF.Signals(iSig).Val, ",")
+                                                            Dim iVal As Integer
+                                                            For iVal = LBound(Larray) To UBound(Larray)
                                                                 cLDF.FrmSig.SigCnt = cLDF.FrmSig.SigCnt + 1
                                                                 ReDim Preserve cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt)
                                                                 ReDim Preserve cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt)
                                                                 ReDim Preserve cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt)
-                                                                cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = Larray(i8)
+                                                                cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = Larray(iVal)
                                                                 cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt) = 8
-                                                                cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt) = .SigOff(ii) + (i8 * 8)
-                                                            Next i8
+                                                                cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt) = .SigOff(ii) + (iVal * 8)
+                                                            Next iVal
                                                         End If
                                                     End If
                                                 End If
-                                            Next N6
+                                            Next iSig
                                         Next ii
                                         SortFrmSig()
                                         ImplementRecessiveConcept(.Size)
@@ -1024,13 +1024,13 @@ Partial Public Class CodeGeneration
                                         Next i4
                                         ' Exactly .Size bytes are emitted for the frame. Bytes no
                                         ' signal touched stay 0.
-                                        For r21 As Integer = 0 To .Size - 1
+                                        For iByte As Integer = 0 To .Size - 1
                                             ReDim Preserve iByteSig(.Size + 1)
-                                            sSig = sSig & FormatTextOutput(iByteSig(r21), "H2") & ","
+                                            sSig = sSig & FormatTextOutput(iByteSig(iByte), "H2") & ","
                                             ReDim Preserve iByteArray(iByteArrayCount + 1)
-                                            iByteArray(iByteArrayCount) = iByteSig(r21)
+                                            iByteArray(iByteArrayCount) = iByteSig(iByte)
                                             iByteArrayCount = iByteArrayCount + 1
-                                        Next r21
+                                        Next iByte
                                         lin_frmdata = lin_frmdata & sSig
                                         Destruct_FrmSigObj()
                                     End If
@@ -1038,15 +1038,15 @@ Partial Public Class CodeGeneration
                             End If
                         End With
                     Next k
-                Next i7
+                Next iFid
             End If
             If (r.v("LIN_Protocol_Version") = "2.1") Then
                 ' 2.1 packs data in frame-record order, the same order used for Lin_FrmTbl and the
                 ' offsets. 2.0 instead walks frame IDs 0–63 so its data lines up with the
                 ' FID-indexed offsets.
-                For i7 As Integer = 0 To (cLDF.iFRMcnt - 1)
+                For iFrm As Integer = 0 To (cLDF.iFRMcnt - 1)
                     bFrmGotSignal = False
-                    With cLDF.Frames(i7)
+                    With cLDF.Frames(iFrm)
                         bFOund = False
                         If (.Type = "UNCD") Then
                             For jj As Integer = 0 To .Scnt - 1
@@ -1060,38 +1060,38 @@ Partial Public Class CodeGeneration
                                 If .FScnt <> 0 Then
                                     For ii As Integer = 0 To .FScnt - 1
                                         sCurSig = .Signals(ii)
-                                        For N6 As Integer = 0 To cLDF.iSIGcnt - 1
-                                            If cLDF.Signals(N6).Name = sCurSig Then
+                                        For iSig As Integer = 0 To cLDF.iSIGcnt - 1
+                                            If cLDF.Signals(iSig).Name = sCurSig Then
                                                 If InStr(sGlobalVar, "#" + sCurSig + "#") <> 0 Then
                                                 Else
                                                     sGlobalVar = sGlobalVar + "#" + sCurSig + "#"
                                                     bFrmGotSignal = True
-                                                    If (cLDF.Signals(N6).Type = 0) Then
+                                                    If (cLDF.Signals(iSig).Type = 0) Then
                                                         cLDF.FrmSig.SigCnt = cLDF.FrmSig.SigCnt + 1
                                                         ReDim Preserve cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt)
                                                         ReDim Preserve cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt)
                                                         ReDim Preserve cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt)
 
-                                                        cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = CInt(cLDF.Signals(N6).Val)
-                                                        cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt) = cLDF.Signals(N6).Size
+                                                        cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = CInt(cLDF.Signals(iSig).Val)
+                                                        cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt) = cLDF.Signals(iSig).Size
                                                         cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt) = .SigOff(ii)
                                                     Else
                                                         Dim Larray() As Integer
-                                                        Larray = SplitArray(cLDF.Signals(N6).Val, ",")
-                                                        Dim i8 As Integer
-                                                        For i8 = LBound(Larray) To UBound(Larray)
+                                                        Larray = SplitArray(cLDF.Signals(iSig).Val, ",")
+                                                        Dim iVal As Integer
+                                                        For iVal = LBound(Larray) To UBound(Larray)
                                                             cLDF.FrmSig.SigCnt = cLDF.FrmSig.SigCnt + 1
                                                             ReDim Preserve cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt)
                                                             ReDim Preserve cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt)
                                                             ReDim Preserve cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt)
-                                                            cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = Larray(i8)
+                                                            cLDF.FrmSig.SigVal(cLDF.FrmSig.SigCnt) = Larray(iVal)
                                                             cLDF.FrmSig.SigSize(cLDF.FrmSig.SigCnt) = 8
-                                                            cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt) = .SigOff(ii) + (i8 * 8)
-                                                        Next i8
+                                                            cLDF.FrmSig.SigOffset(cLDF.FrmSig.SigCnt) = .SigOff(ii) + (iVal * 8)
+                                                        Next iVal
                                                     End If
                                                 End If
                                             End If
-                                        Next N6
+                                        Next iSig
                                     Next ii
                                     SortFrmSig()
                                     ImplementRecessiveConcept(.Size)
@@ -1120,20 +1120,20 @@ Partial Public Class CodeGeneration
                                             iByteSig(i1) = packedValue
                                         End If
                                     Next i4
-                                    For r21 As Integer = 0 To .Size - 1
+                                    For iByte As Integer = 0 To .Size - 1
                                         ReDim Preserve iByteSig(.Size + 1)
-                                        sSig = sSig & FormatTextOutput(iByteSig(r21), "H2") & ","
+                                        sSig = sSig & FormatTextOutput(iByteSig(iByte), "H2") & ","
                                         ReDim Preserve iByteArray(iByteArrayCount + 1)
-                                        iByteArray(iByteArrayCount) = iByteSig(r21)
+                                        iByteArray(iByteArrayCount) = iByteSig(iByte)
                                         iByteArrayCount = iByteArrayCount + 1
-                                    Next r21
+                                    Next iByte
                                     lin_frmdata = lin_frmdata & sSig
                                     Destruct_FrmSigObj()
                                 End If
                             End If
                         End If
                     End With
-                Next i7
+                Next iFrm
             End If
 
 
@@ -1309,9 +1309,9 @@ Partial Public Class CodeGeneration
                             With cLDF.Frames(jj)
                                 bFOund = False
                                 If .Type = "UNCD" Then
-                                    For N6 As Integer = 0 To .Scnt - 1
-                                        If .Subs(N6) = cLDF.Nodes(iTranActive_Node).Name Then bFOund = True
-                                    Next N6
+                                    For iSub As Integer = 0 To .Scnt - 1
+                                        If .Subs(iSub) = cLDF.Nodes(iTranActive_Node).Name Then bFOund = True
+                                    Next iSub
                                     If (.Pub = cLDF.Nodes(iTranActive_Node).Name) Or (bFOund = True) Then
                                         If .FID = ii Then
                                             bTrantx_byte = True
