@@ -388,7 +388,7 @@ Partial Public Class CodeGeneration
             Next
 
             Dim iCountf As Integer = 0
-            Dim i5 As Integer = 0
+            Dim iOnLine As Integer = 0
             Dim FrmCount As Integer = 0
             Dim ByteSigSet As Integer = 0
             Dim iByteSigSet As Integer = 0
@@ -397,7 +397,7 @@ Partial Public Class CodeGeneration
             'put together Frames required to Transport LIN message
             If r.v("LIN_Protocol_Version").Equals("2.1") Then
                 iCountf = 0
-                i5 = 0
+                iOnLine = 0
                 ' Only the first 60 frame records are examined, counted by position rather than
                 ' frame ID. A UNCD frame counts when the node publishes or subscribes to it, and
                 ' every EVNT frame counts.
@@ -443,7 +443,7 @@ Partial Public Class CodeGeneration
                     Dim bCollisionPtr As Boolean = False
                     Dim subsIndex As Integer = 0
                     iByteSigSet = 0
-                    i5 = 0
+                    iOnLine = 0
                     FrmCount = 0
                     ' Each 2.1 Lin_FrmInfo byte packs several fields: 0x80 when the node uses the
                     ' frame, 0x40 when it publishes it, 0x20 once more than 255 data bytes precede
@@ -480,7 +480,7 @@ Partial Public Class CodeGeneration
                             End If
                         End If
                         If (ByteSigSet > 0) OrElse (bCollisionPtr = True) Then
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                             FrmCount = (FrmCount + 1)
                             Lin_frminfo = Lin_frminfo + String.Format("0x{0,2:x}", ByteSigSet.ToString("X").PadLeft(2, "0") & ",")
                             bCollisionPtr = False
@@ -493,17 +493,17 @@ Partial Public Class CodeGeneration
                             Exit For
                         End If
                         ' Entries are written eight to a line.
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                     Next
                     If FrmCount < iCountf Then
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                         ' Diagnostic frames are always 8 bytes, so they get 0xC7 or 0x87. A master
                         ' publishes the 0x3C request and subscribes to the 0x3D response, and a
@@ -511,27 +511,27 @@ Partial Public Class CodeGeneration
                         ' roles.
                         If LIf0Nn_Type.ToLower.Equals("master") AndAlso bF61M Then
                             Lin_frminfo = Lin_frminfo & "0xC7,"
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                             FrmCount = (FrmCount + 1)
                         ElseIf LIf0Nn_Type.ToLower.Equals("slave") AndAlso bF61M Then
                             Lin_frminfo = Lin_frminfo & "0x87,"
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                             FrmCount = (FrmCount + 1)
                         End If
                         If (Lin_frminfo.Length > 0) AndAlso (FrmCount = iCountf) Then
                             Lin_frminfo = Lin_frminfo.Remove(Lin_frminfo.Length - 1, 1)
                         End If
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                         If LIf0Nn_Type.ToLower.Equals("master") AndAlso bF62S Then
                             Lin_frminfo = Lin_frminfo & "0x87"
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                         ElseIf LIf0Nn_Type.ToLower.Equals("slave") AndAlso bF62S Then
                             Lin_frminfo = Lin_frminfo & "0xC7"
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                         End If
                     End If
                     If Lin_frminfo.Length > 0 Then sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
@@ -545,9 +545,9 @@ Partial Public Class CodeGeneration
                 iByteSigSet = 0
                 ' The 2.0 table has 64 entries indexed by frame ID. Slots 60 and 61 are the
                 ' diagnostic frames.
-                For i5 = 0 To 63
+                For iFid As Integer = 0 To 63
                     ByteSigSet = 0
-                    If i5 = 60 Then
+                    If iFid = 60 Then
                         If LIf0Nn_Type.ToLower.Equals("master") AndAlso bF61M Then
                             Lin_frminfo = Lin_frminfo & "0xC7,"
                         ElseIf LIf0Nn_Type.ToLower.Equals("slave") AndAlso bF61M Then
@@ -555,7 +555,7 @@ Partial Public Class CodeGeneration
                         Else
                             Lin_frminfo = Lin_frminfo & "0x00,"
                         End If
-                    ElseIf i5 = 61 Then
+                    ElseIf iFid = 61 Then
                         If LIf0Nn_Type.ToLower.Equals("master") AndAlso bF62S Then
                             Lin_frminfo = Lin_frminfo & "0x87,"
                         ElseIf LIf0Nn_Type.ToLower.Equals("slave") AndAlso bF62S Then
@@ -568,7 +568,7 @@ Partial Public Class CodeGeneration
                         ' that ID, the slot stays 0x00.
                         For J5 As Integer = 0 To 63
                             If J5 < cLDF.iFRMcnt Then
-                                If cLDF.Frames(J5).FID = i5 Then
+                                If cLDF.Frames(J5).FID = iFid Then
                                     ByteSigSet = 0
                                     bFOund = False
                                     For jj As Integer = 0 To cLDF.Frames(J5).Scnt - 1
@@ -595,14 +595,14 @@ Partial Public Class CodeGeneration
                         Next J5
                         Lin_frminfo = Lin_frminfo & String.Format("0x{0,2:x}", ByteSigSet.ToString("X").PadLeft(2, "0") & ",")
                     End If
-                    If i5 = 63 Then
+                    If iFid = 63 Then
                         Lin_frminfo = Lin_frminfo.Remove(Lin_frminfo.Length - 1, 1)
                     End If
-                    If (i5 + 1) Mod 8 = 0 Then
+                    If (iFid + 1) Mod 8 = 0 Then
                         sb_File.Append(String.Format("{0,75}", ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo))
                         Lin_frminfo = String.Empty
                     End If
-                Next i5
+                Next iFid
                 sb_File.Append(String.Format("{0,75}", ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & "};"))
                 sb_File.Append(Environment.NewLine)
             End If
@@ -615,7 +615,7 @@ Partial Public Class CodeGeneration
                     sb_File.Append(String.Format("{0,75}", ControlChars.Lf & ControlChars.Tab & "uint8 Lin_FrmOffset[LIN_SYS_NUM_FRMS] = {"))
                     Lin_frminfo = String.Empty
                     iByteSigSet = 0
-                    i5 = 1
+                    iOnLine = 1
                     Lin_frminfo = Lin_frminfo & iByteSigSet & ","
                     FrmCount = 1
                     ' FrmCount starts at 1 for the initial 0 entry, plus one for each diagnostic
@@ -635,7 +635,7 @@ Partial Public Class CodeGeneration
                             Lin_frminfo = Lin_frminfo & iByteSigSet & ","
                             bOffsetJump = False
                             FrmCount = (FrmCount + 1)
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                         End If
 
                         ' Without diagnostic frames the table ends here, and the trailing comma is
@@ -644,14 +644,14 @@ Partial Public Class CodeGeneration
                             Lin_frminfo = Lin_frminfo.Remove(Lin_frminfo.Length - 1, 1)
                             Exit For
                         End If
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
 
                             ' Each flushed line still ends in a comma, so the concatenated text
                             ' splits cleanly into one offset per slot later.
                             strlin_frmOffset = strlin_frmOffset + Lin_frminfo
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                         If i < cLDF.iFRMcnt Then
                             bOffsetJump = False
@@ -684,11 +684,11 @@ Partial Public Class CodeGeneration
                             Lin_frminfo = String.Empty
                         ElseIf (iCountf = 2) AndAlso (bF61M = True) AndAlso (bF62S = True) Then
                             Lin_frminfo = String.Empty
-                        ElseIf i5 = 8 Then
+                        ElseIf iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             strlin_frmOffset = strlin_frmOffset + Lin_frminfo
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                         ' Each diagnostic frame gets 8 data bytes after the regular data. Example:
                         ' with 20 bytes of regular frames, 0x3C is at 20 and 0x3D at 28.
@@ -698,25 +698,25 @@ Partial Public Class CodeGeneration
                             Else
                                 Lin_frminfo = Lin_frminfo & iByteSigSet
                             End If
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                             iByteSigSet = (iByteSigSet + 8)
                         End If
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             strlin_frmOffset = strlin_frmOffset + Lin_frminfo
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                         If ((LIf0Nn_Type.ToLower.Equals("master")) OrElse (LIf0Nn_Type.ToLower.Equals("slave"))) AndAlso (bF62S = True) Then
                             Lin_frminfo = Lin_frminfo & iByteSigSet
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                             iByteSigSet = (iByteSigSet + 8)
                         End If
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             strlin_frmOffset = strlin_frmOffset + Lin_frminfo
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                     End If
                     If Lin_frminfo.Length > 0 Then
@@ -834,7 +834,7 @@ Partial Public Class CodeGeneration
                     sb_File.Append(String.Format("{0,75}", ControlChars.Lf & ControlChars.Tab & "uint8 Lin_FrmTbl[LIN_SYS_NUM_FRMS] = {"))
                     Lin_frminfo = String.Empty
                     iByteSigSet = 0
-                    i5 = 0
+                    iOnLine = 0
                     FrmCount = 0
                     For i As Integer = 0 To 59
                         ByteSigSet = 0
@@ -847,12 +847,12 @@ Partial Public Class CodeGeneration
                                 Next jj
                                 If (cLDF.Frames(i).Pub.Equals(cLDF.Nodes(iTempN).Name) = True) OrElse (bFOund = True) Then
                                     Lin_frminfo = Lin_frminfo & String.Format("0x{0,2:X}", cLDF.Frames(i).FID.ToString("X").PadLeft(2, "0")) & ","
-                                    i5 = (i5 + 1)
+                                    iOnLine = (iOnLine + 1)
                                     FrmCount = (FrmCount + 1)
                                 End If
                             ElseIf cLDF.Frames(i).Type.Equals("EVNT") Then
                                 Lin_frminfo = Lin_frminfo & String.Format("0x{0,2:X}", cLDF.Frames(i).FID.ToString("X").PadLeft(2, "0")) & ","
-                                i5 = (i5 + 1)
+                                iOnLine = (iOnLine + 1)
                                 FrmCount = (FrmCount + 1)
                             End If
                         End If
@@ -861,11 +861,11 @@ Partial Public Class CodeGeneration
                             Lin_frminfo = Lin_frminfo.Remove(Lin_frminfo.Length - 1, 1)
                             Exit For
                         End If
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             Lin_sigmsgid = Lin_sigmsgid & Lin_frminfo
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                     Next
                     If (FrmCount < iCountf) OrElse (bF61M = True) OrElse (bF62S = True) Then
@@ -873,21 +873,21 @@ Partial Public Class CodeGeneration
                             ' The diagnostic IDs come last, in the same order as in Lin_FrmInfo
                             ' and the offsets.
                             Lin_frminfo = Lin_frminfo & "0x3C,"
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                             FrmCount = (FrmCount + 1)
                         End If
                         If (FrmCount = iCountf) AndAlso (Lin_frminfo.Length > 0) Then
                             Lin_frminfo = Lin_frminfo.Remove(Lin_frminfo.Length - 1, 1)
                         End If
-                        If i5 = 8 Then
+                        If iOnLine = 8 Then
                             sb_File.Append(ControlChars.Lf & ControlChars.Tab & ControlChars.Tab & Lin_frminfo)
                             Lin_sigmsgid = Lin_sigmsgid & Lin_frminfo
                             Lin_frminfo = String.Empty
-                            i5 = 0
+                            iOnLine = 0
                         End If
                         If ((LIf0Nn_Type.ToLower.Equals("master")) OrElse (LIf0Nn_Type.ToLower.Equals("slave"))) AndAlso (bF62S = True) Then
                             Lin_frminfo = Lin_frminfo & "0x3D"
-                            i5 = (i5 + 1)
+                            iOnLine = (iOnLine + 1)
                         End If
                     End If
 
