@@ -566,33 +566,33 @@ Partial Public Class CodeGeneration
                     Else
                         ' Uses the first frame record whose ID equals the slot. If no frame has
                         ' that ID, the slot stays 0x00.
-                        For J5 As Integer = 0 To 63
-                            If J5 < cLDF.iFRMcnt Then
-                                If cLDF.Frames(J5).FID = iFid Then
+                        For iFrm As Integer = 0 To 63
+                            If iFrm < cLDF.iFRMcnt Then
+                                If cLDF.Frames(iFrm).FID = iFid Then
                                     ByteSigSet = 0
                                     bFOund = False
-                                    For jj As Integer = 0 To cLDF.Frames(J5).Scnt - 1
-                                        If cLDF.Frames(J5).Subs(jj).Equals(cLDF.Nodes(iTempN).Name) Then
+                                    For jj As Integer = 0 To cLDF.Frames(iFrm).Scnt - 1
+                                        If cLDF.Frames(iFrm).Subs(jj).Equals(cLDF.Nodes(iTempN).Name) Then
                                             bFOund = True
                                         End If
                                     Next jj
-                                    If (cLDF.Frames(J5).Pub.Equals(cLDF.Nodes(iTempN).Name) = True) OrElse (bFOund = True) Then
+                                    If (cLDF.Frames(iFrm).Pub.Equals(cLDF.Nodes(iTempN).Name) = True) OrElse (bFOund = True) Then
                                         ByteSigSet = &H80
-                                        If cLDF.Frames(J5).Pub.Equals(cLDF.Nodes(iTempN).Name) Then
+                                        If cLDF.Frames(iFrm).Pub.Equals(cLDF.Nodes(iTempN).Name) Then
                                             ByteSigSet = ByteSigSet + &H40
                                         End If
                                         If iByteSigSet > 255 Then
                                             ByteSigSet = ByteSigSet + &H20
                                         End If
-                                        ByteSigSet = ByteSigSet + (cLDF.Frames(J5).Size - 1)
-                                        iByteSigSet = iByteSigSet + cLDF.Frames(J5).Size
+                                        ByteSigSet = ByteSigSet + (cLDF.Frames(iFrm).Size - 1)
+                                        iByteSigSet = iByteSigSet + cLDF.Frames(iFrm).Size
                                     End If
                                     Exit For
                                 End If
                             Else
                                 ByteSigSet = 0
                             End If
-                        Next J5
+                        Next iFrm
                         Lin_frminfo = Lin_frminfo & String.Format("0x{0,2:x}", ByteSigSet.ToString("X").PadLeft(2, "0") & ",")
                     End If
                     If iFid = 63 Then
