@@ -92,7 +92,6 @@ Namespace LorreTec
                     End If
                 Next
                 If Not bfound Then iNodeCounter = 0
-                Dim asignalcounter As Integer = 0
 
                 ' Counts the signals this node publishes or subscribes to through unconditional
                 ' frames. Exit For stops the frame scan at the first unconditional frame reached
@@ -350,8 +349,8 @@ Namespace LorreTec
                 For iCounter As Integer = 0 To cLDF.iFRMcnt - 1
                     bFrmGotSignal = False
                     If (cLDF.Frames(iCounter).Type = "UNCD") Then
-                        For catC As Integer = 0 To cLDF.Frames(iCounter).Scnt - 1
-                            If (cLDF.Frames(iCounter).Subs(catC) = cLDF.Nodes(iNode).Name) Then
+                        For iSub As Integer = 0 To cLDF.Frames(iCounter).Scnt - 1
+                            If (cLDF.Frames(iCounter).Subs(iSub) = cLDF.Nodes(iNode).Name) Then
                                 bFrmGotSignal = True
                             End If
                         Next
