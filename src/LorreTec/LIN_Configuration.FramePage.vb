@@ -16,14 +16,12 @@ Partial Public Class LIN_Configuration
             Exit Function
         End If
         bBlockEvents = True
-        Dim Calculated_Frame_ID As Short, frmLIN_Config As String
-        Dim FID_Rmvd As Boolean, Sign_Conflict As Boolean, Ev_UncFID_Rmvd As Boolean
-        Dim Temp_Evnt_FID() As String, PIF_UncFm() As Short
+        Dim frmLIN_Config As String
         Dim Evnt_Cnt As Short
-        Dim Conflict_Sigs As Short, Event_Trig_Size As Short, FID_Found As Boolean
+        Dim FID_Found As Boolean
         Dim Message_Different_Size As Object
         Dim Message_Not_Valid_FID As Object
-        Dim Message_Same_FID As Object, Message_Same_MID As Object, Message_NO_Frame_Size As Object
+        Dim Message_Same_FID As Object, Message_Same_MID As Object
         Dim Message_Different_FID As Object
         Dim Message_Same_list_Name As Object
         Dim Message_Name_WhiteSpaces As Object
@@ -56,15 +54,12 @@ Partial Public Class LIN_Configuration
             Dim array_action() As String
             Dim Array_Result As Object
             Dim Discont As String
-            Dim Conflict_Size As Short, Using_Cnt As Object
-            Dim Conflict_FID As String, str_Frm_List As String
             Dim Conflict_Msgsig As String, Temp_inc As Short
-            Dim MinT As Integer, MaxT As Integer
-            Dim Temp_MinT As Short, Temp_Num As Short, Temp_Reminder As Short
+            Dim Temp_MinT As Short, Temp_Reminder As Short
             Dim Frm_Type_Conflict As Boolean, evnt_Res As Boolean
-            Dim Conflict_Frm_Type As Boolean, evnt_UnCnd As Boolean
+            Dim Conflict_Frm_Type As Boolean
             Dim FIDs_Array As Object, End_Cnt As Object, m1 As Short
-            Dim Conflict_end_cnt As Object, RespErrSig_Name As String, Old_Frame_Name As String
+            Dim RespErrSig_Name As String, Old_Frame_Name As String
 
             ' Frame keys count from 1 and the list index from 0. For example, list row 2 reads and
             ' writes "LIN_Frame3_...".
