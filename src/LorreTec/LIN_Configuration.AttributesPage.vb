@@ -85,7 +85,6 @@ Partial Public Class LIN_Configuration
         Dim str As String
         Dim i3 As Integer
         Dim cou As Integer
-        Dim iNew As Integer
 
         cou = 0
         For i3 = 1 To Len(sText)
@@ -97,7 +96,6 @@ Partial Public Class LIN_Configuration
                     ReDim Preserve tmp(cou)
                     tmp(cou) = sNum
                     cou = cou + 1
-                    iNew = cou
                     sNum = ""
                 End If
             End If
@@ -108,7 +106,6 @@ Partial Public Class LIN_Configuration
         If IsNumeric(sNum) Then
             ReDim Preserve tmp(cou)
             tmp(cou) = sNum
-            iNew = cou + 1
         End If
         Return tmp
     End Function

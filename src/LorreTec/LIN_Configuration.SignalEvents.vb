@@ -59,9 +59,7 @@ Partial Public Class LIN_Configuration
 	End Sub
 	
 	Private Sub btnLsiglstd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLsiglstd.Click
-		Dim SigIndex As Integer
 		Dim List_SigIndex As Integer 'List Box ID
-		Dim sSig As String
 		Dim iLin As Integer
 		Dim SignalName As String
 		
@@ -69,8 +67,6 @@ Partial Public Class LIN_Configuration
 		
 		If bBlockEvents Then Exit Sub
 		bBlockEvents = True
-		
-		sSig = "LIN_Sig"
 		
 		If Integer.Parse(v("LIN_SignalList_EXIST").ToString) Then
 			
@@ -113,7 +109,6 @@ Partial Public Class LIN_Configuration
 					lstLssiglst.SelectedIndex = lstLssiglst.Items.Count - 1
 				End If
 				
-				SigIndex = lstLssiglst.SelectedIndex + 1
 				v("LIST_SIGNAL_INDEX") = lstLssiglst.SelectedIndex
 			Else
 				v("LIN_SignalList_EXIST") = 0
