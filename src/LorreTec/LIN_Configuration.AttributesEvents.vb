@@ -107,20 +107,20 @@ Namespace LorreTec
 
             ' Update the first node Attributes
             Dim i As Integer
-            Dim s As LinAppTool.LorreTec.LDF
+            Dim ldf As LinAppTool.LorreTec.LDF
             Dim FirstNodeUpdate As Boolean = False
             ' The owner must be the main tool form, whose parsed LDF supplies the nodes.
-            s = DirectCast(Me.Owner, frmLinAppTool).pControl.Ldf
+            ldf = DirectCast(Me.Owner, frmLinAppTool).pControl.Ldf
             '------------------------------------
-            If s.iNAnodCnt <> 0 Then
+            If ldf.iNAnodCnt <> 0 Then
                 ' Node names are matched case-insensitively against the stored name, and Nodes
                 ' item 0 is treated as the master.
-                For i = 0 To s.iNAnodCnt - 1
+                For i = 0 To ldf.iNAnodCnt - 1
 
-                    If LCase(s.Nodes.Item(0).Name) = LCase(r.v("LIN_LIf0Nn")) Then
+                    If LCase(ldf.Nodes.Item(0).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                         FirstNodeUpdate = True
                     Else
-                        If LCase(s.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
+                        If LCase(ldf.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                             FirstNodeUpdate = True
                         End If
 
@@ -130,10 +130,10 @@ Namespace LorreTec
             End If
 
             If FirstNodeUpdate = True Then
-                If s.iNAnodCnt <> 0 Then
+                If ldf.iNAnodCnt <> 0 Then
                     ' The loop starts at 1, so attribute 0 is handled only by the loop below.
-                    For i = 1 To s.iNAnodCnt - 1
-                        If LCase(s.Nodes.Item(0).Name) = LCase(r.v("LIN_LIf0Nn")) Then
+                    For i = 1 To ldf.iNAnodCnt - 1
+                        If LCase(ldf.Nodes.Item(0).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                             ' If both master and slave have the same name then just update the master ID 
                             r.v("LIN_LIf0NAD") = &H7E
                             r.v("LIN_supplierID") = 0
@@ -142,14 +142,14 @@ Namespace LorreTec
                             r.v("LIN_LIf0REF") = 0
                             r.v("LIN_LIf0REFbl") = 0
                         Else
-                            If LCase(s.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
+                            If LCase(ldf.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                                 'Update the Attributes to vars 
-                                r.v("LIN_LIf0NAD") = s.NodeAttributes.Item(i).INad
-                                r.v("LIN_supplierID") = s.NodeAttributes.Item(i).PID(0)
-                                r.v("LIN_functionID") = s.NodeAttributes.Item(i).PID(1)
-                                r.v("LIN_variantID") = s.NodeAttributes.Item(i).PID(2)
-                                If s.NodeAttributes.Item(i).ResPerrSig <> "" Then
-                                    SetRespErrFrmAndBitLoc(s.NodeAttributes.Item(i).ResPerrSig)
+                                r.v("LIN_LIf0NAD") = ldf.NodeAttributes.Item(i).INad
+                                r.v("LIN_supplierID") = ldf.NodeAttributes.Item(i).PID(0)
+                                r.v("LIN_functionID") = ldf.NodeAttributes.Item(i).PID(1)
+                                r.v("LIN_variantID") = ldf.NodeAttributes.Item(i).PID(2)
+                                If ldf.NodeAttributes.Item(i).ResPerrSig <> "" Then
+                                    SetRespErrFrmAndBitLoc(ldf.NodeAttributes.Item(i).ResPerrSig)
                                 End If
 
                             End If
@@ -159,17 +159,17 @@ Namespace LorreTec
             Else
                 ' Update the Name and 7E as node address to vars 
 
-                r.v("LIN_LIf0Nn") = s.Nodes.Item(0).Name
+                r.v("LIN_LIf0Nn") = ldf.Nodes.Item(0).Name
                 r.v("LIN_LIf0NAD") = &H7E
                 r.v("LIN_supplierID") = 0
                 r.v("LIN_functionID") = 0
                 r.v("LIN_variantID") = 0
             End If
 
-            If s.iNAnodCnt <> 0 Then
-                For i = 0 To s.iNAnodCnt - 1
+            If ldf.iNAnodCnt <> 0 Then
+                For i = 0 To ldf.iNAnodCnt - 1
                     'Master update
-                    If LCase(s.Nodes.Item(0).Name) = LCase(r.v("LIN_LIf0Nn")) Then
+                    If LCase(ldf.Nodes.Item(0).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                         ' If both master and slave have the same name then just update the master ID 
                         r.v("LIN_LIf0NAD") = &H7E
                         r.v("LIN_supplierID") = 0
@@ -178,14 +178,14 @@ Namespace LorreTec
                         r.v("LIN_LIf0REF") = 0
                         r.v("LIN_LIf0REFbl") = 0
                     Else
-                        If LCase(s.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
+                        If LCase(ldf.NodeAttributes.Item(i).Name) = LCase(r.v("LIN_LIf0Nn")) Then
                             'Update the Attributes to vars 
-                            r.v("LIN_LIf0NAD") = s.NodeAttributes.Item(i).INad
-                            r.v("LIN_supplierID") = s.NodeAttributes.Item(i).PID(0)
-                            r.v("LIN_functionID") = s.NodeAttributes.Item(i).PID(1)
-                            r.v("LIN_variantID") = s.NodeAttributes.Item(i).PID(2)
-                            If s.NodeAttributes.Item(i).ResPerrSig <> "" Then
-                                SetRespErrFrmAndBitLoc(s.NodeAttributes.Item(i).ResPerrSig)
+                            r.v("LIN_LIf0NAD") = ldf.NodeAttributes.Item(i).INad
+                            r.v("LIN_supplierID") = ldf.NodeAttributes.Item(i).PID(0)
+                            r.v("LIN_functionID") = ldf.NodeAttributes.Item(i).PID(1)
+                            r.v("LIN_variantID") = ldf.NodeAttributes.Item(i).PID(2)
+                            If ldf.NodeAttributes.Item(i).ResPerrSig <> "" Then
+                                SetRespErrFrmAndBitLoc(ldf.NodeAttributes.Item(i).ResPerrSig)
                             End If
 
                         End If
@@ -193,7 +193,7 @@ Namespace LorreTec
                     End If
                     ' Slave keys are 1-based, so attribute 0 writes LIN_Slave1_Protocol_Version.
                     ' This runs for every attribute, matched or not.
-                    r.v("LIN_Slave" & i + 1 & "_Protocol_Version") = s.NodeAttributes.Item(i).LinProtocol
+                    r.v("LIN_Slave" & i + 1 & "_Protocol_Version") = ldf.NodeAttributes.Item(i).LinProtocol
                 Next
             End If
 
