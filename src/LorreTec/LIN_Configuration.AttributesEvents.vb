@@ -12,17 +12,17 @@ Namespace LorreTec
         Public Sub UpdateNodeFltst(ByVal Slv As Integer, ByVal l As Integer, ByVal key As Integer)
             Dim a, n As Integer
             Dim L0 As Integer
-            Dim s As Object = "LIN_Slave"
+            Dim SlavePrefix As Object = "LIN_Slave"
             Dim str As String
             Dim str1, str2 As Object
             ' key=0 removes the response error flag
             If key <> False Then
                 ' Each flag is wrapped in its own pair of "#", so the stored string reads
                 ' "#a##b#". Flag names must not contain "#".
-                v(s & Slv & "_FltSt") = v(s & Slv & "_FltSt") & "#" & lstSigLst.Items.Item(l) & "#"
+                v(SlavePrefix & Slv & "_FltSt") = v(SlavePrefix & Slv & "_FltSt") & "#" & lstSigLst.Items.Item(l) & "#"
             Else
                 ' Remove the response error from the vars....
-                str = Replace(v(s & Slv & "_FltSt"), "##", "#")
+                str = Replace(v(SlavePrefix & Slv & "_FltSt"), "##", "#")
                 ' Collapsing the doubled marks and dropping the first mark leaves one "#" after
                 ' each name, so "#a##b##c#" becomes "a#b#c#".
                 str = Strings.Right(str, Len(str) - 1)
@@ -53,7 +53,7 @@ Namespace LorreTec
                 str = Replace(str, "#", "##")
                 str = "#" & str
                 str = Strings.Left(str, Len(str) - 1)
-                v(s & Slv & "_FltSt") = str
+                v(SlavePrefix & Slv & "_FltSt") = str
 
             End If
             '-----------
