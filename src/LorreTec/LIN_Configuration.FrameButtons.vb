@@ -17,7 +17,7 @@ Partial Public Class LIN_Configuration
         Dim i As Integer
         Dim j As Short
         Dim indx As Integer
-        Dim NewFrameName As String = "LIN_Frame"
+        Dim FramePrefix As String = "LIN_Frame"
         Dim TmpSignalName As String
         Dim TmpSigStart, TmpSigLen, TmpFrmSigStart As Short
         Dim FrameID As Short
@@ -29,10 +29,10 @@ Partial Public Class LIN_Configuration
                 ' slots, with eight MasterReq and eight SlaveResp signals each.
                 If lstFrmList.Items.Count = 0 Then
                     OnShowPageFrame("", "Frame", Nothing)
-                    v(NewFrameName & "61_Signal") = "MasterReq0#MasterReq1#MasterReq2#MasterReq3#MasterReq4#MasterReq5#MasterReq6#MasterReq7#"
-                    v(NewFrameName & "62_Signal") = "SlaveResp8#SlaveResp9#SlaveResp10#SlaveResp11#SlaveResp12#SlaveResp13#SlaveResp14#SlaveResp15#"
-                    v(NewFrameName & "61_SigCnt") = 8
-                    v(NewFrameName & "62_SigCnt") = 8
+                    v(FramePrefix & "61_Signal") = "MasterReq0#MasterReq1#MasterReq2#MasterReq3#MasterReq4#MasterReq5#MasterReq6#MasterReq7#"
+                    v(FramePrefix & "62_Signal") = "SlaveResp8#SlaveResp9#SlaveResp10#SlaveResp11#SlaveResp12#SlaveResp13#SlaveResp14#SlaveResp15#"
+                    v(FramePrefix & "61_SigCnt") = 8
+                    v(FramePrefix & "62_SigCnt") = 8
                 End If
 
                 ' Only 60 signal-carrying frames are allowed. Adding past that disables the add
@@ -46,54 +46,54 @@ Partial Public Class LIN_Configuration
                     End With
 
                     FrameIndex = lstFrmList.Items.Count
-                    v(NewFrameName & FrameIndex & "_Name") = "Frame" & FrameKey
+                    v(FramePrefix & FrameIndex & "_Name") = "Frame" & FrameKey
 
                     ' The first frame ID from 0 to 59 not in use by another frame is chosen. If
                     ' all are taken, the _FID entry is left unchanged.
                     For j = 0 To 59
                         If Not ChkIfFIDExist(j) Then
-                            v(NewFrameName & FrameIndex & "_FID") = j
+                            v(FramePrefix & FrameIndex & "_FID") = j
                             Exit For
                         End If
                     Next
                     ' Size is stored as the size-combo index, and the frame holds Size + 1 bytes.
                     ' IDs 0 to 31 get 2 bytes, 32 to 47 get 4 bytes, and 48 and above get 8 bytes,
                     ' matching the LIN ID-to-length ranges.
-                    If v(NewFrameName & FrameIndex & "_FID") < 32 Then
-                        v(NewFrameName & FrameIndex & "_Size") = 1
-                    ElseIf v(NewFrameName & FrameIndex & "_FID") < 48 Then
-                        v(NewFrameName & FrameIndex & "_Size") = 3
+                    If v(FramePrefix & FrameIndex & "_FID") < 32 Then
+                        v(FramePrefix & FrameIndex & "_Size") = 1
+                    ElseIf v(FramePrefix & FrameIndex & "_FID") < 48 Then
+                        v(FramePrefix & FrameIndex & "_Size") = 3
                     Else
-                        v(NewFrameName & FrameIndex & "_Size") = 7
+                        v(FramePrefix & FrameIndex & "_Size") = 7
                     End If
                     ' This picks the lowest message ID from 0 to 65534 that is not in use, shown
                     ' as four hex digits.
                     For indx = 0 To 65534
                         If Not ChkIfMIDExist(indx) Then
-                            v(NewFrameName & FrameIndex & "_MID") = indx
+                            v(FramePrefix & FrameIndex & "_MID") = indx
                             Exit For
                         End If
                     Next
                     ' Default timings are 2 and 20 times the time base. For example, a base of 5
                     ' gives 10 and 100.
-                    v(NewFrameName & FrameIndex & "_MinT") = v("LIN_M_TBase") * 2
-                    v(NewFrameName & FrameIndex & "_MaxT") = v("LIN_M_TBase") * 20
+                    v(FramePrefix & FrameIndex & "_MinT") = v("LIN_M_TBase") * 2
+                    v(FramePrefix & FrameIndex & "_MaxT") = v("LIN_M_TBase") * 20
                     ' This you need to set default variable values
-                    v(NewFrameName & FrameIndex & "_FTyp") = "Unconditional"
+                    v(FramePrefix & FrameIndex & "_FTyp") = "Unconditional"
                     ' The name is built from FrameKey, so FrameKey 3 gives "Collision_resolve3r".
-                    v(NewFrameName & FrameIndex & "_ClsnRslvr") = "Collision_resolve" & FrameKey & "r"
-                    v(NewFrameName & FrameIndex & "_Pub") = v("LIN_Slave0_Name")
-                    v(NewFrameName & FrameIndex & "_Signal") = ""
+                    v(FramePrefix & FrameIndex & "_ClsnRslvr") = "Collision_resolve" & FrameKey & "r"
+                    v(FramePrefix & FrameIndex & "_Pub") = v("LIN_Slave0_Name")
+                    v(FramePrefix & FrameIndex & "_Signal") = ""
 
-                    txtFrameName.Text = v(NewFrameName & FrameIndex & "_Name")
-                    txtID.Text = v(NewFrameName & FrameIndex & "_FID")
-                    txt_msgid.Text = FormatTextOutput(v(NewFrameName & FrameIndex & "_MID"), "H4")
-                    cbo_size.SelectedIndex = v(NewFrameName & FrameIndex & "_Size")
+                    txtFrameName.Text = v(FramePrefix & FrameIndex & "_Name")
+                    txtID.Text = v(FramePrefix & FrameIndex & "_FID")
+                    txt_msgid.Text = FormatTextOutput(v(FramePrefix & FrameIndex & "_MID"), "H4")
+                    cbo_size.SelectedIndex = v(FramePrefix & FrameIndex & "_Size")
                     cboFrmType.SelectedIndex = 0
                     txtEvtSPRDid.Text = ""
                     txtClsnRslvr.Text = ""
-                    txtMinft.Text = v(NewFrameName & FrameIndex & "_MinT")
-                    txtMaxft.Text = v(NewFrameName & FrameIndex & "_MaxT")
+                    txtMinft.Text = v(FramePrefix & FrameIndex & "_MinT")
+                    txtMaxft.Text = v(FramePrefix & FrameIndex & "_MaxT")
                     cbo_publish.SelectedIndex = 0
                     btnFrmDel.Enabled = True
                 Else
@@ -142,7 +142,7 @@ Partial Public Class LIN_Configuration
                 ' list and in its slot, before any renumbering.
                 DeleteSCHFrm(TmpFrmSigStart, "#")
                 TmpSigStart = lstFrmList.SelectedIndex + 1
-                If v(NewFrameName & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
+                If v(FramePrefix & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
                     ' This runs before the slots are shifted, while slot TmpSigStart still
                     ' describes the frame being deleted.
                     DelScheduleCollisionResolver(TmpSigStart)
@@ -152,22 +152,22 @@ Partial Public Class LIN_Configuration
                 ' When the last frame is gone, slot 1 is reset to defaults and the frame and
                 ' signal buttons are disabled until a frame is added again.
                 If lstFrmList.Items.Count = 0 Then
-                    v(NewFrameName & 1 & "_Name") = ""
-                    v(NewFrameName & 1 & "_FID") = ""
-                    v(NewFrameName & 1 & "_MID") = ""
-                    v(NewFrameName & 1 & "_Size") = 1
-                    v(NewFrameName & 1 & "_FTyp") = "Unconditional"
-                    v(NewFrameName & 1 & "_FIDs") = ""
-                    v(NewFrameName & 1 & "_FIDCnt") = 0
-                    v(NewFrameName & 1 & "_ClsnRslvr") = ""
-                    v(NewFrameName & 1 & "_MinT") = 0
-                    v(NewFrameName & 1 & "_MaxT") = 0
-                    v(NewFrameName & 1 & "_Pub") = v("LIN_Slave0_Name")
-                    v(NewFrameName & 1 & "_Signal") = ""
-                    v(NewFrameName & 1 & "_SigOff") = ""
-                    v(NewFrameName & 1 & "_SigCnt") = 0
+                    v(FramePrefix & 1 & "_Name") = ""
+                    v(FramePrefix & 1 & "_FID") = ""
+                    v(FramePrefix & 1 & "_MID") = ""
+                    v(FramePrefix & 1 & "_Size") = 1
+                    v(FramePrefix & 1 & "_FTyp") = "Unconditional"
+                    v(FramePrefix & 1 & "_FIDs") = ""
+                    v(FramePrefix & 1 & "_FIDCnt") = 0
+                    v(FramePrefix & 1 & "_ClsnRslvr") = ""
+                    v(FramePrefix & 1 & "_MinT") = 0
+                    v(FramePrefix & 1 & "_MaxT") = 0
+                    v(FramePrefix & 1 & "_Pub") = v("LIN_Slave0_Name")
+                    v(FramePrefix & 1 & "_Signal") = ""
+                    v(FramePrefix & 1 & "_SigOff") = ""
+                    v(FramePrefix & 1 & "_SigCnt") = 0
                     For i = 0 To 15
-                        v(NewFrameName & "1_Sub" & i) = 0
+                        v(FramePrefix & "1_Sub" & i) = 0
                     Next
                     txtFrameName.Text = ""
                     txtID.Text = ""
@@ -197,43 +197,43 @@ Partial Public Class LIN_Configuration
                         ' example, deleting slot 2 of 5 copies slots 3, 4 and 5 into slots 2, 3
                         ' and 4.
                         For i = TmpSigStart To lstFrmList.Items.Count
-                            v(NewFrameName & i & "_Name") = v(NewFrameName & (i + 1) & "_Name")
-                            v(NewFrameName & i & "_FID") = v(NewFrameName & (i + 1) & "_FID")
-                            v(NewFrameName & i & "_MID") = v(NewFrameName & (i + 1) & "_MID")
-                            v(NewFrameName & i & "_Size") = v(NewFrameName & (i + 1) & "_Size")
-                            v(NewFrameName & i & "_FTyp") = v(NewFrameName & (i + 1) & "_FTyp")
-                            v(NewFrameName & i & "_FIDs") = v(NewFrameName & (i + 1) & "_FIDs")
-                            v(NewFrameName & i & "_FIDCnt") = v(NewFrameName & (i + 1) & "_FIDCnt")
-                            v(NewFrameName & i & "_ClsnRslvr") = v(NewFrameName & (i + 1) & "_ClsnRslvr")
-                            v(NewFrameName & i & "_MinT") = v(NewFrameName & (i + 1) & "_MinT")
-                            v(NewFrameName & i & "_MaxT") = v(NewFrameName & (i + 1) & "_MaxT")
-                            v(NewFrameName & i & "_Pub") = v(NewFrameName & (i + 1) & "_Pub")
-                            v(NewFrameName & i & "_Signal") = v(NewFrameName & (i + 1) & "_Signal")
-                            v(NewFrameName & i & "_SigOff") = v(NewFrameName & (i + 1) & "_SigOff")
-                            v(NewFrameName & i & "_SigCnt") = v(NewFrameName & (i + 1) & "_SigCnt")
+                            v(FramePrefix & i & "_Name") = v(FramePrefix & (i + 1) & "_Name")
+                            v(FramePrefix & i & "_FID") = v(FramePrefix & (i + 1) & "_FID")
+                            v(FramePrefix & i & "_MID") = v(FramePrefix & (i + 1) & "_MID")
+                            v(FramePrefix & i & "_Size") = v(FramePrefix & (i + 1) & "_Size")
+                            v(FramePrefix & i & "_FTyp") = v(FramePrefix & (i + 1) & "_FTyp")
+                            v(FramePrefix & i & "_FIDs") = v(FramePrefix & (i + 1) & "_FIDs")
+                            v(FramePrefix & i & "_FIDCnt") = v(FramePrefix & (i + 1) & "_FIDCnt")
+                            v(FramePrefix & i & "_ClsnRslvr") = v(FramePrefix & (i + 1) & "_ClsnRslvr")
+                            v(FramePrefix & i & "_MinT") = v(FramePrefix & (i + 1) & "_MinT")
+                            v(FramePrefix & i & "_MaxT") = v(FramePrefix & (i + 1) & "_MaxT")
+                            v(FramePrefix & i & "_Pub") = v(FramePrefix & (i + 1) & "_Pub")
+                            v(FramePrefix & i & "_Signal") = v(FramePrefix & (i + 1) & "_Signal")
+                            v(FramePrefix & i & "_SigOff") = v(FramePrefix & (i + 1) & "_SigOff")
+                            v(FramePrefix & i & "_SigCnt") = v(FramePrefix & (i + 1) & "_SigCnt")
                             For j = 0 To 15
-                                v(NewFrameName & i & "_Sub" & j) = v(NewFrameName & (i + 1) & "_Sub" & j)
+                                v(FramePrefix & i & "_Sub" & j) = v(FramePrefix & (i + 1) & "_Sub" & j)
                             Next
                         Next
                         ' The slot just past the new count still holds the last frame's data after
                         ' the shift. It is reset so that a later add starts from defaults rather
                         ' than stale values.
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Name") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FID") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_MID") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Size") = 1
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FTyp") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FIDs") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_FIDCnt") = 0
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_ClsnRslvr") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_MinT") = 10
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_MaxT") = 100
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Pub") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Signal") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_SigOff") = ""
-                        v(NewFrameName & (lstFrmList.Items.Count + 1) & "_SigCnt") = 0
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_Name") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_FID") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_MID") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_Size") = 1
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_FTyp") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_FIDs") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_FIDCnt") = 0
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_ClsnRslvr") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_MinT") = 10
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_MaxT") = 100
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_Pub") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_Signal") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_SigOff") = ""
+                        v(FramePrefix & (lstFrmList.Items.Count + 1) & "_SigCnt") = 0
                         For j = 0 To 15
-                            v(NewFrameName & (lstFrmList.Items.Count + 1) & "_Sub" & j) = 0
+                            v(FramePrefix & (lstFrmList.Items.Count + 1) & "_Sub" & j) = 0
                         Next
                         ' When the deleted frame was the last one, the 0-based index it had equals
                         ' the 1-based slot of the new last frame. For example, deleting frame 4 of
@@ -241,23 +241,23 @@ Partial Public Class LIN_Configuration
                         If lstFrmList.Items.Count = TmpFrmSigStart Then
                             TmpSigStart = TmpFrmSigStart
                         End If
-                        txtFrameName.Text = v(NewFrameName & TmpSigStart & "_Name")
-                        txtID.Text = v(NewFrameName & TmpSigStart & "_FID")
-                        txt_msgid.Text = FormatTextOutput(v(NewFrameName & TmpSigStart & "_MID"), "H4")
-                        cbo_size.SelectedIndex = v(NewFrameName & TmpSigStart & "_Size")
+                        txtFrameName.Text = v(FramePrefix & TmpSigStart & "_Name")
+                        txtID.Text = v(FramePrefix & TmpSigStart & "_FID")
+                        txt_msgid.Text = FormatTextOutput(v(FramePrefix & TmpSigStart & "_MID"), "H4")
+                        cbo_size.SelectedIndex = v(FramePrefix & TmpSigStart & "_Size")
                         For indx = 0 To 2
-                            If (v(NewFrameName & TmpSigStart & "_Ftyp") = cboFrmType.Items(indx)) Then cboFrmType.SelectedIndex = indx
+                            If (v(FramePrefix & TmpSigStart & "_Ftyp") = cboFrmType.Items(indx)) Then cboFrmType.SelectedIndex = indx
                         Next
-                        txtEvtSPRDid.Text = v(NewFrameName & TmpSigStart & "_FIDs")
-                        txtMinft.Text = v(NewFrameName & TmpSigStart & "_MinT")
-                        txtMaxft.Text = v(NewFrameName & TmpSigStart & "_MaxT")
-                        If v(NewFrameName & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
-                            txtClsnRslvr.Text = v(NewFrameName & TmpSigStart & "_ClsnRslvr")
+                        txtEvtSPRDid.Text = v(FramePrefix & TmpSigStart & "_FIDs")
+                        txtMinft.Text = v(FramePrefix & TmpSigStart & "_MinT")
+                        txtMaxft.Text = v(FramePrefix & TmpSigStart & "_MaxT")
+                        If v(FramePrefix & TmpSigStart & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
+                            txtClsnRslvr.Text = v(FramePrefix & TmpSigStart & "_ClsnRslvr")
                         Else
                             txtClsnRslvr.Text = ""
                         End If
                         For indx = 0 To v("Node_Cnt") - 1
-                            If (v(NewFrameName & TmpSigStart & "_Pub") = cbo_publish.Items(indx)) Then cbo_publish.SelectedIndex = indx
+                            If (v(FramePrefix & TmpSigStart & "_Pub") = cbo_publish.Items(indx)) Then cbo_publish.SelectedIndex = indx
                         Next
                     End If
 
@@ -273,12 +273,12 @@ Partial Public Class LIN_Configuration
 
                 ' The FID list applies only to non-Unconditional frames, and the collision
                 ' resolver only to Event_Triggered frames under protocol 2.1.
-                If v(NewFrameName & (v("List_Frame_Index") + 1) & "_FTyp").ToString = "Unconditional" Then
+                If v(FramePrefix & (v("List_Frame_Index") + 1) & "_FTyp").ToString = "Unconditional" Then
                     txtEvtSPRDid.Enabled = False
                 Else
                     txtEvtSPRDid.Enabled = True
                 End If
-                If v(NewFrameName & (v("List_Frame_Index") + 1) & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
+                If v(FramePrefix & (v("List_Frame_Index") + 1) & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
                     txtClsnRslvr.Enabled = True
                 Else
                     txtClsnRslvr.Enabled = False
@@ -324,7 +324,7 @@ Partial Public Class LIN_Configuration
                 ' The frame length is (Size + 1) bytes, so the last usable bit is (Size + 1) * 8 -
                 ' 1. For example, Size 1 gives bits 0 to 15, and a signal at offset 10 with size 8
                 ' ends at bit 17 and is rejected.
-                If TmpSigStart + TmpSigLen - 1 <= (v(NewFrameName & FrameID & "_Size") + 1) * 8 - 1 Then
+                If TmpSigStart + TmpSigLen - 1 <= (v(FramePrefix & FrameID & "_Size") + 1) * 8 - 1 Then
 
                     If (lstData.Items.Count <> 0) Then
 
@@ -368,14 +368,14 @@ Partial Public Class LIN_Configuration
                             lstData.Items.Add(lstSignal.Items(lstSignal.SelectedIndex))
                             ' Names and offsets are appended as "#value#" tokens, so every entry
                             ' is delimited on both sides, for example "#A##B#".
-                            v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
-                            v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
-                            v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") + 1
+                            v(FramePrefix & (v("List_Frame_Index") + 1) & "_Signal") = v(FramePrefix & (v("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
+                            v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigOff") = v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
+                            v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigCnt") = v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigCnt") + 1
                             ' Each of the 16 _Sub counters on the frame counts how many of its
                             ' signals have that flag set in the signal table.
                             For i = 0 To 15
                                 If CBool(v("LIN_Sig" & CStr(TmpFrmSigStart) & "_Sub" & CStr(i))) Then
-                                    v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) + 1
+                                    v(FramePrefix & (v("List_Frame_Index") + 1) & "_Sub" & i) = v(FramePrefix & (v("List_Frame_Index") + 1) & "_Sub" & i) + 1
                                 End If
                             Next
                         Else
@@ -387,12 +387,12 @@ Partial Public Class LIN_Configuration
                         ' A frame with no signals needs only the fit check above, with no overlap
                         ' check.
                         lstData.Items.Add(lstSignal.Items(lstSignal.SelectedIndex))
-                        v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
-                        v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
-                        v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") = v(NewFrameName & (v("List_Frame_Index") + 1) & "_SigCnt") + 1
+                        v(FramePrefix & (v("List_Frame_Index") + 1) & "_Signal") = v(FramePrefix & (v("List_Frame_Index") + 1) & "_Signal") & "#" & TmpSignalName & "#"
+                        v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigOff") = v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigOff") & "#" & TmpSigStart & "#"
+                        v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigCnt") = v(FramePrefix & (v("List_Frame_Index") + 1) & "_SigCnt") + 1
                         For i = 0 To 15
                             If CBool(v("LIN_Sig" & CStr(TmpFrmSigStart) & "_Sub" & CStr(i))) Then
-                                v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) = v(NewFrameName & (v("List_Frame_Index") + 1) & "_Sub" & i) + 1
+                                v(FramePrefix & (v("List_Frame_Index") + 1) & "_Sub" & i) = v(FramePrefix & (v("List_Frame_Index") + 1) & "_Sub" & i) + 1
                             End If
                         Next
                     End If
