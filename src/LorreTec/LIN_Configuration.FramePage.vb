@@ -16,7 +16,7 @@ Partial Public Class LIN_Configuration
             Exit Function
         End If
         bBlockEvents = True
-        Dim frmLIN_Config As String
+        Dim FramePrefix As String
         Dim Evnt_Cnt As Short
         Dim FID_Found As Boolean
         Dim Message_Different_Size As Object
@@ -43,7 +43,7 @@ Partial Public Class LIN_Configuration
         ReDim sSigname(100)
         ReDim PIF_Bitlo(100)
         Frmlisterr = 0
-        frmLIN_Config = "LIN_Frame"
+        FramePrefix = "LIN_Frame"
         Evnt_Cnt = 0
 
         If PageName = "Frame" Then
@@ -75,12 +75,12 @@ Partial Public Class LIN_Configuration
                         ElseIf Not CheckListNames(lstFrmList, vin) Then
                             ' Keep the old name so UpdateChangedFrmName can rename references to
                             ' it. An unchanged name skips that update.
-                            Old_Frame_Name = v(frmLIN_Config & Frame_Index & "_Name")
-                            v(frmLIN_Config & Frame_Index & "_Name") = Microsoft.VisualBasic.Trim(vin)
+                            Old_Frame_Name = v(FramePrefix & Frame_Index & "_Name")
+                            v(FramePrefix & Frame_Index & "_Name") = Microsoft.VisualBasic.Trim(vin)
                             'Code added for bug fix CR#3136-17-08-05
-                            If Old_Frame_Name <> v(frmLIN_Config & Frame_Index & "_Name") Then
+                            If Old_Frame_Name <> v(FramePrefix & Frame_Index & "_Name") Then
                                 'End of code addition.17-08-05
-                                UpdateChangedFrmName(Old_Frame_Name, v(frmLIN_Config & Frame_Index & "_Name"))
+                                UpdateChangedFrmName(Old_Frame_Name, v(FramePrefix & Frame_Index & "_Name"))
                             End If
                         Else
                             USERMESSAGE(Message_Same_list_Name)
@@ -93,7 +93,7 @@ Partial Public Class LIN_Configuration
                     ' text. An ID already used by another frame is rejected and nothing is stored.
                     If Extension.IsInputFormatOK(vin, "D", "Frame ID", 0, 59) Then
                         If ChkIfFIDExist(CInt(Trim(vin))) = False Then
-                            v(frmLIN_Config & Frame_Index & "_FID") = Microsoft.VisualBasic.Trim(vin)
+                            v(FramePrefix & Frame_Index & "_FID") = Microsoft.VisualBasic.Trim(vin)
 
                             ' The stored size is the byte count minus 1, which is also the
                             ' cbo_size index. The ID range sets the default: 0-31 gives 1 (2
@@ -101,11 +101,11 @@ Partial Public Class LIN_Configuration
                             ' example, ID 40 stores 3 and shows "4".
                             Select Case CInt(Microsoft.VisualBasic.Trim(vin))
                                 Case Is < 32
-                                    v(frmLIN_Config & Frame_Index & "_Size") = 1
+                                    v(FramePrefix & Frame_Index & "_Size") = 1
                                 Case Is < 48
-                                    v(frmLIN_Config & Frame_Index & "_Size") = 3
+                                    v(FramePrefix & Frame_Index & "_Size") = 3
                                 Case Else
-                                    v(frmLIN_Config & Frame_Index & "_Size") = 7
+                                    v(FramePrefix & Frame_Index & "_Size") = 7
                             End Select
                         Else
                             USERMESSAGE(Message_Same_FID)
@@ -132,7 +132,7 @@ Partial Public Class LIN_Configuration
                     ' Message IDs are four-digit hex, 0..65534, and must be unique across frames.
                     If Extension.IsInputFormatOK(vin, "H4", "Message ID", 0, 65534) Then
                         If ChkIfMIDExist(CLng(Microsoft.VisualBasic.Trim(vin))) = False Then
-                            v(frmLIN_Config & Frame_Index & "_MID") = Microsoft.VisualBasic.Trim(vin)
+                            v(FramePrefix & Frame_Index & "_MID") = Microsoft.VisualBasic.Trim(vin)
                         Else
                             USERMESSAGE(Message_Same_MID)
                         End If
@@ -140,21 +140,21 @@ Partial Public Class LIN_Configuration
                 Case "cbo_size"
                     ' vin is the byte count shown (1..8), while _Size holds that count minus 1.
                     ' Nothing happens if the size is unchanged.
-                    If CInt(vin) - 1 <> v(frmLIN_Config & Frame_Index & "_Size") Then
+                    If CInt(vin) - 1 <> v(FramePrefix & Frame_Index & "_Size") Then
                         'A code for reducing a frame size.
-                        If CInt(vin - 1) <= v(frmLIN_Config & Frame_Index & "_Size") Then
+                        If CInt(vin - 1) <= v(FramePrefix & Frame_Index & "_Size") Then
                             ChkFrmSigforChangeinFrmSize(v("List_Frame_Index") + 1, vin)
                         End If
-                        v(frmLIN_Config & Frame_Index & "_Size") = vin - 1
+                        v(FramePrefix & Frame_Index & "_Size") = vin - 1
                         'End section if you comment this then it will not reduce the size of frame according to the No of signals.
                     End If
                 Case "cboFrmType"
-                    If vin <> v(frmLIN_Config & Frame_Index & "_FTyp").ToString Then
-                        Frm_Type_Conflict = v(frmLIN_Config & Frame_Index & "_FTyp") = "Unconditional" And (vin = "Event_Triggered" Or vin = "Sporadic")
-                        Frm_Type_Conflict = Frm_Type_Conflict And (ChkEvntfrm(v(frmLIN_Config & Frame_Index & "_Name")) = True)
+                    If vin <> v(FramePrefix & Frame_Index & "_FTyp").ToString Then
+                        Frm_Type_Conflict = v(FramePrefix & Frame_Index & "_FTyp") = "Unconditional" And (vin = "Event_Triggered" Or vin = "Sporadic")
+                        Frm_Type_Conflict = Frm_Type_Conflict And (ChkEvntfrm(v(FramePrefix & Frame_Index & "_Name")) = True)
 
-                        Conflict_Frm_Type = vin = "Event_Triggered" And v(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered"
-                        evnt_Res = vin <> "Event_Triggered" And v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered"
+                        Conflict_Frm_Type = vin = "Event_Triggered" And v(FramePrefix & Frame_Index & "_FTyp").ToString <> "Event_Triggered"
+                        evnt_Res = vin <> "Event_Triggered" And v(FramePrefix & Frame_Index & "_FTyp").ToString = "Event_Triggered"
                         ' With only one frame there is no unconditional frame left to link, so a
                         ' non-unconditional type is refused and the type stays as it was.
                         If v("Frame_Cnt") = 1 Then
@@ -169,7 +169,7 @@ Partial Public Class LIN_Configuration
                                 ' still holds its index, which the next lines rely on.
                                 For m = 1 To v("Frame_Cnt")
                                     If m <> Frame_Index Then
-                                        If v(frmLIN_Config & m & "_FTyp") = "Unconditional" Then
+                                        If v(FramePrefix & m & "_FTyp") = "Unconditional" Then
                                             Unctype_Cnt = True
                                             Exit For
                                         End If
@@ -181,7 +181,7 @@ Partial Public Class LIN_Configuration
                                     ' controls.
                                     If Frm_Type_Conflict Then
                                         If Extension.Ask(Message_Different_FID) Then
-                                            v(frmLIN_Config & Frame_Index & "_FTyp") = vin
+                                            v(FramePrefix & Frame_Index & "_FTyp") = vin
                                         Else
                                             bBlockEvents = False
                                             Exit Function
@@ -191,15 +191,15 @@ Partial Public Class LIN_Configuration
                                     ' that one unconditional frame. Its own signals and the 16
                                     ' _Sub slots are cleared, because only the linked frames carry
                                     ' data.
-                                    v(frmLIN_Config & Frame_Index & "_FIDs") = v(frmLIN_Config & m & "_FID")
-                                    v(frmLIN_Config & Frame_Index & "_FIDCnt") = 1
-                                    v(frmLIN_Config & Frame_Index & "_FTyp") = vin
+                                    v(FramePrefix & Frame_Index & "_FIDs") = v(FramePrefix & m & "_FID")
+                                    v(FramePrefix & Frame_Index & "_FIDCnt") = 1
+                                    v(FramePrefix & Frame_Index & "_FTyp") = vin
                                     lstData.Items.Clear()
-                                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Signal") = ""
-                                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigOff") = ""
-                                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigCnt") = 0
+                                    v(FramePrefix & v("List_Frame_Index") + 1 & "_Signal") = ""
+                                    v(FramePrefix & v("List_Frame_Index") + 1 & "_SigOff") = ""
+                                    v(FramePrefix & v("List_Frame_Index") + 1 & "_SigCnt") = 0
                                     For i = 0 To 15
-                                        v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
+                                        v(FramePrefix & Frame_Index & "_Sub" & i) = 0
                                     Next
                                 Else
                                     ' Reached when no other unconditional frame exists to link to.
@@ -212,11 +212,11 @@ Partial Public Class LIN_Configuration
                             ' Switching back to unconditional drops all linked frame IDs and
                             ' clears the _Sub slots.
                             If vin = "Unconditional" Then
-                                v(frmLIN_Config & Frame_Index & "_FIDs") = ""
-                                v(frmLIN_Config & Frame_Index & "_FIDCnt") = 0
-                                v(frmLIN_Config & Frame_Index & "_FTyp") = vin
+                                v(FramePrefix & Frame_Index & "_FIDs") = ""
+                                v(FramePrefix & Frame_Index & "_FIDCnt") = 0
+                                v(FramePrefix & Frame_Index & "_FTyp") = vin
                                 For i = 0 To 15
-                                    v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
+                                    v(FramePrefix & Frame_Index & "_Sub" & i) = 0
                                 Next
                             End If
                         End If
@@ -225,10 +225,10 @@ Partial Public Class LIN_Configuration
                         ' evnt_Res were taken from the type before it was stored, so a resolver is
                         ' added only on entering Event_Triggered and deleted only on leaving it.
                         If v("LIN_Protocol_Version") = "2.1" Then
-                            If Conflict_Frm_Type And v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
+                            If Conflict_Frm_Type And v(FramePrefix & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
                                 AddScheduleCollisionResolver(Frame_Index)
                             End If
-                            If evnt_Res And v(frmLIN_Config & Frame_Index & "_FTyp").ToString <> "Event_Triggered" Then
+                            If evnt_Res And v(FramePrefix & Frame_Index & "_FTyp").ToString <> "Event_Triggered" Then
                                 DelScheduleCollisionResolver(Frame_Index)
                             End If
                         End If
@@ -259,31 +259,31 @@ Partial Public Class LIN_Configuration
                     For m = 1 To v("Frame_Cnt")
                         For m1 = 0 To End_Cnt
                             If IsNumeric(array_action(m1) = Microsoft.VisualBasic.Trim(array_action(m1))) Then
-                                If v(frmLIN_Config & m & "_FID") = array_action(m1) Then
-                                    If v(frmLIN_Config & m & "_FTyp").ToString = "Unconditional" Then
-                                        If v(frmLIN_Config & Frame_Index & "_FTyp") = "Event_Triggered" Then
+                                If v(FramePrefix & m & "_FID") = array_action(m1) Then
+                                    If v(FramePrefix & m & "_FTyp").ToString = "Unconditional" Then
+                                        If v(FramePrefix & Frame_Index & "_FTyp") = "Event_Triggered" Then
                                             ' For an event-triggered frame, the first linked frame
                                             ' sets the required size. Later frames must match that
                                             ' size and come from a publisher not seen before.
                                             If Evnt_Cnt = 0 And Conflict_Msgsig = "" Then
                                                 'This code does the validation to check whether a frame and succeeding
                                                 'frame are unique or not.
-                                                Evnt_Cnt = v(frmLIN_Config & m & "_Size")
+                                                Evnt_Cnt = v(FramePrefix & m & "_Size")
                                                 ' Publishers are stored as "#name#" tokens, so InStr
                                                 ' matches whole names only. For example, "#N1#" is
                                                 ' not found inside "#N10#".
-                                                Conflict_Msgsig = "#" & v(frmLIN_Config & m & "_Pub") & "#"
+                                                Conflict_Msgsig = "#" & v(FramePrefix & m & "_Pub") & "#"
                                                 temp_end = temp_end - 1
-                                            ElseIf Evnt_Cnt = v(frmLIN_Config & m & "_Size") Then
-                                                Temp_inc = InStr(Conflict_Msgsig, "#" & v(frmLIN_Config & m & "_Pub") & "#")
+                                            ElseIf Evnt_Cnt = v(FramePrefix & m & "_Size") Then
+                                                Temp_inc = InStr(Conflict_Msgsig, "#" & v(FramePrefix & m & "_Pub") & "#")
                                                 If Temp_inc = 0 Then
-                                                    Conflict_Msgsig = Conflict_Msgsig & "#" & v(frmLIN_Config & m & "_Pub") & "#"
+                                                    Conflict_Msgsig = Conflict_Msgsig & "#" & v(FramePrefix & m & "_Pub") & "#"
                                                     temp_end = temp_end - 1
                                                 End If
                                             End If
-                                            If v(frmLIN_Config & m & "_SigCnt") Then
-                                                Array_Result = Extension.SplitForHash(v(frmLIN_Config & m & "_Signal"))
-                                                For i = 0 To v(frmLIN_Config & m & "_SigCnt") - 1
+                                            If v(FramePrefix & m & "_SigCnt") Then
+                                                Array_Result = Extension.SplitForHash(v(FramePrefix & m & "_Signal"))
+                                                For i = 0 To v(FramePrefix & m & "_SigCnt") - 1
                                                     For j = 1 To v("LIN_SigCnt")
                                                         If v("LIN_Sig" & j & "_Name") = Array_Result(i) Then
                                                             ' Signals at offsets 0..7 lie in the first byte.
@@ -300,10 +300,10 @@ Partial Public Class LIN_Configuration
                                                 Next
                                             End If
                                         Else
-                                            If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Sporadic" Then
+                                            If v(FramePrefix & Frame_Index & "_FTyp").ToString = "Sporadic" Then
                                                 ' A sporadic frame accepts only unconditional frames
                                                 ' published by LIN_Slave0_Name.
-                                                If v(frmLIN_Config & m & "_Pub") = v("LIN_Slave0_Name") Then
+                                                If v(FramePrefix & m & "_Pub") = v("LIN_Slave0_Name") Then
                                                     temp_end = temp_end - 1
                                                 End If
                                             End If
@@ -352,10 +352,10 @@ Partial Public Class LIN_Configuration
                                     End If
                                 End If
                                 If FIDs_Accepted Then
-                                    v(frmLIN_Config & Frame_Index & "_FIDs") = FIDs_Array
-                                    v(frmLIN_Config & Frame_Index & "_FIDCnt") = Create_List_Index
+                                    v(FramePrefix & Frame_Index & "_FIDs") = FIDs_Array
+                                    v(FramePrefix & Frame_Index & "_FIDCnt") = Create_List_Index
                                     If v("LIN_Protocol_Version") = "2.1" Then
-                                        If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
+                                        If v(FramePrefix & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
                                             UpdateScheduleCollisionResolver(Frame_Index)
                                         End If
                                     End If
@@ -368,10 +368,10 @@ Partial Public Class LIN_Configuration
                             End If
                         End If
                     Else
-                        If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
+                        If v(FramePrefix & Frame_Index & "_FTyp").ToString = "Event_Triggered" Then
                             USERMESSAGE(Message_Not_Valid_FID)
                         End If
-                        If v(frmLIN_Config & Frame_Index & "_FTyp").ToString = "Sporadic" Then
+                        If v(FramePrefix & Frame_Index & "_FTyp").ToString = "Sporadic" Then
                             USERMESSAGE(Message_Different_Size)
                         End If
                     End If
@@ -387,8 +387,8 @@ Partial Public Class LIN_Configuration
                         ElseIf Not ChkIfCRNameExists(vin) Then
                             Dim Sch_Temp_ClsnRslvr_Name As String
 
-                            Sch_Temp_ClsnRslvr_Name = v(frmLIN_Config & Frame_Index & "_ClsnRslvr")
-                            v(frmLIN_Config & Frame_Index & "_ClsnRslvr") = Microsoft.VisualBasic.Trim(vin)
+                            Sch_Temp_ClsnRslvr_Name = v(FramePrefix & Frame_Index & "_ClsnRslvr")
+                            v(FramePrefix & Frame_Index & "_ClsnRslvr") = Microsoft.VisualBasic.Trim(vin)
                             UpdateScheduleCollisionResolverName(Frame_Index, Sch_Temp_ClsnRslvr_Name)
                         Else
                             USERMESSAGE("The name already exists for other Collision resolver. Enter a different name.")
@@ -406,9 +406,9 @@ Partial Public Class LIN_Configuration
                         Temp_Reminder = Temp_MinT Mod v("LIN_M_TBase")
                         If Temp_Reminder = 0 Then
                             'comparison of the Max period with Min period
-                            If CInt(Microsoft.VisualBasic.Trim(vin)) <= v(frmLIN_Config & Frame_Index & "_MaxT") Then
+                            If CInt(Microsoft.VisualBasic.Trim(vin)) <= v(FramePrefix & Frame_Index & "_MaxT") Then
 
-                                v(frmLIN_Config & Frame_Index & "_MinT") = Microsoft.VisualBasic.Trim(vin)
+                                v(FramePrefix & Frame_Index & "_MinT") = Microsoft.VisualBasic.Trim(vin)
 
                             Else
                                 USERMESSAGE("MinPeriod should always be less than or equal to MaxPeriod")
@@ -423,9 +423,9 @@ Partial Public Class LIN_Configuration
                         Temp_Reminder = Temp_MinT Mod v("LIN_M_TBase")
                         If Temp_Reminder = 0 Then
                             'comparison of the Max period with minimum period
-                            If CInt(Microsoft.VisualBasic.Trim(vin)) >= v(frmLIN_Config & Frame_Index & "_MinT") Then
+                            If CInt(Microsoft.VisualBasic.Trim(vin)) >= v(FramePrefix & Frame_Index & "_MinT") Then
 
-                                v(frmLIN_Config & Frame_Index & "_MaxT") = Microsoft.VisualBasic.Trim(vin)
+                                v(FramePrefix & Frame_Index & "_MaxT") = Microsoft.VisualBasic.Trim(vin)
 
                             Else
                                 USERMESSAGE("MaxPeriod should always be greater than or equal to MinPeriod")
@@ -437,14 +437,14 @@ Partial Public Class LIN_Configuration
                 Case "cbo_publish"
                     ' A new publisher invalidates the frame's signal layout, so its signals,
                     ' offsets and _Sub slots are cleared.
-                    If vin <> v(frmLIN_Config & Frame_Index & "_Pub") Then
-                        v(frmLIN_Config & Frame_Index & "_Pub") = vin
+                    If vin <> v(FramePrefix & Frame_Index & "_Pub") Then
+                        v(FramePrefix & Frame_Index & "_Pub") = vin
                         lstData.Items.Clear()
-                        v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Signal") = ""
-                        v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigOff") = ""
-                        v(frmLIN_Config & v("List_Frame_Index") + 1 & "_SigCnt") = 0
+                        v(FramePrefix & v("List_Frame_Index") + 1 & "_Signal") = ""
+                        v(FramePrefix & v("List_Frame_Index") + 1 & "_SigOff") = ""
+                        v(FramePrefix & v("List_Frame_Index") + 1 & "_SigCnt") = 0
                         For i = 0 To 15
-                            v(frmLIN_Config & Frame_Index & "_Sub" & i) = 0
+                            v(FramePrefix & Frame_Index & "_Sub" & i) = 0
                         Next
                     End If
                     RespErrSig_Name = GetRespErrSigNameAndSetBitLocVar()
@@ -468,8 +468,8 @@ Partial Public Class LIN_Configuration
             If v("LIN_SignalList_EXIST") Then
                 If v("LIN_FrameList_EXIST") Then
                     For i = 1 To v("Frame_Cnt")
-                        If v(frmLIN_Config & i & "_Name") <> "" Then
-                            lstFrmList.Items.Add(v(frmLIN_Config & i & "_Name"))
+                        If v(FramePrefix & i & "_Name") <> "" Then
+                            lstFrmList.Items.Add(v(FramePrefix & i & "_Name"))
                         End If
                     Next
                     ' Restores the selection. The event this raises is absorbed by the guard flag.
@@ -482,15 +482,15 @@ Partial Public Class LIN_Configuration
             btnFrmAdd.Enabled = v("LIN_SignalList_EXIST") And v("ECU_USE_Init") And v("LIN_GEN_LDF") = 1
 
             If v("LIN_FrameList_EXIST") Then
-                txtFrameName.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Name")
+                txtFrameName.Text = v(FramePrefix & v("List_Frame_Index") + 1 & "_Name")
             Else
                 txtFrameName.Text = ""
             End If
             If v("LIN_FrameList_EXIST") Then
                 ' Sporadic frames have no frame ID or message ID of their own, so both fields are
                 ' blanked and disabled.
-                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
-                    txtID.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FID")
+                If v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
+                    txtID.Text = v(FramePrefix & v("List_Frame_Index") + 1 & "_FID")
                     txtID.Enabled = True
                 Else
                     txtID.Text = ""
@@ -498,8 +498,8 @@ Partial Public Class LIN_Configuration
                 End If
             End If
             If v("LIN_FrameList_EXIST") Then
-                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
-                    txt_msgid.Text = Extension.FormatTextOutput(v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MID"), "H4")
+                If v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp").ToString <> "Sporadic" Then
+                    txt_msgid.Text = Extension.FormatTextOutput(v(FramePrefix & v("List_Frame_Index") + 1 & "_MID"), "H4")
                     txt_msgid.Enabled = True
                 Else
                     txt_msgid.Text = ""
@@ -513,7 +513,7 @@ Partial Public Class LIN_Configuration
             If v("LIN_FrameList_EXIST") Then
                 ' The combo holds 1..8, so the stored size (bytes minus 1) is used directly as the
                 ' index.
-                cbo_size.SelectedIndex = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Size")
+                cbo_size.SelectedIndex = v(FramePrefix & v("List_Frame_Index") + 1 & "_Size")
             End If
             cboFrmType.Items.Clear()
             cboFrmType.Items.Add("Unconditional")
@@ -523,7 +523,7 @@ Partial Public Class LIN_Configuration
             cboFrmType.SelectedIndex = 0
             If v("LIN_FrameList_EXIST") Then
                 For i = 0 To 2
-                    If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Ftyp") = cboFrmType.Items(i) Then
+                    If v(FramePrefix & v("List_Frame_Index") + 1 & "_Ftyp") = cboFrmType.Items(i) Then
                         cboFrmType.SelectedIndex = i
                     End If
                 Next
@@ -532,14 +532,14 @@ Partial Public Class LIN_Configuration
                 ' Every refresh clears _FIDs for unconditional frames and _Signal for the other
                 ' types. This keeps links only on event-triggered and sporadic frames, and signals
                 ' only on unconditional ones.
-                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString = "Unconditional" Then
+                If v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp").ToString = "Unconditional" Then
                     txtEvtSPRDid.Enabled = False
                     txtEvtSPRDid.Text = ""
-                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FIDs") = ""
+                    v(FramePrefix & v("List_Frame_Index") + 1 & "_FIDs") = ""
                 Else
                     txtEvtSPRDid.Enabled = True
-                    txtEvtSPRDid.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FIDs")
-                    v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Signal") = ""
+                    txtEvtSPRDid.Text = v(FramePrefix & v("List_Frame_Index") + 1 & "_FIDs")
+                    v(FramePrefix & v("List_Frame_Index") + 1 & "_Signal") = ""
                     lstData.Items.Clear()
                 End If
             Else
@@ -548,9 +548,9 @@ Partial Public Class LIN_Configuration
             If v("LIN_FrameList_EXIST") Then
                 ' The resolver field is editable only for an event-triggered frame under protocol
                 ' 2.1.
-                If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
+                If v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp").ToString = "Event_Triggered" And v("LIN_Protocol_Version") = "2.1" Then
                     txtClsnRslvr.Enabled = True
-                    txtClsnRslvr.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_ClsnRslvr")
+                    txtClsnRslvr.Text = v(FramePrefix & v("List_Frame_Index") + 1 & "_ClsnRslvr")
                 Else
                     txtClsnRslvr.Enabled = False
                     txtClsnRslvr.Text = ""
@@ -559,16 +559,16 @@ Partial Public Class LIN_Configuration
                 txtClsnRslvr.Enabled = False
             End If
             If v("LIN_FrameList_EXIST") Then
-                txtMinft.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MinT")
+                txtMinft.Text = v(FramePrefix & v("List_Frame_Index") + 1 & "_MinT")
             Else
                 txtMinft.Text = ""
             End If
             If v("LIN_FrameList_EXIST") Then
-                txtMaxft.Text = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_MaxT")
+                txtMaxft.Text = v(FramePrefix & v("List_Frame_Index") + 1 & "_MaxT")
             Else
                 txtMaxft.Text = ""
             End If
-            cbo_publish.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") <> "Sporadic"
+            cbo_publish.Enabled = v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp") <> "Sporadic"
 
             cbo_publish.Items.Clear()
             If v("LIN_NodeList_EXIST") Then
@@ -579,7 +579,7 @@ Partial Public Class LIN_Configuration
                 cbo_publish.SelectedIndex = 0
                 If v("LIN_FrameList_EXIST") Then
                     For i = 0 To v("Node_Cnt") - 1
-                        If v(frmLIN_Config & v("List_Frame_Index") + 1 & "_Pub") = cbo_publish.Items(i) Then
+                        If v(FramePrefix & v("List_Frame_Index") + 1 & "_Pub") = cbo_publish.Items(i) Then
                             cbo_publish.SelectedIndex = i
                         End If
                     Next
@@ -599,8 +599,8 @@ Partial Public Class LIN_Configuration
             End If
             ' Signals can be added or deleted only on unconditional frames, and only when
             ' LIN_GEN_LDF is 1.
-            btnSignalAdd.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstSignal.Items.Count And v("Frame_Cnt") > 0 And v("LIN_GEN_LDF") = 1
-            btnSignalDel.Enabled = v(frmLIN_Config & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstData.Items.Count And v("LIN_GEN_LDF") = 1
+            btnSignalAdd.Enabled = v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstSignal.Items.Count And v("Frame_Cnt") > 0 And v("LIN_GEN_LDF") = 1
+            btnSignalDel.Enabled = v(FramePrefix & v("List_Frame_Index") + 1 & "_FTyp") = "Unconditional" And lstData.Items.Count And v("LIN_GEN_LDF") = 1
         End If
         OnShowPageFrame = True
         bBlockEvents = False
