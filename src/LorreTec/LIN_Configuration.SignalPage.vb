@@ -22,8 +22,8 @@ Partial Public Class LIN_Configuration
         Dim expDsc As Object = "}"
         Dim expression As Object = expStart & expAsc & expStart & " and " & expStart & expDsc & expStart
         Dim valErr As Boolean
-        Dim rv1 As Object
-        Dim k As Integer()
+        Dim ParsedValues As Object
+        Dim InitValues As Integer()
 
         Dim tmpOff As Integer
         Dim SignalCnt As Integer, Message As Object = SIGNAL_CHANGEINOFFSETSIZE
@@ -389,15 +389,15 @@ Partial Public Class LIN_Configuration
                                             tmpStr = Strings.Left(vin, Len(vin) - 1)
                                             tmpStr = Strings.Right(tmpStr, Len(vin) - 1)
 
-                                            rv1 = SplitArray(tmpStr, ",")
+                                            ParsedValues = SplitArray(tmpStr, ",")
                                             ' Braces without any number, such as {}, give no entries.
-                                            If rv1 Is Nothing Then rv1 = New Integer() {}
+                                            If ParsedValues Is Nothing Then ParsedValues = New Integer() {}
 
-                                            For index = LBound(rv1) To UBound(rv1)
+                                            For index = LBound(ParsedValues) To UBound(ParsedValues)
 
                                                 ' Each entry must fit in one byte (0 to 255). The
                                                 ' first larger entry ends the method with a message.
-                                                If rv1(index) > 255 Then
+                                                If ParsedValues(index) > 255 Then
                                                     valErr = True
                                                     USERMESSAGE("Value should be less than 256")
                                                     bBlockEvents = False
@@ -405,9 +405,9 @@ Partial Public Class LIN_Configuration
                                                 End If
                                             Next
 
-                                            ' k is only set when every entry passed, so any
+                                            ' InitValues is only set when every entry passed, so any
                                             ' rejected input leaves ByteVal unchanged.
-                                            If valErr = False Then k = rv1 '<========added as per change request SD050081 to take backup of initial value==========
+                                            If valErr = False Then InitValues = ParsedValues '<========added as per change request SD050081 to take backup of initial value==========
                                         Else
 
 
@@ -426,16 +426,16 @@ Partial Public Class LIN_Configuration
                                     USERMESSAGE("The initial value should be an array of values, enclosed within " & vbCrLf & expression)
                                 End If
 
-                                If Not k Is Nothing Then
+                                If Not InitValues Is Nothing Then
                                     ' One entry is taken per byte of the signal size. For example,
                                     ' size 16 stores the first two entries and ignores the rest;
                                     ' missing entries are stored as 0, so {5} stores "5,0".
                                     ByteNo = v(SignalListType & SignalCnt & "_Size") / 8
-                                    ReDim Preserve k(ByteNo - 1)
+                                    ReDim Preserve InitValues(ByteNo - 1)
                                     ValueStr = ""
                                     For index = 0 To ByteNo - 1
 
-                                        ValueStr = ValueStr & "," & k(index)
+                                        ValueStr = ValueStr & "," & InitValues(index)
 
 
                                     Next index
