@@ -13,14 +13,14 @@ Partial Public Class LIN_Configuration
 
     'Function to delete frame names in the schedule list when they are deleted from the Frame list
     Public Sub DeleteSCHFrm(ByVal Frm As Integer, ByVal key As String)
-        Dim Frame_Names As Object
+        Dim FrmsAfter As Object
 
         Dim i, sch, indx, strt_indx, ends_indx As Integer
         Dim fc, sc As String
 
 
-        Dim s1 As Object
-        Dim BackupName As Object
+        Dim FrmList As Object
+        Dim FrmsBefore As Object
         If v("LIN_SCHCnt") Then
             For sch = 1 To v("LIN_SCHCnt")
                 If v("LIN_SCH" & sch & "_FCnt") Then
@@ -30,19 +30,19 @@ Partial Public Class LIN_Configuration
                     For i = 0 To v("LIN_SCH" & sch & "_FCnt") - 1
                         indx = 0
                         strt_indx = 0
-                        BackupName = ""
-                        Frame_Names = ""
+                        FrmsBefore = ""
+                        FrmsAfter = ""
                         ' Frm is a zero-based list position and frame records are one-based, hence
                         ' Frm + 1. The frame's name must still be in v when this runs.
                         If Frms(i) <> "" And Frms(i) = v("LIN_Frame" & (Frm + 1) & "_Name") Then
                             ' Schedule frame lists are stored as "#A##B##C#". Collapsing to
                             ' "#A#B#C#" and dropping the leading "#" gives "A#B#C#", so every name
                             ' is followed by exactly one separator.
-                            s1 = Replace(v("LIN_SCH" & sch & "_Frms"), "##", "#")
-                            s1 = Strings.Right(s1, Len(s1) - 1) 'remove starting #
+                            FrmList = Replace(v("LIN_SCH" & sch & "_Frms"), "##", "#")
+                            FrmList = Strings.Right(FrmList, Len(FrmList) - 1) 'remove starting #
                             ends_indx = 1
-                            While ends_indx <= Len(s1)
-                                sc = Mid(s1, ends_indx, 1)
+                            While ends_indx <= Len(FrmList)
+                                sc = Mid(FrmList, ends_indx, 1)
                                 ' The scan splits on key, but the rewrap below inserts "#", so key
                                 ' must be "#".
                                 If Not sc = key Then
@@ -56,11 +56,11 @@ Partial Public Class LIN_Configuration
 
                                 ' Example: removing "B" from "A#B#C#". B ends at position 3,
                                 ' strt_indx is 2 and indx is 4, so Left gives "A#", Right gives
-                                ' "C#", and s1 becomes "A#C#".
+                                ' "C#", and FrmList becomes "A#C#".
                                 If fc = CStr(Frms(i)) Then
-                                    BackupName = Trim(Strings.Left(s1, strt_indx))
-                                    Frame_Names = Trim(Strings.Right(s1, Len(s1) - indx))
-                                    s1 = BackupName & Frame_Names
+                                    FrmsBefore = Trim(Strings.Left(FrmList, strt_indx))
+                                    FrmsAfter = Trim(Strings.Right(FrmList, Len(FrmList) - indx))
+                                    FrmList = FrmsBefore & FrmsAfter
                                     ' The For limit was read once at loop start, so lowering FCnt
                                     ' here does not shorten the current loop over the original
                                     ' Frms array.
@@ -71,10 +71,10 @@ Partial Public Class LIN_Configuration
 
                             ' Rewraps "A#C#" as "A##C##", then "#A##C##", then "#A##C#", restoring
                             ' the stored format.
-                            s1 = Replace(s1, "#", "##")
-                            s1 = "#" & s1 'add a # in the begining
-                            s1 = Strings.Left(s1, Len(s1) - 1) ' remove the last #
-                            v("LIN_SCH" & sch & "_Frms") = Trim(s1)
+                            FrmList = Replace(FrmList, "#", "##")
+                            FrmList = "#" & FrmList 'add a # in the begining
+                            FrmList = Strings.Left(FrmList, Len(FrmList) - 1) ' remove the last #
+                            v("LIN_SCH" & sch & "_Frms") = Trim(FrmList)
 
                         End If
                     Next
