@@ -268,7 +268,7 @@ OvrIsThisCurrRespErrSig:
 		Dim TmpSigName As String
 		
 		Dim Ov As Boolean
-		Dim sTmpSig As Integer
+		Dim OverlapCnt As Integer
 		Dim TmpSigCnt As Integer
 		
 		Dim TmpOffset As Integer
@@ -284,7 +284,7 @@ OvrIsThisCurrRespErrSig:
 					TmpSigNames = v("LIN_Frame" & iFrm & "_Signal").ToString.Replace("#" & SignalName & "#", "")
 					TmpSigCnt = Integer.Parse(v("LIN_Frame" & iFrm & "_SigCnt").ToString) - 1
 					Ov = False
-					sTmpSig = TmpSigCnt
+					OverlapCnt = TmpSigCnt
 					If TmpSigNames <> "" Then
 						TmpSigList = Extension.SplitForHash(TmpSigNames)
 						' This assumes the split yields at least TmpSigCnt names.
@@ -296,19 +296,19 @@ OvrIsThisCurrRespErrSig:
 									TmpSize = Integer.Parse(v("LIN_Sig" & kk & "_Size").ToString)
 									' A shared start offset counts as a collision on its own.
 									If TmpOffset = SigOffset Then Ov = True
-									' sTmpSig starts at the number of other signals and drops by
+									' OverlapCnt starts at the number of other signals and drops by
 									' one for each that lies wholly before or after the new range,
 									' so it reaches 0 only when nothing overlaps.
-									If SigOffset + SigSize - 1 < TmpOffset Or SigOffset > TmpOffset + TmpSize - 1 Then sTmpSig = sTmpSig - 1
+									If SigOffset + SigSize - 1 < TmpOffset Or SigOffset > TmpOffset + TmpSize - 1 Then OverlapCnt = OverlapCnt - 1
 								End If
 							Next
 						Next
 					Else
-						sTmpSig = 0
+						OverlapCnt = 0
 					End If
 					' If the signal still fits, only its offset entry in SigOff is swapped.
 					' Otherwise the signal is dropped from this frame.
-					If Not Ov And sTmpSig = 0 Then
+					If Not Ov And OverlapCnt = 0 Then
 						'change the sigoff of the Frm->LIN_Sigoff=Repare or create a new
 						If v("LIN_Frame" & iFrm & "_SigOff").ToString.IndexOf("#" & OldOffset & "#") <> -1 Then
 							v("LIN_Frame" & iFrm & "_SigOff") = v("LIN_Frame" & iFrm & "_SigOff").ToString.Replace("#" & OldOffset & "#", "")
