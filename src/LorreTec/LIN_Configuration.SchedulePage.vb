@@ -3,13 +3,13 @@ Partial Public Class LIN_Configuration
     Inherits Form
 
     Public Sub UpdateLstData(ByRef Index As Short)
-        Dim strt As String = "LIN_Frame"
+        Dim FramePrefix As String = "LIN_Frame"
         Dim i As Short, j As Short, sigs As Object
         lstData.Items.Clear()
         ' A zero signal count leaves lstData empty.
-        If v(strt & CStr(Index) & "_SigCnt") Then
-            sigs = SplitForHash(v(strt & CStr(Index) & "_Signal"))
-            For i = 0 To v(strt & CStr(Index) & "_SigCnt") - 1
+        If v(FramePrefix & CStr(Index) & "_SigCnt") Then
+            sigs = SplitForHash(v(FramePrefix & CStr(Index) & "_Signal"))
+            For i = 0 To v(FramePrefix & CStr(Index) & "_SigCnt") - 1
                 If lstSignal.Items.Count <> 0 Then
                     For j = 0 To lstSignal.Items.Count - 1
                         ' Only signals of the frame that are also in lstSignal are shown, in the

@@ -349,15 +349,15 @@ OvrIsThisCurrRespErrSig:
 	
 	Public Function UpdateLstSignal(ByRef Index As Short) As Object
 		Dim i As Short
-		Dim sTmp As String
-		sTmp = "LIN_Frame"
+		Dim FramePrefix As String
+		FramePrefix = "LIN_Frame"
 		With lstSignal
 			.Items.Clear()
 			
 			If v("LIN_SignalList_EXIST") Then
 				For i = 1 To v("LIN_SigCnt")
 					' Only signals with the same publisher as the frame are listed.
-					If v(sTmp & Index & "_Pub") = v("LIN_Sig" & i & "_Pub") Then .Items.Add(v("LIN_Sig" & i & "_Name"))
+					If v(FramePrefix & Index & "_Pub") = v("LIN_Sig" & i & "_Pub") Then .Items.Add(v("LIN_Sig" & i & "_Name"))
 				Next
 				If v("LIN_FrameList_EXIST") Then
 					If .Items.Count Then
