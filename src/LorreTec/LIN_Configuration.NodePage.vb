@@ -353,9 +353,9 @@ Partial Public Class LIN_Configuration
 	''' Returns 0 for an empty list or when no item ends in digits.
 	''' </summary>
 	Public Function GetHighestItemNumber(ByVal lstBox As ListBox) As Integer
-		Dim s As String
-		Dim q As String
-		Dim t As String
+		Dim ItemText As String
+		Dim NumberText As String
+		Dim Suffix As String
 		Dim endidx As Integer
 		Dim ofs As Integer
 		Dim index As Integer
@@ -366,19 +366,19 @@ Partial Public Class LIN_Configuration
 		endidx = lstBox.Items.Count - 1
 
 		For index = 0 To endidx
-			s = lstBox.Items(index).ToString
-			q = ""
+			ItemText = lstBox.Items(index).ToString
+			NumberText = ""
 			' Tries ever longer suffixes and keeps the longest one that parses, so "Slave12" gives
 			' 12.
-			For ofs = 1 To s.Length
-				t = s.Substring(s.Length - ofs)
+			For ofs = 1 To ItemText.Length
+				Suffix = ItemText.Substring(ItemText.Length - ofs)
 
-				If Int32.TryParse(t, parsed) Then q = t
+				If Int32.TryParse(Suffix, parsed) Then NumberText = Suffix
 			Next
 
 			' tempIdx is not reset per item. An item without a number repeats the previous value,
 			' which leaves the maximum unchanged.
-			If (q <> "") Then tempIdx = Int32.Parse(q)
+			If (NumberText <> "") Then tempIdx = Int32.Parse(NumberText)
 
 			If (tempIdx > maxIdx) Then maxIdx = tempIdx
 		Next
