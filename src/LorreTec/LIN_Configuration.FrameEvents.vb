@@ -16,7 +16,7 @@ Partial Public Class LIN_Configuration
         Dim FrmsAfter As Object
 
         Dim i, sch, indx, strt_indx, ends_indx As Integer
-        Dim fc, sc As String
+        Dim CurName, Ch As String
 
 
         Dim FrmList As Object
@@ -42,14 +42,14 @@ Partial Public Class LIN_Configuration
                             FrmList = Strings.Right(FrmList, Len(FrmList) - 1) 'remove starting #
                             ends_indx = 1
                             While ends_indx <= Len(FrmList)
-                                sc = Mid(FrmList, ends_indx, 1)
+                                Ch = Mid(FrmList, ends_indx, 1)
                                 ' The scan splits on key, but the rewrap below inserts "#", so key
                                 ' must be "#".
-                                If Not sc = key Then
-                                    fc = fc + sc
+                                If Not Ch = key Then
+                                    CurName = CurName + Ch
                                     indx = ends_indx + 1
                                 Else
-                                    fc = ""
+                                    CurName = ""
                                     strt_indx = ends_indx
                                 End If
                                 ends_indx = ends_indx + 1
@@ -57,7 +57,7 @@ Partial Public Class LIN_Configuration
                                 ' Example: removing "B" from "A#B#C#". B ends at position 3,
                                 ' strt_indx is 2 and indx is 4, so Left gives "A#", Right gives
                                 ' "C#", and FrmList becomes "A#C#".
-                                If fc = CStr(Frms(i)) Then
+                                If CurName = CStr(Frms(i)) Then
                                     FrmsBefore = Trim(Strings.Left(FrmList, strt_indx))
                                     FrmsAfter = Trim(Strings.Right(FrmList, Len(FrmList) - indx))
                                     FrmList = FrmsBefore & FrmsAfter
