@@ -59,9 +59,7 @@ Partial Public Class LIN_Configuration
 	End Sub
 	
 	Private Sub btnLsiglstd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLsiglstd.Click
-		Dim SigIndex As Integer
 		Dim List_SigIndex As Integer 'List Box ID
-		Dim sSig As String
 		Dim iLin As Integer
 		Dim SignalName As String
 		
@@ -69,8 +67,6 @@ Partial Public Class LIN_Configuration
 		
 		If bBlockEvents Then Exit Sub
 		bBlockEvents = True
-		
-		sSig = "LIN_Sig"
 		
 		If Integer.Parse(v("LIN_SignalList_EXIST").ToString) Then
 			
@@ -113,7 +109,6 @@ Partial Public Class LIN_Configuration
 					lstLssiglst.SelectedIndex = lstLssiglst.Items.Count - 1
 				End If
 				
-				SigIndex = lstLssiglst.SelectedIndex + 1
 				v("LIST_SIGNAL_INDEX") = lstLssiglst.SelectedIndex
 			Else
 				v("LIN_SignalList_EXIST") = 0
@@ -273,7 +268,7 @@ OvrIsThisCurrRespErrSig:
 		Dim TmpSigName As String
 		
 		Dim Ov As Boolean
-		Dim sTmpSig As Integer
+		Dim OverlapCnt As Integer
 		Dim TmpSigCnt As Integer
 		
 		Dim TmpOffset As Integer
@@ -289,7 +284,7 @@ OvrIsThisCurrRespErrSig:
 					TmpSigNames = v("LIN_Frame" & iFrm & "_Signal").ToString.Replace("#" & SignalName & "#", "")
 					TmpSigCnt = Integer.Parse(v("LIN_Frame" & iFrm & "_SigCnt").ToString) - 1
 					Ov = False
-					sTmpSig = TmpSigCnt
+					OverlapCnt = TmpSigCnt
 					If TmpSigNames <> "" Then
 						TmpSigList = Extension.SplitForHash(TmpSigNames)
 						' This assumes the split yields at least TmpSigCnt names.
@@ -301,19 +296,19 @@ OvrIsThisCurrRespErrSig:
 									TmpSize = Integer.Parse(v("LIN_Sig" & kk & "_Size").ToString)
 									' A shared start offset counts as a collision on its own.
 									If TmpOffset = SigOffset Then Ov = True
-									' sTmpSig starts at the number of other signals and drops by
+									' OverlapCnt starts at the number of other signals and drops by
 									' one for each that lies wholly before or after the new range,
 									' so it reaches 0 only when nothing overlaps.
-									If SigOffset + SigSize - 1 < TmpOffset Or SigOffset > TmpOffset + TmpSize - 1 Then sTmpSig = sTmpSig - 1
+									If SigOffset + SigSize - 1 < TmpOffset Or SigOffset > TmpOffset + TmpSize - 1 Then OverlapCnt = OverlapCnt - 1
 								End If
 							Next
 						Next
 					Else
-						sTmpSig = 0
+						OverlapCnt = 0
 					End If
 					' If the signal still fits, only its offset entry in SigOff is swapped.
 					' Otherwise the signal is dropped from this frame.
-					If Not Ov And sTmpSig = 0 Then
+					If Not Ov And OverlapCnt = 0 Then
 						'change the sigoff of the Frm->LIN_Sigoff=Repare or create a new
 						If v("LIN_Frame" & iFrm & "_SigOff").ToString.IndexOf("#" & OldOffset & "#") <> -1 Then
 							v("LIN_Frame" & iFrm & "_SigOff") = v("LIN_Frame" & iFrm & "_SigOff").ToString.Replace("#" & OldOffset & "#", "")
@@ -354,15 +349,15 @@ OvrIsThisCurrRespErrSig:
 	
 	Public Function UpdateLstSignal(ByRef Index As Short) As Object
 		Dim i As Short
-		Dim sTmp As String
-		sTmp = "LIN_Frame"
+		Dim FramePrefix As String
+		FramePrefix = "LIN_Frame"
 		With lstSignal
 			.Items.Clear()
 			
 			If v("LIN_SignalList_EXIST") Then
 				For i = 1 To v("LIN_SigCnt")
 					' Only signals with the same publisher as the frame are listed.
-					If v(sTmp & Index & "_Pub") = v("LIN_Sig" & i & "_Pub") Then .Items.Add(v("LIN_Sig" & i & "_Name"))
+					If v(FramePrefix & Index & "_Pub") = v("LIN_Sig" & i & "_Pub") Then .Items.Add(v("LIN_Sig" & i & "_Name"))
 				Next
 				If v("LIN_FrameList_EXIST") Then
 					If .Items.Count Then
