@@ -26,7 +26,7 @@ Partial Public Class LIN_Configuration
         Dim InitValues As Integer()
 
         Dim tmpOff As Integer
-        Dim SignalCnt As Integer, Message As Object = SIGNAL_CHANGEINOFFSETSIZE
+        Dim SignalIndex As Integer, Message As Object = SIGNAL_CHANGEINOFFSETSIZE
         ' v is the shared configuration store owned by the main form. Owner must be a
         ' frmLinAppTool for this cast to succeed.
         v = CType(Owner, frmLinAppTool).pControl.r.v
@@ -45,37 +45,37 @@ Partial Public Class LIN_Configuration
 
                 ' LIST_SIGNAL_INDEX is the zero-based list position, while signal keys are 1-based
                 ' ("LIN_Sig1_Name" for position 0).
-                SignalCnt = Int32.Parse(v("LIST_SIGNAL_INDEX").ToString()) + 1
+                SignalIndex = Int32.Parse(v("LIST_SIGNAL_INDEX").ToString()) + 1
                 ' tempval holds the signal name before any edit below. Frame lookups and updates
                 ' use this name, so it must be read before a rename is stored.
-                tempval = v(SignalListType & SignalCnt & "_Name").ToString()
+                tempval = v(SignalListType & SignalIndex & "_Name").ToString()
 
                 Select Case Controlname
                     Case "lstLssiglst"
-                        SignalCnt = (lstLssiglst.SelectedIndex + 1)
-                        v("LIST_SIGNAL_INDEX") = SignalCnt - 1
+                        SignalIndex = (lstLssiglst.SelectedIndex + 1)
+                        v("LIST_SIGNAL_INDEX") = SignalIndex - 1
 
                     Case "cboLssigsize"
                         If v("LIN_Protocol_Version") = "2.0" Then
-                            If v(SignalListType & SignalCnt & "_Size") <> CInt(vin) Then
+                            If v(SignalListType & SignalIndex & "_Size") <> CInt(vin) Then
                                 ' A signal that is already placed in a frame needs confirmation,
                                 ' because its frames are rewritten. Declining leaves the size
                                 ' unchanged.
                                 If ChkifSigExistinFrm(tempval) Then
                                     If Ask(Message) Then
                                         If v("LIN_SignalList_EXIST") Then
-                                            If v(SignalListType & SignalCnt & "_Type") Then
+                                            If v(SignalListType & SignalIndex & "_Type") Then
                                                 ' A frame holds at most 64 bits (8 bytes), so offset
                                                 ' plus size must not pass 64.
-                                                If v(SignalListType & SignalCnt & "_Offset") + CInt(vin) <= 64 Then
+                                                If v(SignalListType & SignalIndex & "_Offset") + CInt(vin) <= 64 Then
                                                     ' ByteArr keeps the old size so the byte list in
                                                     ' ByteVal can be grown or cut to the new byte count.
-                                                    ByteArr = v(SignalListType & SignalCnt & "_Size")
-                                                    v(SignalListType & SignalCnt & "_Size") = vin
+                                                    ByteArr = v(SignalListType & SignalIndex & "_Size")
+                                                    v(SignalListType & SignalIndex & "_Size") = vin
                                                     ' ByteVal of a byte array is a comma-separated list
                                                     ' with one entry per 8 bits of size.
-                                                    ByteNo = CInt(v(SignalListType & SignalCnt & "_Size") \ 8)
-                                                    If ByteArr < v(SignalListType & SignalCnt & "_Size") Then
+                                                    ByteNo = CInt(v(SignalListType & SignalIndex & "_Size") \ 8)
+                                                    If ByteArr < v(SignalListType & SignalIndex & "_Size") Then
                                                         ' Growing a byte array appends one "0" per added
                                                         ' byte, from the old byte count up to the new one.
                                                         ' For example, going from size 16 to 32 gives
@@ -89,22 +89,22 @@ Partial Public Class LIN_Configuration
                                                         ' Drops the trailing comma left by the loop.
                                                         temp = Strings.Left(temp, Len(temp) - 1)
                                                         temp = Trim(temp) '<< Trim spaces if found any in the string
-                                                        v(SignalListType & SignalCnt & "_ByteVal") = v(SignalListType & SignalCnt & "_ByteVal") & "," & temp
-                                                    ElseIf ByteArr > v(SignalListType & SignalCnt & "_Size") Then
+                                                        v(SignalListType & SignalIndex & "_ByteVal") = v(SignalListType & SignalIndex & "_ByteVal") & "," & temp
+                                                    ElseIf ByteArr > v(SignalListType & SignalIndex & "_Size") Then
                                                         temp = ""
                                                         ByteNo = 0
                                                         ' Shrinking keeps the text before the comma whose
                                                         ' count equals the new byte count. For example,
                                                         ' "1,2,3,4" cut to size 16 stops at the second comma
                                                         ' and keeps "1,2".
-                                                        For index = 1 To Len(v(SignalListType & SignalCnt & "_ByteVal"))
-                                                            If Mid$(v(SignalListType & SignalCnt & "_ByteVal"), index, 1) = "," Then
+                                                        For index = 1 To Len(v(SignalListType & SignalIndex & "_ByteVal"))
+                                                            If Mid$(v(SignalListType & SignalIndex & "_ByteVal"), index, 1) = "," Then
                                                                 ByteNo += 1
-                                                                If ByteNo = ((v(SignalListType & SignalCnt & "_Size")) \ 8) Then temp = Strings.Left(v(SignalListType & SignalCnt & "_ByteVal"), index - 1)
+                                                                If ByteNo = ((v(SignalListType & SignalIndex & "_Size")) \ 8) Then temp = Strings.Left(v(SignalListType & SignalIndex & "_ByteVal"), index - 1)
                                                             End If
                                                         Next index
                                                         temp = Trim(temp) ' << Trim spaces if found any in the string
-                                                        v(SignalListType & SignalCnt & "_ByteVal") = temp
+                                                        v(SignalListType & SignalIndex & "_ByteVal") = temp
                                                     End If
                                                 Else
                                                     USERMESSAGE("The Signal Size and Offset selected will exceed Frame boundary.")
@@ -115,15 +115,15 @@ Partial Public Class LIN_Configuration
                                                 ' Its bit position within the first byte plus its
                                                 ' size must stay within 16. For example, offset 13
                                                 ' gives 13 Mod 8 = 5, so the size can be at most 11.
-                                                If ((v(SignalListType & SignalCnt & "_Offset") Mod 8) + CInt(vin)) <= 16 Then
-                                                    If v(SignalListType & SignalCnt & "_Offset") <= 64 - CInt(vin) Then
-                                                        v(SignalListType & SignalCnt & "_Size") = vin
+                                                If ((v(SignalListType & SignalIndex & "_Offset") Mod 8) + CInt(vin)) <= 16 Then
+                                                    If v(SignalListType & SignalIndex & "_Offset") <= 64 - CInt(vin) Then
+                                                        v(SignalListType & SignalIndex & "_Size") = vin
                                                         ' A value that no longer fits the new size is reset
                                                         ' to 0 rather than truncated. For example, size 4
                                                         ' allows at most 2^4 - 1 = 15, so a stored 20
                                                         ' becomes 0.
-                                                        If CLng(v(SignalListType & SignalCnt & "_ByteVal")) > (2 ^ v(SignalListType & SignalCnt & "_Size")) - 1 Then
-                                                            v(SignalListType & SignalCnt & "_ByteVal") = 0
+                                                        If CLng(v(SignalListType & SignalIndex & "_ByteVal")) > (2 ^ v(SignalListType & SignalIndex & "_Size")) - 1 Then
+                                                            v(SignalListType & SignalIndex & "_ByteVal") = 0
                                                         End If
                                                     Else
                                                         USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
@@ -139,18 +139,18 @@ Partial Public Class LIN_Configuration
                                         ' stored offset and size. The last argument is the
                                         ' previous offset where the offset changed; here only the
                                         ' size changed and 100 is passed.
-                                        ChkIfNewOffsetSizeOk(tempval, SignalCnt, v(SignalListType & SignalCnt & "_Offset"), v(SignalListType & SignalCnt & "_Size"), 100)
+                                        ChkIfNewOffsetSizeOk(tempval, SignalIndex, v(SignalListType & SignalIndex & "_Offset"), v(SignalListType & SignalIndex & "_Size"), 100)
                                     End If
                                 Else
                                     ' The signal is not in any frame, so the same checks apply
                                     ' without asking and without any frame update.
                                     If v("LIN_SignalList_EXIST") Then
-                                        If v(SignalListType & SignalCnt & "_Type") Then
-                                            If v(SignalListType & SignalCnt & "_Offset") + CInt(vin) <= 64 Then
-                                                ByteArr = v(SignalListType & SignalCnt & "_Size")
-                                                v(SignalListType & SignalCnt & "_Size") = vin
-                                                ByteNo = CInt(v(SignalListType & SignalCnt & "_Size") \ 8)
-                                                If ByteArr < v(SignalListType & SignalCnt & "_Size") Then
+                                        If v(SignalListType & SignalIndex & "_Type") Then
+                                            If v(SignalListType & SignalIndex & "_Offset") + CInt(vin) <= 64 Then
+                                                ByteArr = v(SignalListType & SignalIndex & "_Size")
+                                                v(SignalListType & SignalIndex & "_Size") = vin
+                                                ByteNo = CInt(v(SignalListType & SignalIndex & "_Size") \ 8)
+                                                If ByteArr < v(SignalListType & SignalIndex & "_Size") Then
                                                     OldByteCnt = ByteArr \ 8
                                                     temp = ""
                                                     For index = OldByteCnt To ByteNo - 1
@@ -158,29 +158,29 @@ Partial Public Class LIN_Configuration
                                                     Next index
                                                     temp = Strings.Left(temp, Len(temp) - 1)
                                                     temp = Trim(temp) '<< Trim spaces if found any in the string
-                                                    v(SignalListType & SignalCnt & "_ByteVal") = v(SignalListType & SignalCnt & "_ByteVal") & "," & temp
-                                                ElseIf ByteArr > v(SignalListType & SignalCnt & "_Size") Then
+                                                    v(SignalListType & SignalIndex & "_ByteVal") = v(SignalListType & SignalIndex & "_ByteVal") & "," & temp
+                                                ElseIf ByteArr > v(SignalListType & SignalIndex & "_Size") Then
                                                     temp = ""
                                                     ByteNo = 0
-                                                    For index = 1 To Len(v(SignalListType & SignalCnt & "_ByteVal"))
-                                                        If Mid$(v(SignalListType & SignalCnt & "_ByteVal"), index, 1) = "," Then
+                                                    For index = 1 To Len(v(SignalListType & SignalIndex & "_ByteVal"))
+                                                        If Mid$(v(SignalListType & SignalIndex & "_ByteVal"), index, 1) = "," Then
                                                             ByteNo += 1
-                                                            If ByteNo = ((v(SignalListType & SignalCnt & "_Size")) \ 8) Then temp = Strings.Left(v(SignalListType & SignalCnt & "_ByteVal"), index - 1)
+                                                            If ByteNo = ((v(SignalListType & SignalIndex & "_Size")) \ 8) Then temp = Strings.Left(v(SignalListType & SignalIndex & "_ByteVal"), index - 1)
                                                         End If
                                                     Next index
                                                     temp = Trim(temp) ' << Trim spaces if found any in the string
-                                                    v(SignalListType & SignalCnt & "_ByteVal") = temp
+                                                    v(SignalListType & SignalIndex & "_ByteVal") = temp
                                                 End If
                                             Else
                                                 USERMESSAGE("The Signal Size and Offset selected will exceed Frame boundary.")
                                             End If
 
                                         Else
-                                            If ((v(SignalListType & SignalCnt & "_Offset") Mod 8) + CInt(vin)) <= 16 Then
-                                                If v(SignalListType & SignalCnt & "_Offset") <= 64 - CInt(vin) Then
-                                                    v(SignalListType & SignalCnt & "_Size") = vin
-                                                    If CLng(v(SignalListType & SignalCnt & "_ByteVal")) > (2 ^ v(SignalListType & SignalCnt & "_Size")) - 1 Then
-                                                        v(SignalListType & SignalCnt & "_ByteVal") = 0
+                                            If ((v(SignalListType & SignalIndex & "_Offset") Mod 8) + CInt(vin)) <= 16 Then
+                                                If v(SignalListType & SignalIndex & "_Offset") <= 64 - CInt(vin) Then
+                                                    v(SignalListType & SignalIndex & "_Size") = vin
+                                                    If CLng(v(SignalListType & SignalIndex & "_ByteVal")) > (2 ^ v(SignalListType & SignalIndex & "_Size")) - 1 Then
+                                                        v(SignalListType & SignalIndex & "_ByteVal") = 0
                                                     End If
                                                 Else
                                                     USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
@@ -198,16 +198,16 @@ Partial Public Class LIN_Configuration
                         ' The 2.0 and 2.1 branches are separate Ifs. Any other protocol version
                         ' leaves the size unchanged.
                         If v("LIN_Protocol_Version").ToString() = "2.1" Then
-                            If Int32.Parse(vin.ToString()) <> Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) Then
+                            If Int32.Parse(vin.ToString()) <> Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) Then
                                 If ChkifSigExistinFrm(tempval) Then
                                     If Ask(Message) Then
                                         If v("LIN_SignalList_EXIST") Then
-                                            If v(SignalListType & SignalCnt & "_Type") Then
-                                                If v(SignalListType & SignalCnt & "_Offset") + CInt(vin) <= 64 Then
-                                                    ByteArr = v(SignalListType & SignalCnt & "_Size")
-                                                    v(SignalListType & SignalCnt & "_Size") = vin
-                                                    ByteNo = CInt(v(SignalListType & SignalCnt & "_Size") \ 8)
-                                                    If ByteArr < v(SignalListType & SignalCnt & "_Size") Then
+                                            If v(SignalListType & SignalIndex & "_Type") Then
+                                                If v(SignalListType & SignalIndex & "_Offset") + CInt(vin) <= 64 Then
+                                                    ByteArr = v(SignalListType & SignalIndex & "_Size")
+                                                    v(SignalListType & SignalIndex & "_Size") = vin
+                                                    ByteNo = CInt(v(SignalListType & SignalIndex & "_Size") \ 8)
+                                                    If ByteArr < v(SignalListType & SignalIndex & "_Size") Then
                                                         OldByteCnt = ByteArr \ 8
                                                         temp = ""
                                                         For index = OldByteCnt To ByteNo - 1
@@ -215,18 +215,18 @@ Partial Public Class LIN_Configuration
                                                         Next index
                                                         temp = Strings.Left(temp, Len(temp) - 1)
                                                         temp = Trim(temp) '<< Trim spaces if found any in the string
-                                                        v(SignalListType & SignalCnt & "_ByteVal") = v(SignalListType & SignalCnt & "_ByteVal") & "," & temp
-                                                    ElseIf ByteArr > v(SignalListType & SignalCnt & "_Size") Then
+                                                        v(SignalListType & SignalIndex & "_ByteVal") = v(SignalListType & SignalIndex & "_ByteVal") & "," & temp
+                                                    ElseIf ByteArr > v(SignalListType & SignalIndex & "_Size") Then
                                                         temp = ""
                                                         ByteNo = 0
-                                                        For index = 1 To Len(v(SignalListType & SignalCnt & "_ByteVal"))
-                                                            If Mid$(v(SignalListType & SignalCnt & "_ByteVal"), index, 1) = "," Then
+                                                        For index = 1 To Len(v(SignalListType & SignalIndex & "_ByteVal"))
+                                                            If Mid$(v(SignalListType & SignalIndex & "_ByteVal"), index, 1) = "," Then
                                                                 ByteNo += 1
-                                                                If ByteNo = ((v(SignalListType & SignalCnt & "_Size")) \ 8) Then temp = Strings.Left(v(SignalListType & SignalCnt & "_ByteVal"), index - 1)
+                                                                If ByteNo = ((v(SignalListType & SignalIndex & "_Size")) \ 8) Then temp = Strings.Left(v(SignalListType & SignalIndex & "_ByteVal"), index - 1)
                                                             End If
                                                         Next index
                                                         temp = Trim(temp) ' << Trim spaces if found any in the string
-                                                        v(SignalListType & SignalCnt & "_ByteVal") = temp
+                                                        v(SignalListType & SignalIndex & "_ByteVal") = temp
                                                     End If
                                                 Else
                                                     USERMESSAGE("The Signal Size and Offset selected will exceed Frame boundary.")
@@ -236,11 +236,11 @@ Partial Public Class LIN_Configuration
                                                 ' For 2.1 this limit is the whole 64-bit frame
                                                 ' instead of two bytes, so the frame check below is
                                                 ' the one that decides.
-                                                If ((v(SignalListType & SignalCnt & "_Offset") Mod 8) + CInt(vin)) <= 64 Then
-                                                    If v(SignalListType & SignalCnt & "_Offset") <= 64 - CInt(vin) Then
-                                                        v(SignalListType & SignalCnt & "_Size") = vin
-                                                        If CLng(v(SignalListType & SignalCnt & "_ByteVal")) > (2 ^ v(SignalListType & SignalCnt & "_Size")) - 1 Then
-                                                            v(SignalListType & SignalCnt & "_ByteVal") = 0
+                                                If ((v(SignalListType & SignalIndex & "_Offset") Mod 8) + CInt(vin)) <= 64 Then
+                                                    If v(SignalListType & SignalIndex & "_Offset") <= 64 - CInt(vin) Then
+                                                        v(SignalListType & SignalIndex & "_Size") = vin
+                                                        If CLng(v(SignalListType & SignalIndex & "_ByteVal")) > (2 ^ v(SignalListType & SignalIndex & "_Size")) - 1 Then
+                                                            v(SignalListType & SignalIndex & "_ByteVal") = 0
                                                         End If
                                                     Else
                                                         USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
@@ -253,18 +253,18 @@ Partial Public Class LIN_Configuration
                                         End If
                                         ' Same frame update as for 2.0, with 100 as the last
                                         ' argument because the offset is unchanged.
-                                        ChkIfNewOffsetSizeOk(tempval, SignalCnt, v(SignalListType & SignalCnt & "_Offset"), v(SignalListType & SignalCnt & "_Size"), 100)
+                                        ChkIfNewOffsetSizeOk(tempval, SignalIndex, v(SignalListType & SignalIndex & "_Offset"), v(SignalListType & SignalIndex & "_Size"), 100)
                                     End If
                                 Else
                                     ' Same steps as the confirmed path above, with values parsed
                                     ' explicitly as integers.
                                     If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                                        If Int32.Parse(v(SignalListType & SignalCnt & "_Type").ToString()) Then
-                                            If Int32.Parse(v(SignalListType & SignalCnt & "_Offset").ToString()) + Int32.Parse(vin.ToString()) <= 64 Then
-                                                ByteArr = Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString())
-                                                v(SignalListType & SignalCnt & "_Size") = Int32.Parse(vin.ToString())
-                                                ByteNo = Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) \ 8
-                                                If ByteArr < Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) Then
+                                        If Int32.Parse(v(SignalListType & SignalIndex & "_Type").ToString()) Then
+                                            If Int32.Parse(v(SignalListType & SignalIndex & "_Offset").ToString()) + Int32.Parse(vin.ToString()) <= 64 Then
+                                                ByteArr = Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString())
+                                                v(SignalListType & SignalIndex & "_Size") = Int32.Parse(vin.ToString())
+                                                ByteNo = Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) \ 8
+                                                If ByteArr < Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) Then
                                                     OldByteCnt = ByteArr \ 8
                                                     temp = ""
                                                     ' For example, going from size 8 to 24 runs the loop
@@ -274,36 +274,36 @@ Partial Public Class LIN_Configuration
                                                     Next
                                                     temp = temp.Substring(0, temp.Length - 1)
                                                     temp = temp.Trim() '<< Trim spaces if found any in the string
-                                                    v(SignalListType & SignalCnt & "_ByteVal") = v(SignalListType & SignalCnt & "_ByteVal").ToString() & "," & temp
-                                                ElseIf ByteArr > Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) Then
+                                                    v(SignalListType & SignalIndex & "_ByteVal") = v(SignalListType & SignalIndex & "_ByteVal").ToString() & "," & temp
+                                                ElseIf ByteArr > Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) Then
                                                     temp = ""
                                                     ByteNo = 0
-                                                    For index = 1 To v(SignalListType & SignalCnt & "_ByteVal").ToString().Length
-                                                        If v(SignalListType & SignalCnt & "_ByteVal").ToString().Substring(index - 1, 1) = "," Then
+                                                    For index = 1 To v(SignalListType & SignalIndex & "_ByteVal").ToString().Length
+                                                        If v(SignalListType & SignalIndex & "_ByteVal").ToString().Substring(index - 1, 1) = "," Then
                                                             ByteNo += 1
                                                             ' Keeps everything before the comma that ends the
                                                             ' last byte still covered by the new size.
-                                                            If ByteNo = (Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) \ 8) Then
-                                                                temp = v(SignalListType & SignalCnt & "_ByteVal").ToString().Substring(0, index - 1) 'checking and deleting the extra bytes
+                                                            If ByteNo = (Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) \ 8) Then
+                                                                temp = v(SignalListType & SignalIndex & "_ByteVal").ToString().Substring(0, index - 1) 'checking and deleting the extra bytes
                                                             End If
                                                         End If
                                                     Next
                                                     temp = temp.Trim() '<< Trim spaces if found any in the string
-                                                    v(SignalListType & SignalCnt & "_ByteVal") = temp
+                                                    v(SignalListType & SignalIndex & "_ByteVal") = temp
                                                 End If
                                             Else
                                                 USERMESSAGE("The Signal Size and Offset selected will exceed Frame boundary.")
                                             End If
 
                                         Else
-                                            If ((Int32.Parse(v(SignalListType & SignalCnt & "_Offset").ToString()) Mod 8) + Int32.Parse(vin.ToString())) <= 64 Then
-                                                If Int32.Parse(v(SignalListType & SignalCnt & "_Offset").ToString()) <= 64 - Int32.Parse(vin.ToString()) Then
-                                                    v(SignalListType & SignalCnt & "_Size") = Int32.Parse(vin.ToString())
+                                            If ((Int32.Parse(v(SignalListType & SignalIndex & "_Offset").ToString()) Mod 8) + Int32.Parse(vin.ToString())) <= 64 Then
+                                                If Int32.Parse(v(SignalListType & SignalIndex & "_Offset").ToString()) <= 64 - Int32.Parse(vin.ToString()) Then
+                                                    v(SignalListType & SignalIndex & "_Size") = Int32.Parse(vin.ToString())
                                                     ' The value must fit in Size bits, i.e. at most
                                                     ' 2^Size - 1. For example, size 10 allows up to
                                                     ' 1023.
-                                                    If Int64.Parse(v(SignalListType & SignalCnt & "_ByteVal").ToString()) > (2 ^ Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) - 1) Then 'checking byte val should not exceed the maximum size of offset and size
-                                                        v(SignalListType & SignalCnt & "_ByteVal") = 0
+                                                    If Int64.Parse(v(SignalListType & SignalIndex & "_ByteVal").ToString()) > (2 ^ Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) - 1) Then 'checking byte val should not exceed the maximum size of offset and size
+                                                        v(SignalListType & SignalIndex & "_ByteVal") = 0
                                                     End If
                                                 Else
                                                     USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
@@ -328,11 +328,11 @@ Partial Public Class LIN_Configuration
                             Else
                                 ' A name already in the signal list is rejected.
                                 If CheckListNames(lstLssiglst, vin.ToString()) = False Then
-                                    tempval = v(SignalListType & SignalCnt & "_Name").ToString()
-                                    v(SignalListType & SignalCnt & "_Name") = vin.ToString()
+                                    tempval = v(SignalListType & SignalIndex & "_Name").ToString()
+                                    v(SignalListType & SignalIndex & "_Name") = vin.ToString()
                                     ' The rename is passed on only when the name really changed,
                                     ' so frames referring to the old name follow it.
-                                    If tempval <> v(SignalListType & SignalCnt & "_Name").ToString() Then UpdateChangedSigName(tempval, v(SignalListType & SignalCnt & "_Name").ToString())
+                                    If tempval <> v(SignalListType & SignalIndex & "_Name").ToString() Then UpdateChangedSigName(tempval, v(SignalListType & SignalIndex & "_Name").ToString())
                                 Else
                                     USERMESSAGE(SAME_LIST_NAME)
                                 End If
@@ -343,40 +343,40 @@ Partial Public Class LIN_Configuration
 
                     Case "optLssigS"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Type") = 0 'signal type
+                            v(SignalListType & SignalIndex & "_Type") = 0 'signal type
                             ' Switching to scalar sets a default size of 2 bits and a value of
                             ' "0", replacing any byte list.
-                            v(SignalListType & SignalCnt & "_Size") = 2 'added
-                            v(SignalListType & SignalCnt & "_ByteVal") = "0" 'added
+                            v(SignalListType & SignalIndex & "_Size") = 2 'added
+                            v(SignalListType & SignalIndex & "_ByteVal") = "0" 'added
                             ' The type change keeps the offset, so 100 is passed as the last
                             ' argument, as for a size-only change.
-                            ChkIfNewOffsetSizeOk(tempval, SignalCnt, Int32.Parse(v(SignalListType & SignalCnt & "_Offset").ToString()), 2, 100)
+                            ChkIfNewOffsetSizeOk(tempval, SignalIndex, Int32.Parse(v(SignalListType & SignalIndex & "_Offset").ToString()), 2, 100)
                         Else
-                            v(SignalListType & SignalCnt & "_Type") = 0 'signal type
-                            v(SignalListType & SignalCnt & "_Size") = 2 'added
-                            v(SignalListType & SignalCnt & "_ByteVal") = "0" 'added
+                            v(SignalListType & SignalIndex & "_Type") = 0 'signal type
+                            v(SignalListType & SignalIndex & "_Size") = 2 'added
+                            v(SignalListType & SignalIndex & "_ByteVal") = "0" 'added
                         End If
                     Case "optLssigBA"
                         If ChkifSigExistinFrm(tempval) Then
-                            tmpOff = Int32.Parse(v(SignalListType & SignalCnt & "_Offset").ToString())
-                            v(SignalListType & SignalCnt & "_Type") = 1 'signal type
+                            tmpOff = Int32.Parse(v(SignalListType & SignalIndex & "_Offset").ToString())
+                            v(SignalListType & SignalIndex & "_Type") = 1 'signal type
                             ' Switching to byte array sets a size of one byte and a single "0"
                             ' entry.
-                            v(SignalListType & SignalCnt & "_Size") = 8 'added
-                            v(SignalListType & SignalCnt & "_ByteVal") = "0" 'added
+                            v(SignalListType & SignalIndex & "_Size") = 8 'added
+                            v(SignalListType & SignalIndex & "_ByteVal") = "0" 'added
                             ' A byte array must start on a byte boundary, so the offset is reset
                             ' to 0. The old offset is kept in tmpOff and handed to the frame
                             ' update.
-                            v(SignalListType & SignalCnt & "_Offset") = 0
-                            ChkIfNewOffsetSizeOk(tempval, SignalCnt, 0, 8, tmpOff)
+                            v(SignalListType & SignalIndex & "_Offset") = 0
+                            ChkIfNewOffsetSizeOk(tempval, SignalIndex, 0, 8, tmpOff)
                         Else
-                            v(SignalListType & SignalCnt & "_Type") = 1 'signal type
-                            v(SignalListType & SignalCnt & "_Size") = 8 'added
-                            v(SignalListType & SignalCnt & "_ByteVal") = "0" 'added
-                            v(SignalListType & SignalCnt & "_Offset") = 0
+                            v(SignalListType & SignalIndex & "_Type") = 1 'signal type
+                            v(SignalListType & SignalIndex & "_Size") = 8 'added
+                            v(SignalListType & SignalIndex & "_ByteVal") = "0" 'added
+                            v(SignalListType & SignalIndex & "_Offset") = 0
                         End If
                     Case "txtLsint"
-                        If v(SignalListType & SignalCnt & "_Type") = 1 Then
+                        If v(SignalListType & SignalIndex & "_Type") = 1 Then
 
                             ' A byte array value must be non-empty text of the form {a,b,...}. A
                             ' plain number is rejected with the format hint.
@@ -430,7 +430,7 @@ Partial Public Class LIN_Configuration
                                     ' One entry is taken per byte of the signal size. For example,
                                     ' size 16 stores the first two entries and ignores the rest;
                                     ' missing entries are stored as 0, so {5} stores "5,0".
-                                    ByteNo = v(SignalListType & SignalCnt & "_Size") / 8
+                                    ByteNo = v(SignalListType & SignalIndex & "_Size") / 8
                                     ReDim Preserve InitValues(ByteNo - 1)
                                     ValueStr = ""
                                     For index = 0 To ByteNo - 1
@@ -441,7 +441,7 @@ Partial Public Class LIN_Configuration
                                     Next index
                                     ' ValueStr starts with a comma, and this removes it. For
                                     ' example, ",5,7" is stored as "5,7".
-                                    v(SignalListType & SignalCnt & "_ByteVal") = Strings.Right(ValueStr, Len(ValueStr) - 1)
+                                    v(SignalListType & SignalIndex & "_ByteVal") = Strings.Right(ValueStr, Len(ValueStr) - 1)
                                 End If
 
                             Else
@@ -451,12 +451,12 @@ Partial Public Class LIN_Configuration
                             ' A scalar value must be a decimal number between 0 and 2^Size - 1.
                             ' For example, size 2 allows 0 to 3.
                             If IsInputFormatOK(vin, "D", "Signal InitVal", Nothing, Nothing) Then
-                                If CLng(vin) > (2 ^ v(SignalListType & SignalCnt & "_Size")) - 1 Then
-                                    USERMESSAGE("The Signal value must be lower/equal to " & (2 ^ v(SignalListType & SignalCnt & "_Size")) - 1 & ".")
+                                If CLng(vin) > (2 ^ v(SignalListType & SignalIndex & "_Size")) - 1 Then
+                                    USERMESSAGE("The Signal value must be lower/equal to " & (2 ^ v(SignalListType & SignalIndex & "_Size")) - 1 & ".")
                                 ElseIf CLng(vin) < 0 Then
                                     USERMESSAGE("The Signal value must be greater/equal to zero.")
                                 Else
-                                    v(SignalListType & SignalCnt & "_ByteVal") = vin
+                                    v(SignalListType & SignalIndex & "_ByteVal") = vin
                                 End If
                             End If
                         End If
@@ -467,10 +467,10 @@ Partial Public Class LIN_Configuration
                             If v("LIN_SignalList_EXIST") Then
                                 ' The offset is checked with format "H4" before any range check.
                                 If IsInputFormatOK(vin, "H4", "Signal Offset", Nothing, Nothing) Then
-                                    If v(SignalListType & SignalCnt & "_Type") Then
+                                    If v(SignalListType & SignalIndex & "_Type") Then
                                         ' Offset plus size must stay within the 64-bit frame. For
                                         ' example, size 16 allows offsets up to 48.
-                                        If CInt(vin) > 64 - v(SignalListType & SignalCnt & "_Size") Then
+                                        If CInt(vin) > 64 - v(SignalListType & SignalIndex & "_Size") Then
                                             USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
                                         ElseIf CInt(vin) < 0 Then
                                             USERMESSAGE("The Signal Offset selected must be greater/equal to zero.")
@@ -479,12 +479,12 @@ Partial Public Class LIN_Configuration
                                                 If Ask(Message) Then
                                                     ' The old offset is kept for the frame update before
                                                     ' the new one is stored.
-                                                    tmpOff = CInt(v(SignalListType & SignalCnt & "_Offset"))
-                                                    v(SignalListType & SignalCnt & "_Offset") = vin
-                                                    ChkIfNewOffsetSizeOk(tempval, SignalCnt, CInt(vin), v(SignalListType & SignalCnt & "_Size"), tmpOff)
+                                                    tmpOff = CInt(v(SignalListType & SignalIndex & "_Offset"))
+                                                    v(SignalListType & SignalIndex & "_Offset") = vin
+                                                    ChkIfNewOffsetSizeOk(tempval, SignalIndex, CInt(vin), v(SignalListType & SignalIndex & "_Size"), tmpOff)
                                                 End If
                                             Else
-                                                v(SignalListType & SignalCnt & "_Offset") = vin
+                                                v(SignalListType & SignalIndex & "_Offset") = vin
                                             End If
                                         Else
                                             USERMESSAGE("The offset should be a multiple of 8 for byte array signal." & vbCrLf & "Byte array signal values should not cross byte boundaries.")
@@ -495,20 +495,20 @@ Partial Public Class LIN_Configuration
                                         ' In 2.0 a scalar must stay within two bytes, as for the
                                         ' size check. For example, size 12 allows at most bit 4
                                         ' within a byte.
-                                        If (vin Mod 8) + v(SignalListType & SignalCnt & "_Size") <= 16 Then
-                                            If CInt(vin) > (64 - v(SignalListType & SignalCnt & "_Size")) Then
+                                        If (vin Mod 8) + v(SignalListType & SignalIndex & "_Size") <= 16 Then
+                                            If CInt(vin) > (64 - v(SignalListType & SignalIndex & "_Size")) Then
                                                 USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
                                             ElseIf CInt(vin) < 0 Then
                                                 USERMESSAGE("The Signal Offset selected must be greater/equal to zero.")
                                             Else
                                                 If ChkifSigExistinFrm(tempval) Then
                                                     If Ask(Message) Then
-                                                        tmpOff = CInt(v(SignalListType & SignalCnt & "_Offset"))
-                                                        v(SignalListType & SignalCnt & "_Offset") = vin
-                                                        ChkIfNewOffsetSizeOk(tempval, SignalCnt, CInt(vin), v(SignalListType & SignalCnt & "_Size"), tmpOff)
+                                                        tmpOff = CInt(v(SignalListType & SignalIndex & "_Offset"))
+                                                        v(SignalListType & SignalIndex & "_Offset") = vin
+                                                        ChkIfNewOffsetSizeOk(tempval, SignalIndex, CInt(vin), v(SignalListType & SignalIndex & "_Size"), tmpOff)
                                                     End If
                                                 Else
-                                                    v(SignalListType & SignalCnt & "_Offset") = vin
+                                                    v(SignalListType & SignalIndex & "_Offset") = vin
                                                 End If
                                             End If
                                         Else
@@ -523,20 +523,20 @@ Partial Public Class LIN_Configuration
                         If v("LIN_Protocol_Version") = "2.1" Then
                             If v("LIN_SignalList_EXIST") Then
                                 If IsInputFormatOK(vin, "H4", "Signal Offset", Nothing, Nothing) Then
-                                    If v(SignalListType & SignalCnt & "_Type") Then
-                                        If CInt(vin) > 64 - v(SignalListType & SignalCnt & "_Size") Then
+                                    If v(SignalListType & SignalIndex & "_Type") Then
+                                        If CInt(vin) > 64 - v(SignalListType & SignalIndex & "_Size") Then
                                             USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
                                         ElseIf CInt(vin) < 0 Then
                                             USERMESSAGE("The Signal Offset selected must be greater/equal to zero.")
                                         ElseIf CInt(vin) Mod 8 = 0 Then
                                             If ChkifSigExistinFrm(tempval) Then
                                                 If Ask(Message) Then
-                                                    tmpOff = CInt(v(SignalListType & SignalCnt & "_Offset"))
-                                                    v(SignalListType & SignalCnt & "_Offset") = vin
-                                                    ChkIfNewOffsetSizeOk(tempval, SignalCnt, CInt(vin), v(SignalListType & SignalCnt & "_Size"), tmpOff)
+                                                    tmpOff = CInt(v(SignalListType & SignalIndex & "_Offset"))
+                                                    v(SignalListType & SignalIndex & "_Offset") = vin
+                                                    ChkIfNewOffsetSizeOk(tempval, SignalIndex, CInt(vin), v(SignalListType & SignalIndex & "_Size"), tmpOff)
                                                 End If
                                             Else
-                                                v(SignalListType & SignalCnt & "_Offset") = vin
+                                                v(SignalListType & SignalIndex & "_Offset") = vin
                                             End If
                                         Else
                                             USERMESSAGE("The offset should be a multiple of 8 for byte array signal." & vbCrLf & "Byte array signal values should not cross byte boundaries.")
@@ -546,20 +546,20 @@ Partial Public Class LIN_Configuration
                                     Else
                                         ' For 2.1 the limit is 64, so only the frame bound below
                                         ' restricts the offset.
-                                        If (vin Mod 8) + v(SignalListType & SignalCnt & "_Size") <= 64 Then
-                                            If CInt(vin) > (64 - v(SignalListType & SignalCnt & "_Size")) Then
+                                        If (vin Mod 8) + v(SignalListType & SignalIndex & "_Size") <= 64 Then
+                                            If CInt(vin) > (64 - v(SignalListType & SignalIndex & "_Size")) Then
                                                 USERMESSAGE("The Signal Size and Offset selected exceeds Maximum Frame size.")
                                             ElseIf CInt(vin) < 0 Then
                                                 USERMESSAGE("The Signal Offset selected must be greater/equal to zero.")
                                             Else
                                                 If ChkifSigExistinFrm(tempval) Then
                                                     If Ask(Message) Then
-                                                        tmpOff = CInt(v(SignalListType & SignalCnt & "_Offset"))
-                                                        v(SignalListType & SignalCnt & "_Offset") = vin
-                                                        ChkIfNewOffsetSizeOk(tempval, SignalCnt, CInt(vin), v(SignalListType & SignalCnt & "_Size"), tmpOff)
+                                                        tmpOff = CInt(v(SignalListType & SignalIndex & "_Offset"))
+                                                        v(SignalListType & SignalIndex & "_Offset") = vin
+                                                        ChkIfNewOffsetSizeOk(tempval, SignalIndex, CInt(vin), v(SignalListType & SignalIndex & "_Size"), tmpOff)
                                                     End If
                                                 Else
-                                                    v(SignalListType & SignalCnt & "_Offset") = vin
+                                                    v(SignalListType & SignalIndex & "_Offset") = vin
                                                 End If
                                             End If
                                         Else
@@ -575,29 +575,29 @@ Partial Public Class LIN_Configuration
                         ' If this signal is the current response error signal, LIN_LIf0REFbl takes
                         ' its offset. This runs after both version branches, so it also runs when
                         ' the new offset was rejected.
-                        If IsThisCurrRespErrSig(v(SignalListType & SignalCnt & "_Name")) Then v("LIN_LIf0REFbl") = v(SignalListType & SignalCnt & "_Offset")
+                        If IsThisCurrRespErrSig(v(SignalListType & SignalIndex & "_Name")) Then v("LIN_LIf0REFbl") = v(SignalListType & SignalIndex & "_Offset")
 
                     Case "cboLspub"
                         ' Nothing happens when the same publisher is picked again.
-                        If vin.ToString() <> v(SignalListType & SignalCnt & "_Pub").ToString() Then
+                        If vin.ToString() <> v(SignalListType & SignalIndex & "_Pub").ToString() Then
                             If ChkifSigExistinFrm(tempval) Then
-                                v(SignalListType & SignalCnt & "_Pub") = vin.ToString()
+                                v(SignalListType & SignalIndex & "_Pub") = vin.ToString()
                                 For index = 0 To Int32.Parse(v("Node_Cnt").ToString()) - 1
                                     ' A node cannot subscribe to a signal it publishes, so the new
                                     ' publisher's subscriber flag is cleared. Node index n matches
                                     ' "LIN_Slave" & n & "_Name".
-                                    If v(SignalListType & SignalCnt & "_Pub").ToString() = v("LIN_Slave" & index & "_Name").ToString() Then
-                                        v(SignalListType & SignalCnt & "_Sub" & index) = 0
+                                    If v(SignalListType & SignalIndex & "_Pub").ToString() = v("LIN_Slave" & index & "_Name").ToString() Then
+                                        v(SignalListType & SignalIndex & "_Sub" & index) = 0
                                     End If
                                 Next index
                                 ' Frames carrying this signal are updated to the new publisher and
                                 ' subscribers.
                                 CallUpdateFrmSigVars(tempval)
                             Else
-                                v(SignalListType & SignalCnt & "_Pub") = vin.ToString()
+                                v(SignalListType & SignalIndex & "_Pub") = vin.ToString()
                                 For index = 0 To Int32.Parse(v("Node_Cnt").ToString()) - 1
-                                    If v(SignalListType & SignalCnt & "_Pub").ToString() = v("LIN_Slave" & index & "_Name").ToString() Then
-                                        v(SignalListType & SignalCnt & "_Sub" & index) = 0
+                                    If v(SignalListType & SignalIndex & "_Pub").ToString() = v("LIN_Slave" & index & "_Name").ToString() Then
+                                        v(SignalListType & SignalIndex & "_Sub" & index) = 0
                                     End If
                                 Next index
                             End If
@@ -607,115 +607,115 @@ Partial Public Class LIN_Configuration
                     ' index.
                     Case "chk0"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub0") = vin
+                            v(SignalListType & SignalIndex & "_Sub0") = vin
                             CallUpdateFrmSigSubscibers(tempval, 0, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub0") = vin
+                            v(SignalListType & SignalIndex & "_Sub0") = vin
                         End If
                     Case "chk1"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub1") = vin
+                            v(SignalListType & SignalIndex & "_Sub1") = vin
                             CallUpdateFrmSigSubscibers(tempval, 1, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub1") = vin
+                            v(SignalListType & SignalIndex & "_Sub1") = vin
                         End If
                     Case "chk2"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub2") = vin
+                            v(SignalListType & SignalIndex & "_Sub2") = vin
                             CallUpdateFrmSigSubscibers(tempval, 2, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub2") = vin
+                            v(SignalListType & SignalIndex & "_Sub2") = vin
                         End If
                     Case "chk3"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub3") = vin
+                            v(SignalListType & SignalIndex & "_Sub3") = vin
                             CallUpdateFrmSigSubscibers(tempval, 3, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub3") = vin
+                            v(SignalListType & SignalIndex & "_Sub3") = vin
                         End If
                     Case "chk4"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub4") = vin
+                            v(SignalListType & SignalIndex & "_Sub4") = vin
                             CallUpdateFrmSigSubscibers(tempval, 4, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub4") = vin
+                            v(SignalListType & SignalIndex & "_Sub4") = vin
                         End If
                     Case "chk5"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub5") = vin
+                            v(SignalListType & SignalIndex & "_Sub5") = vin
                             CallUpdateFrmSigSubscibers(tempval, 5, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub5") = vin
+                            v(SignalListType & SignalIndex & "_Sub5") = vin
                         End If
                     Case "chk6"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub6") = vin
+                            v(SignalListType & SignalIndex & "_Sub6") = vin
                             CallUpdateFrmSigSubscibers(tempval, 6, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub6") = vin
+                            v(SignalListType & SignalIndex & "_Sub6") = vin
                         End If
                     Case "chk7"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub7") = vin
+                            v(SignalListType & SignalIndex & "_Sub7") = vin
                             CallUpdateFrmSigSubscibers(tempval, 7, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub7") = vin
+                            v(SignalListType & SignalIndex & "_Sub7") = vin
                         End If
                     Case "chk8"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub8") = vin
+                            v(SignalListType & SignalIndex & "_Sub8") = vin
                             CallUpdateFrmSigSubscibers(tempval, 8, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub8") = vin
+                            v(SignalListType & SignalIndex & "_Sub8") = vin
                         End If
                     Case "chk9"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub9") = vin
+                            v(SignalListType & SignalIndex & "_Sub9") = vin
                             CallUpdateFrmSigSubscibers(tempval, 9, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub9") = vin
+                            v(SignalListType & SignalIndex & "_Sub9") = vin
                         End If
                     Case "chk10"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub10") = vin
+                            v(SignalListType & SignalIndex & "_Sub10") = vin
                             CallUpdateFrmSigSubscibers(tempval, 10, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub10") = vin
+                            v(SignalListType & SignalIndex & "_Sub10") = vin
                         End If
                     Case "chk11"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub11") = vin
+                            v(SignalListType & SignalIndex & "_Sub11") = vin
                             CallUpdateFrmSigSubscibers(tempval, 11, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub11") = vin
+                            v(SignalListType & SignalIndex & "_Sub11") = vin
                         End If
                     Case "chk12"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub12") = vin
+                            v(SignalListType & SignalIndex & "_Sub12") = vin
                             CallUpdateFrmSigSubscibers(tempval, 12, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub12") = vin
+                            v(SignalListType & SignalIndex & "_Sub12") = vin
                         End If
                     Case "chk13"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub13") = vin
+                            v(SignalListType & SignalIndex & "_Sub13") = vin
                             CallUpdateFrmSigSubscibers(tempval, 13, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub13") = vin
+                            v(SignalListType & SignalIndex & "_Sub13") = vin
                         End If
                     Case "chk14"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub14") = vin
+                            v(SignalListType & SignalIndex & "_Sub14") = vin
                             CallUpdateFrmSigSubscibers(tempval, 14, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub14") = vin
+                            v(SignalListType & SignalIndex & "_Sub14") = vin
                         End If
                     Case "chk15"
                         If ChkifSigExistinFrm(tempval) Then
-                            v(SignalListType & SignalCnt & "_Sub15") = vin
+                            v(SignalListType & SignalIndex & "_Sub15") = vin
                             CallUpdateFrmSigSubscibers(tempval, 15, CInt(vin))
                         Else
-                            v(SignalListType & SignalCnt & "_Sub15") = vin
+                            v(SignalListType & SignalIndex & "_Sub15") = vin
                         End If
                 End Select
 
@@ -744,7 +744,7 @@ Partial Public Class LIN_Configuration
                 btnLsiglsta.Enabled = CBool(Int32.Parse(v("LIN_NodeList_EXIST").ToString())) And CBool(Int32.Parse(v("ECU_USE_Init").ToString())) And (Int32.Parse(v("LIN_GEN_LDF").ToString()) = 1)
 
                 If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                    If Int32.Parse(v(SignalListType & SignalCnt & "_Type").ToString()) = 0 Then
+                    If Int32.Parse(v(SignalListType & SignalIndex & "_Type").ToString()) = 0 Then
                         cboLssigsize.Items.Clear()
                         ' Scalar sizes are 1 to 16 bits, so the combo index is size - 1. For
                         ' example, size 5 selects index 4.
@@ -753,7 +753,7 @@ Partial Public Class LIN_Configuration
                         Next index
                         optLssigS.Checked = True
                         optLssigBA.Checked = False
-                        cboLssigsize.SelectedIndex = Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) - 1
+                        cboLssigsize.SelectedIndex = Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) - 1
                     Else
                         cboLssigsize.Items.Clear()
                         ' Byte array sizes are 8 to 64 in steps of 8, so the combo index is size \
@@ -766,17 +766,17 @@ Partial Public Class LIN_Configuration
 
                         optLssigS.Checked = False
                         optLssigBA.Checked = True
-                        cboLssigsize.SelectedIndex = (Int32.Parse(v(SignalListType & SignalCnt & "_Size").ToString()) \ 8) - 1
+                        cboLssigsize.SelectedIndex = (Int32.Parse(v(SignalListType & SignalIndex & "_Size").ToString()) \ 8) - 1
                     End If
 
                 End If
                 If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                    txtLssigname.Text = v(SignalListType & SignalCnt & "_Name").ToString()
+                    txtLssigname.Text = v(SignalListType & SignalIndex & "_Name").ToString()
                 Else
                     txtLssigname.Text = ""
                 End If
                 If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                    If Int32.Parse(v(SignalListType & SignalCnt & "_Type").ToString()) = 0 Then
+                    If Int32.Parse(v(SignalListType & SignalIndex & "_Type").ToString()) = 0 Then
                         optLssigS.Checked = True
                         optLssigBA.Checked = False
                     End If
@@ -785,7 +785,7 @@ Partial Public Class LIN_Configuration
                 End If
 
                 If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                    If Int32.Parse(v(SignalListType & SignalCnt & "_Type").ToString()) = 1 Then
+                    If Int32.Parse(v(SignalListType & SignalIndex & "_Type").ToString()) = 1 Then
                         optLssigBA.Checked = True
                         optLssigS.Checked = False
                     End If
@@ -793,12 +793,12 @@ Partial Public Class LIN_Configuration
                     optLssigBA.Checked = False
                 End If
                 If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                    If Int32.Parse(v(SignalListType & SignalCnt & "_Type").ToString()) = 1 Then
+                    If Int32.Parse(v(SignalListType & SignalIndex & "_Type").ToString()) = 1 Then
                         ' Byte arrays are shown in braces, the same form the initial value field
                         ' requires on input.
-                        temp = "{" & v(SignalListType & SignalCnt & "_ByteVal").ToString() & "}"
+                        temp = "{" & v(SignalListType & SignalIndex & "_ByteVal").ToString() & "}"
                     Else
-                        temp = v(SignalListType & SignalCnt & "_ByteVal").ToString()
+                        temp = v(SignalListType & SignalIndex & "_ByteVal").ToString()
                     End If
 
                     txtLsint.Text = temp
@@ -807,7 +807,7 @@ Partial Public Class LIN_Configuration
 
                 End If
                 If Int32.Parse(v("LIN_SignalList_EXIST").ToString()) Then
-                    txtLssigOff.Text = v(SignalListType & SignalCnt & "_Offset").ToString()
+                    txtLssigOff.Text = v(SignalListType & SignalIndex & "_Offset").ToString()
                 Else
                     txtLssigOff.Text = ""
                 End If
@@ -820,7 +820,7 @@ Partial Public Class LIN_Configuration
                 Next index
                 For index = 0 To Int32.Parse(v("Node_Cnt").ToString()) - 1
 
-                    If v(SignalListType & SignalCnt & "_Pub").ToString() = cboLspub.Items(index).ToString() Then
+                    If v(SignalListType & SignalIndex & "_Pub").ToString() = cboLspub.Items(index).ToString() Then
                         cboLspub.SelectedIndex = index
                         ' i records the publisher's node index for the subscriber checkboxes
                         ' below. It stays -1 if no node matches.
@@ -858,7 +858,7 @@ Partial Public Class LIN_Configuration
                 ' and LIN_GEN_LDF is 1.
                 If SignalListLoadflag Then
                     For index = 0 To 15
-                        CheckArr(index).Checked = v(SignalListType & SignalCnt & "_Sub" & index)
+                        CheckArr(index).Checked = v(SignalListType & SignalIndex & "_Sub" & index)
                         ' The publisher's own checkbox is unchecked and disabled, matching the
                         ' rule applied when the publisher changes.
                         If i = index Then
